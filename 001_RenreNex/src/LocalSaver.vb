@@ -123,7 +123,7 @@ Public Class LocalSaver
                 If localsave.LocalSaveTimeFile Then
                     ' With time file names, the picture is named after its own capture time, not
                     ' after the save time.
-                    mf = localsave.LocalSaveDir & "\" & motionpic.imagetime & ".jpg"
+                    mf = localsave.LocalSaveDir & "/" & motionpic.imagetime & ".jpg"
                     doLocalSave(motionpic.image, mf)
                 Else
                     mf = doLocalSave(RenreNex.utils.img2bytes(motionpic.image))
@@ -181,9 +181,9 @@ Public Class LocalSaver
             If localsave.LocalSaveTimeFile Then
                 ' Time-based names give one file per save; otherwise the same fixed file is
                 ' written again on each save.
-                f = localsave.LocalSaveDir & "\" & myDateString() & ".jpg"
+                f = localsave.LocalSaveDir & "/" & frmMain.myDateString() & ".jpg"
             Else
-                f = localsave.LocalSaveDir & "\" & localsave.localsavefile
+                f = localsave.LocalSaveDir & "/" & localsave.localsavefile
                 ' The check is case sensitive, so only a name without a lowercase ".jpg" gets the
                 ' extension added.
                 If f.IndexOf(".jpg") < 0 Then
@@ -222,7 +222,7 @@ Public Class LocalSaver
                 ' overlay if wanted
                 If localsave.SaveCaption Then
                     ' The caption is drawn before encoding, so it becomes part of the saved file.
-                    image = RenreNex.globals.fvcx(fvcxnr).Overlay.dq(image, RenreNex.globals.fvcx(fvcxnr).CaptionInfo_property, True)
+                    image = RenreNex.globals.fvcx(fvcxnr).Overlay.DoOverlay(image, RenreNex.globals.fvcx(fvcxnr).CaptionInfo_property, True)
                 End If
                 mf = doLocalSave(RenreNex.utils.img2bytes(image))
                 image = Nothing

@@ -4,7 +4,7 @@ Public Class camlicense
 
     Private cancel As Boolean
     Private key As String
-    Private keyfile As String = configdir + "\camlicense.txt"
+    Private keyfile As String = configdir + "/camlicense.txt"
 
     Public Sub New()
         MyBase.New()

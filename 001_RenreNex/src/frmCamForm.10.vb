@@ -27,7 +27,7 @@ Partial Public Class frmCamForm
             vsp.active = False
         Else
             ' currently not active, start video save, 1st check overwrite condition
-            If Not vsp.svfilenametimebased AndAlso File.Exists(TextBoxVideoSaveDir.Text & "\" & TextBoxVideoFilename.Text) Then
+            If Not vsp.svfilenametimebased AndAlso File.Exists(TextBoxVideoSaveDir.Text & "/" & TextBoxVideoFilename.Text) Then
                 'ask for overwrite
                 If utils.myMsgBox("Do you want to overwrite " & TextBoxVideoFilename.Text & "?", MsgBoxStyle.Question Or MsgBoxStyle.OkCancel Or MsgBoxStyle.MsgBoxSetForeground, "Video Save") = MsgBoxResult.Ok Then
                     ' Recording starts only when the user confirms overwriting the existing file.
@@ -89,7 +89,7 @@ Partial Public Class frmCamForm
     End Sub
     Private Sub ButtonSaveDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSaveDir.Click
         Dim lsp As frmvcx.localsavestruc = globals.fvcx(fvcxnr).localsave_property
-        Dim s As String = GetPath()
+        Dim s As String = frmMain.GetPath(TextBoxLocalSaveDir.Text, "")
         ' An empty result from GetPath leaves the box unchanged. The box text is stored in either
         ' case.
         If s > "" Then TextBoxLocalSaveDir.Text = s

@@ -214,9 +214,9 @@ Partial Public Class frmCamForm
         Me.Label7 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
         Me.HelpProvider1 = New System.Windows.Forms.HelpProvider
-        Me.PictureBoxSent = New RenreNex.MyPictureBox
-        Me.PictureBoxDeliver = New RenreNex.MyPictureBox
-        Me.PictureBoxDeliverPTZ = New RenreNex.MyPictureBox
+        Me.PictureBoxSent = New MyPictureBox
+        Me.PictureBoxDeliver = New MyPictureBox
+        Me.PictureBoxDeliverPTZ = New MyPictureBox
         Me.TabControl.SuspendLayout()
         Me.DevicePage.SuspendLayout()
         Me.GroupBoxVserver.SuspendLayout()

@@ -93,7 +93,7 @@ Partial Public Class frmCamForm
 
         configreadok = False
         codecsdir = utils.configdir()
-        utilFileName = codecsdir & "\codecs.xml"
+        utilFileName = codecsdir & "/codecs.xml"
         readerror = ""
         LabelReadingCodecs.Visible = True
         LabelReadingCodecs2.Visible = True

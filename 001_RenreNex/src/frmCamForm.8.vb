@@ -24,14 +24,14 @@ Partial Public Class frmCamForm
             End If
             TimerCamFormFrame.Start()
             Try
-                Me.Icon = New Icon(FormGlobals.startpath & "img\eye.ico")
+                Me.Icon = New Icon(FormGlobals.startpath & "img/eye.ico")
             Catch
 
             End Try
         Else
             TimerCamFormFrame.Stop()
             Try
-                Me.Icon = New Icon(FormGlobals.startpath & "img\eye4.ico")
+                Me.Icon = New Icon(FormGlobals.startpath & "img/eye4.ico")
             Catch
 
             End Try

@@ -336,7 +336,7 @@ Partial Public Class frmCamForm
     End Sub
 
     Private Sub ButtonVideoSaveDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonVideoSaveDir.Click
-        Dim sDir As String = MainFunctions.GetPath()
+        Dim sDir As String = frmMain.GetPath(TextBoxVideoSaveDir.Text, "")
         ' An empty result leaves the current directory unchanged.
         If sDir > "" Then TextBoxVideoSaveDir.Text = sDir
     End Sub

@@ -28,6 +28,9 @@ Partial Public Class frmCamForm
     Private initdone As Boolean
     Private autogui As Boolean
     Private devicestring As String
+    Private isrunning1 As Boolean
+    Private isrunning2 As Boolean
+    Private videorecord_onoff As Boolean
 
 
     ''' <summary>

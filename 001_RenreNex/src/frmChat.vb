@@ -336,7 +336,7 @@ Public Class frmChat
 		If CheckBoxChatLog.Checked = True Then
 			' Checking the box opens a fresh log at configdir\chatlog.txt; unchecking closes it.
 			chatlog = New log(True, false, False)
-			chatlog.file = configdir() & "\chatlog.txt"
+			chatlog.file = configdir() & "/chatlog.txt"
 		Else
 			chatlog.close()
              chatlog.file = ""

@@ -111,7 +111,7 @@ Partial Public Class frmMain
         CurrentCamConfiguring = ""
 
         ' Without a saved config.xml, the second tab is shown first.
-        If Not File.Exists(configdir() & "\config.xml") Then
+        If Not File.Exists(configdir() & "/config.xml") Then
             TabControl.SelectedIndex = 1
         End If
 
@@ -136,7 +136,7 @@ Partial Public Class frmMain
         ' change.
         settingschanged = False
         Activity = "Startup completed"
-        If File.Exists(configdir() & "\startup.txt") Then File.Delete(configdir() & "\startup.txt")
+        If File.Exists(configdir() & "/startup.txt") Then File.Delete(configdir() & "/startup.txt")
 
         set_visibility()
 

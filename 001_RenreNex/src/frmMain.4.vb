@@ -440,7 +440,7 @@ Partial Public Class frmMain
         If TabControl.SelectedIndex > 0 Then
             Me.Text = "RenreNex "
         End If
-        If config.ShowOrigin() Then
+        If config.ShowOrigin Then
             CountryLookupControl1.setIpAddress = caller_address
         End If
         Dim log As String
@@ -516,8 +516,8 @@ Partial Public Class frmMain
             If PictureBoxKeys.Visible <> config.ServerProtected Then
                 PictureBoxKeys.Visible = config.ServerProtected
             End If
-            If PictureBoxChat.Visible <> config.ChatEnabled() Then
-                PictureBoxChat.Visible = config.ChatEnabled()
+            If PictureBoxChat.Visible <> config.ChatEnabled Then
+                PictureBoxChat.Visible = config.ChatEnabled
             End If
             If rebuildListViewDevices Then
                 doRebuildListDevices()

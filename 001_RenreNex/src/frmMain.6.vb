@@ -458,20 +458,20 @@ Partial Public Class frmMain
     End Sub
     Private Sub ButtonLogFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonLogFile.Click
         Dim start As String = TextBoxLogFile.Text
-        ' Keeps the folder part of the current path. With no backslash past index 0 it starts in
+        ' Keeps the folder part of the current path. With no separator past index 0 it starts in
         ' the config folder.
-        If start.LastIndexOf("\") > 0 Then
-            start = start.Substring(0, start.LastIndexOf("\"))
+        If start.LastIndexOf(IO.Path.DirectorySeparatorChar) > 0 Then
+            start = start.Substring(0, start.LastIndexOf(IO.Path.DirectorySeparatorChar))
         Else
             start = configdir()
         End If
         start = GetPath(start, "Select the folder for the web access log")
         ' Adds exactly one separator, e.g. "C:\" gives "C:\access.log" and "C:\logs" gives
         ' "C:\logs\access.log". An empty folder gives the bare "access.log".
-        If start.LastIndexOf("\") = start.Length - 1 Then
+        If start.LastIndexOf(IO.Path.DirectorySeparatorChar) = start.Length - 1 Then
             start = start & "access.log"
         Else
-            start = start & "\access.log"
+            start = start & "/access.log"
         End If
         TextBoxLogFile.Text = start
         config.LogFile = start

@@ -350,7 +350,7 @@ Partial Public Class frmMain
                 End Try
             Next
 
-            utils.SaveConfig(config, utils.configdir() & "\config.xml", True)
+            utils.SaveConfig(config, utils.configdir() & "/config.xml", True)
             ' Cleared only after SaveConfig returns, so a save that throws leaves the changes
             ' flagged.
             settingschanged = False
@@ -366,7 +366,7 @@ Partial Public Class frmMain
             config.DataDir = System.Environment.CurrentDirectory()
 
         Catch ex As Exception
-            utils.WarningServerLog = "Data Directory" & config.DataDir & " not found. Fix in " & utils.configdir() & "\config.xml or delete this file"
+            utils.WarningServerLog = "Data Directory" & config.DataDir & " not found. Fix in " & utils.configdir() & "/config.xml or delete this file"
             Beep()
         End Try
         ' Restores the working directory whether or not DataDir existed.

@@ -40,6 +40,9 @@ Partial Public Class frmMain
     Dim WavePlayer As System.Threading.Thread
 
     Private groupboxRenreNex_modified As Boolean
+    Private bi As license
+    Private ca As Boolean
+    Private cb As Boolean
 
     Private components As System.ComponentModel.IContainer
     ''' <summary>

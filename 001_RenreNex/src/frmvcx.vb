@@ -507,7 +507,7 @@ Partial Public Class frmvcx
                 End If
             Next
         End If
-        PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img\offline.jpg")
+        PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img/offline.jpg")
         If deviceidx <> -1 Then
             read_config()
             If cam.camurl Is Nothing Then cam.camurl = ""
@@ -724,7 +724,7 @@ Partial Public Class frmvcx
                     End Try
                 Loop
                 If CaptionInfo.Active Then
-                    img = Overlay.doit(img, CaptionInfo, True)
+                    img = Overlay.DoOverlay(img, CaptionInfo, True)
                 End If
                 result = utils.img2bytes(img)
             Catch ex As Exception
@@ -889,12 +889,12 @@ Partial Public Class frmvcx
                 ' While PTZ is still on, the window shows the PTZ picture instead of the offline
                 ' one.
                 If ptz.active Then
-                    If System.IO.File.Exists(FormGlobals.startpath & "img\ptz.jpg") Then
-                        PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img\ptz.jpg")
+                    If System.IO.File.Exists(FormGlobals.startpath & "img/ptz.jpg") Then
+                        PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img/ptz.jpg")
                     End If
                 Else
-                    If System.IO.File.Exists(FormGlobals.startpath & "img\offline.jpg") Then
-                        PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img\offline.jpg")
+                    If System.IO.File.Exists(FormGlobals.startpath & "img/offline.jpg") Then
+                        PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img/offline.jpg")
                     End If
                 End If
                 cam.active = False
@@ -986,8 +986,8 @@ Partial Public Class frmvcx
                 ptz.active = mover.active
                 ptz.ptzrunning = ptz.active
                 If Not cam.active Then
-                    If System.IO.File.Exists(FormGlobals.startpath & "img\ptz.jpg") Then
-                        PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img\ptz.jpg")
+                    If System.IO.File.Exists(FormGlobals.startpath & "img/ptz.jpg") Then
+                        PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img/ptz.jpg")
                     End If
                 End If
             Catch ex As Exception
@@ -1006,8 +1006,8 @@ Partial Public Class frmvcx
             ptz.active = False
             ptz.ptzrunning = False
             If Not cam.active Then
-                If System.IO.File.Exists(FormGlobals.startpath & "img\offline.jpg") Then
-                    PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img\offline.jpg")
+                If System.IO.File.Exists(FormGlobals.startpath & "img/offline.jpg") Then
+                    PictureBoxImage.Image = New Bitmap(FormGlobals.startpath & "img/offline.jpg")
                 End If
             End If
         End If
@@ -1549,9 +1549,9 @@ Partial Public Class frmvcx
     ''' defaults from init_variables, and a missing folder leaves everything as it was.
     ''' </summary>
     Public Sub read_config()
-        Dim mydir As String = utils.configdir() & "\cam" & cam.camdevice & "\"
+        Dim mydir As String = utils.configdir() & "/cam" & cam.camdevice & "/"
         Dim errwrite As String
-        If globals.debugactive Then globals.logger.write("Reading Config " & utils.configdir() & "\cam" & cam.camdevice & "\")
+        If globals.debugactive Then globals.logger.write("Reading Config " & utils.configdir() & "/cam" & cam.camdevice & "/")
         errwrite = ""
         If Not System.IO.Directory.Exists(mydir) Then
             If globals.debugactive Then globals.logger.write("Config not found")
@@ -1637,7 +1637,7 @@ Partial Public Class frmvcx
             globals.logger.write("write_config_camnr " & cam.camdevice)
         End If
         Dim captionsave As CaptionSaveStruc
-        Dim myini As String = utils.configdir() & "\cam" & cam.camdevice & "\"
+        Dim myini As String = utils.configdir() & "/cam" & cam.camdevice & "/"
         If Not System.IO.Directory.Exists(myini) Then
             If globals.debugactive Then globals.logger.write("Creating config folder " & myini)
             System.IO.Directory.CreateDirectory(myini)
@@ -2474,6 +2474,17 @@ Partial Public Class frmvcx
         motionsound()
     End Sub
 
+    Public Sub motionsound()
+        player.PlayWav()
+    End Sub
+
+    ''' <summary>
+    ''' Moves the pan/tilt head toward the place of the change between the last frames.
+    ''' </summary>
+    Private Sub FollowMotion()
+        Throw New NotImplementedException("frmvcx.FollowMotion")
+    End Sub
+
 #End Region
 
     ''' <summary>
@@ -2709,7 +2720,7 @@ Partial Public Class frmvcx
     ''' split element is skipped: "5", newline, "7", newline splits into "5", "7" and "".
     ''' </summary>
     Private Sub read_tuner_channels()
-        Dim tunerfile As String = utils.configdir() & "\cam" & cam.camdevice & "\tuner.txt"
+        Dim tunerfile As String = utils.configdir() & "/cam" & cam.camdevice & "/tuner.txt"
         If System.IO.File.Exists(tunerfile) Then
             Dim cnt As Integer
             Dim lines() As String
@@ -2754,9 +2765,9 @@ Partial Public Class frmvcx
     ''' device's inputs with both names equal.
     ''' </summary>
     Private Function readwrite_video_inputs() As Boolean
-        Dim inputfile As String = utils.configdir() & "\cam" & cam.camdevice & "\videoinput.txt"
-        If Not System.IO.Directory.Exists(utils.configdir() & "\cam" & cam.camdevice) Then
-            System.IO.Directory.CreateDirectory(utils.configdir() & "\cam" & cam.camdevice)
+        Dim inputfile As String = utils.configdir() & "/cam" & cam.camdevice & "/videoinput.txt"
+        If Not System.IO.Directory.Exists(utils.configdir() & "/cam" & cam.camdevice) Then
+            System.IO.Directory.CreateDirectory(utils.configdir() & "/cam" & cam.camdevice)
         End If
         Dim parts() As String
         Dim cnt As Integer
@@ -2804,7 +2815,7 @@ Partial Public Class frmvcx
             End Try
             If globals.debugactive Then globals.logger.write("read videoinputs, min = " & Str(minvideoinput) & ", max = " & Str(maxvideoinput))
         Else
-            If globals.debugactive Then globals.logger.write("video input file " & utils.configdir() & "\videoinput.txt not found, create it")
+            If globals.debugactive Then globals.logger.write("video input file " & utils.configdir() & "/videoinput.txt not found, create it")
             ReDim videoinputs(vcx.GetVideoInputCount)
             ReDim VideoInputsText(vcx.GetVideoInputCount)
             Using writer As New System.IO.StreamWriter(inputfile)
@@ -3056,7 +3067,7 @@ Partial Public Class frmvcx
 
                         ' With Preview set, the caption is not burnt into the stored frame.
                         If CaptionInfo.Active And Not CaptionInfo.Preview Then
-                            picwithcaption = Overlay.doit(picnocaption, CaptionInfo, False)
+                            picwithcaption = Overlay.DoOverlay(picnocaption, CaptionInfo, False)
                         Else
                             picwithcaption = picnocaption
                         End If
@@ -3211,14 +3222,14 @@ Partial Public Class frmvcx
                     If detected Then
                         Try
                             motionimage = vcxGrabFrame()
-                            motionpic.imagetime = MainFunctions.myDateString()
+                            motionpic.imagetime = frmMain.myDateString()
                             dmc2 = True
                             motionpic.motionlevel = motionlevel
                             If motion.motionbeep Then
                                 motionsound(motion.musicfile)
                             End If
                             If savecaption Then
-                                motionpic.image = Overlay.doit(motionimage, CaptionInfo, True)
+                                motionpic.image = Overlay.DoOverlay(motionimage, CaptionInfo, True)
                                 If globals.debugactive Then
                                     globals.logger.write(camName() & " motion capture with overlay " & Str(motionlevel))
                                 End If

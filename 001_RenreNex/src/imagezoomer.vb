@@ -8,6 +8,10 @@ Public Class ImageZoomer
     Dim currentinputsize As Drawing.Size
     Dim fvcxnr As Integer
 
+    Public Sub New(ByVal camnr As Integer)
+        fvcxnr = camnr
+    End Sub
+
     ''' <summary>
     ''' Returns the displayed zoom, not the applied factor.
     ''' </summary>

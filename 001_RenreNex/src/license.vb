@@ -119,7 +119,7 @@ Public Class license
 
     Public Sub write_license(ByVal holder As String, ByVal key As String)
         ' File.CreateText replaces any existing license file.
-        Dim FILE_NAME As String = configdir() + "\license.txt"
+        Dim FILE_NAME As String = configdir() + "/license.txt"
         Dim objWriter As System.IO.TextWriter = System.IO.File.CreateText(FILE_NAME)
         objWriter.WriteLine("---------------------------------------------------")
         objWriter.WriteLine("License Holder = {0}", holder)

@@ -241,8 +241,8 @@ Namespace RenreNex
                     activecams &= "99,"
                     camnames &= "Screen,"
                 End If
-                outputsize = fvcx(camnr).cam_property.outputsize()
-                framerates = fvcx(camnr).cam_property.framerates()
+                outputsize = fvcx(camnr).cam_property.outputsize
+                framerates = fvcx(camnr).cam_property.framerates
                 camfolder = fvcx(camnr).localsave_property.LocalSaveDir
             Catch
             End Try
@@ -533,9 +533,9 @@ Namespace RenreNex
             retcode = "404"
             Dim newcontents As String = ""
 
-            If File.Exists(config.DataDir & "\404.html") Then
+            If File.Exists(config.DataDir & "/404.html") Then
                 'use 404.html if present in data dir
-                newcontents = read_file(config.DataDir & "\404.html")
+                newcontents = read_file(config.DataDir & "/404.html")
             Else
                 'provide default response
                 newcontents = "<html><body><title>" & config.Projectinfo & ": Broken Link - 404 Error Page</title></head>" & vbNewLine _
@@ -574,8 +574,8 @@ Namespace RenreNex
             returncode = "401 Authentication Required" & vbNewLine _
                 & "WWW-Authenticate: Basic realm=""" & realmstring & """"
             retcode = "401"
-            If File.Exists(config.DataDir & "\401.html") Then
-                newcontents = read_file(config.DataDir & "\401.html")
+            If File.Exists(config.DataDir & "/401.html") Then
+                newcontents = read_file(config.DataDir & "/401.html")
             Else
                 newcontents = "<html><head>" & vbNewLine _
            & "<title>401 Authorization Required</title>" & vbNewLine _
@@ -617,10 +617,10 @@ Namespace RenreNex
                 newfilename = newfilename.Substring(dottedposition + 2)
             End If
 
-            newfilename = newfilename.Replace("/", "\")
+            newfilename = newfilename.Replace("/"c, IO.Path.DirectorySeparatorChar)
             filename = newfilename
 
-            newfilename = config.DataDir & "\" & newfilename
+            newfilename = config.DataDir & IO.Path.DirectorySeparatorChar & newfilename
 
             If debugactive Then
                 logger.write(Str(number) & ": file " & newfilename & "  " & Thread.CurrentThread.GetHashCode)
@@ -656,13 +656,13 @@ Namespace RenreNex
 
             If Not found Then
                 'try for image file in right directory
-                slashpos = filename.LastIndexOf("\")
+                slashpos = filename.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 If (slashpos > -1) AndAlso (slashpos + 1 < filename.Length) Then
                     imgname = filename.Substring(slashpos + 1)
                 Else
                     imgname = filename
                 End If
-                newfilename = FormGlobals.startpath & "img\" & imgname
+                newfilename = FormGlobals.startpath & "img/" & imgname
                 found = sendfile(newfilename, True, True)
             End If
             'end of search for new file
@@ -746,7 +746,7 @@ Namespace RenreNex
                     filename = config.DataDir & filename
                 Else
                     'file is in the same directory as the calling file
-                    filename = callerfilename.Substring(0, callerfilename.LastIndexOf("\") + 1) & filename
+                    filename = callerfilename.Substring(0, callerfilename.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1) & filename
                 End If
 
             End If

@@ -74,10 +74,10 @@ Partial Public Class ClientHandler
     Const nosuchfeature As String = "img/nosuchfeature.jpg"
 #End Region
 #Region "Method declares"
-    Public Event ChatEntry As ChatEntryEventHandler
-    Public Event LogEntry As LogEntryEventHandler
-    Public Event ThreadEntry As ThreadEntryEventHandler
-    Public Event MoveSphere As MoveSphereEventHandler
+    Public Event ChatEntry As frmChat.ChatEntryEventHandler
+    Public Event LogEntry As frmMain.LogEntryEventHandler
+    Public Event ThreadEntry As frmMain.ThreadEntryEventHandler
+    Public Event MoveSphere As frmMain.MoveSphereEventHandler
     Public Sub Start()
         WorkerThread.Start()
     End Sub
@@ -448,17 +448,17 @@ Partial Public Class ClientHandler
     Private Function doesexist(ByVal str As String, ByVal baseref As String) As Boolean
         Dim filename As String = str
         Dim exist As Boolean = False
-        filename = filename.Replace("/", "\")
-        filename = baseref & "\" & filename
+        filename = filename.Replace("/"c, IO.Path.DirectorySeparatorChar)
+        filename = baseref & IO.Path.DirectorySeparatorChar & filename
         If IO.File.Exists(filename) Then
             exist = True
         Else
             If webphpsupport Then
-                If IO.File.Exists(filename & "\index.php") Then
+                If IO.File.Exists(filename & "/index.php") Then
                     exist = True
                 End If
             End If
-            If IO.File.Exists(filename & "\" & config.AutoDoc) Then
+            If IO.File.Exists(filename & "/" & config.AutoDoc) Then
                 exist = True
             End If
         End If

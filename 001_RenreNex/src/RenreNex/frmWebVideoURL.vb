@@ -72,11 +72,11 @@ Public Class frmWebVideoURL
                 PictureBoxTest.Image = image
                 ButtonSave.Enabled = True
             Else
-                PictureBoxTest.Image = New Bitmap(FormGlobals.startpath & "img\nosuch.jpg")
+                PictureBoxTest.Image = New Bitmap(FormGlobals.startpath & "img/nosuch.jpg")
                 ButtonSave.Enabled = False
             End If
         Catch ex As Exception
-            PictureBoxTest.Image = New Bitmap(FormGlobals.startpath & "img\nosuch.jpg")
+            PictureBoxTest.Image = New Bitmap(FormGlobals.startpath & "img/nosuch.jpg")
             ButtonSave.Enabled = False
         End Try
     End Sub

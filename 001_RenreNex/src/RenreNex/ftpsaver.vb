@@ -136,7 +136,7 @@ Public Class ftpSaver
                     End If
                 Else
                     img = fvcx(fvcxnr).PictureMemory.image
-                    If ftp.SaveCaption Then img = fvcx(fvcxnr).Overlay.putCaption(img, fvcx(fvcxnr).CaptionInfo_property, True)
+                    If ftp.SaveCaption Then img = fvcx(fvcxnr).Overlay.DoOverlay(img, fvcx(fvcxnr).CaptionInfo_property, True)
                 End If
                 Call ftpsave(img2bytes(img))
             End If
@@ -167,7 +167,7 @@ Public Class ftpSaver
     Private Function ftpsave(ByVal b() As Byte) As Boolean
         Dim f As String
         If ftp.FTPTimeFile Then
-            f = myDateString() & ".jpg"
+            f = frmMain.myDateString() & ".jpg"
         Else
             f = ftp.ftpfile
             If f.IndexOf(".jpg") < 0 Then
@@ -211,6 +211,10 @@ Partial Friend Class ftpworker
     ''' </summary>
     Public Sub New()
         ftphost = "" : ftpuser = "" : ftppassword = "" : ftpdir = "" : ftpfile = "" : ftpport = 21 : picturequality = 80 : test = False
+    End Sub
+
+    Public Sub New(ByVal host As String, ByVal user As String, ByVal password As String, ByVal dir As String, ByVal file As String, ByVal port As Integer, ByVal quality As Integer, ByVal camnr As Integer, ByVal testonly As Boolean)
+        ftphost = host : ftpuser = user : ftppassword = password : ftpdir = dir : ftpfile = file : ftpport = port : picturequality = quality : fvcxnr = camnr : test = testonly
     End Sub
 
     Public Sub setpicture(ByVal picture() As Byte)

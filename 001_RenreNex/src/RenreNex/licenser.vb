@@ -7,8 +7,8 @@ Public Module licenser
     Public Const loopc As Integer = 4
     Public Const loopk As Integer = 4
     Public Const loopkp As Integer = 5
-    Private key As String = ""
-    Private holder As String = ""
+    Public key As String = ""
+    Public holder As String = ""
     Public isflg As Boolean = False, hasflg As Boolean = False
     Private keys(10) As String
 
@@ -232,7 +232,7 @@ Public Module licenser
     Public Sub gepos()
         holder = ""
         key = ""
-        Dim acdir As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Mibera System Engineering\RenreNex"
+        Dim acdir As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "/Mibera System Engineering/RenreNex"
         Dim lsdir As String = acdir.Replace("RenreNex", "LogiSphere")
 
         If Directory.Exists(lsdir) Then
@@ -251,7 +251,7 @@ Public Module licenser
             End If
         End If
 
-        Dim lfile As String = configdir() & "\license.txt"
+        Dim lfile As String = configdir() & "/license.txt"
 
         If Not File.Exists(lfile) Then
             lfile = startpath & "license.txt"

@@ -111,7 +111,7 @@ Module main
             Dim f As String
             ' If startup.txt exists, it holds the time of an earlier start, and the user decides
             ' whether configured cameras start. Otherwise the current time is written to it.
-            f = utils.configdir() & "\startup.txt"
+            f = utils.configdir() & "/startup.txt"
             If File.Exists(f) Then
                 globals.StartupAutoStart = (utils.myMsgBox("The last start at " & utils.read_file(f) & " caused troubles." & vbCrLf & vbCrLf & _
                                                           "Do you want to start configured cameras?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "RenreNex") = MsgBoxResult.Yes)
@@ -217,15 +217,15 @@ Module main
         tmpstr = ""
         If Not IO.Directory.Exists(tmpvar) Then Exit Sub
 
-        If IO.File.Exists(tmpvar & "\config.xml") Then
+        If IO.File.Exists(tmpvar & "/config.xml") Then
             If globals.debugactive Then
-                globals.logger.write("Reading config " & tmpvar & "\config.xml")
+                globals.logger.write("Reading config " & tmpvar & "/config.xml")
             End If
-            globals.config = utils.ReadConfig(globals.config, tmpvar & "\config.xml", tmpstr)
+            globals.config = utils.ReadConfig(globals.config, tmpvar & "/config.xml", tmpstr)
             ' ReadConfig reports problems through tmpstr. Any non-empty text means the file is
             ' dropped and defaults are used.
             If tmpstr > "" Then
-                utils.myMsgBox("Error reading" & vbCrLf & tmpvar & "\config.xml" & vbCrLf & tmpstr & vbCrLf & "continuing with default values", vbOKOnly Or vbCritical, "Configuration Error")
+                utils.myMsgBox("Error reading" & vbCrLf & tmpvar & "/config.xml" & vbCrLf & tmpstr & vbCrLf & "continuing with default values", vbOKOnly Or vbCritical, "Configuration Error")
                 init_config()
             End If
             ' This value equals the default server password, so as an admin password it is treated
@@ -239,7 +239,7 @@ Module main
             End If
         Else
             If globals.debugactive Then
-                globals.logger.write("Config file " & tmpvar & "\config.xml not found")
+                globals.logger.write("Config file " & tmpvar & "/config.xml not found")
             End If
             ' 64 + 1 shows an information icon with OK and Cancel. Cancel returns 2 and ends the
             ' program before any window opens.
@@ -318,7 +318,7 @@ Module main
         Dim zoom As Short
         Dim afstand As Single
         Dim tmpstr() As String
-        Dim tmpcontainer As globals.commandstruc
+        Dim tmpcontainer As globals.CommandEntry
         Dim ndx As Integer
 
         Dim form As Object

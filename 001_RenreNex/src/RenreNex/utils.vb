@@ -36,7 +36,7 @@ Module utils
     ''' </summary>
     Function configdir() As String
         Dim dir As String = Application.CommonAppDataPath
-        configdir = dir.Substring(0, dir.LastIndexOf("\"))
+        configdir = dir.Substring(0, dir.LastIndexOf(IO.Path.DirectorySeparatorChar))
     End Function
 
     Function img2bytes(ByVal im As Drawing.Image, ByVal w As Integer, ByVal h As Integer, ByVal quality As Integer) As Byte()
@@ -226,7 +226,7 @@ Module utils
         If debugactive = True Then
             ' Names follow debugyyMMdd-HHmmss.txt, so each enable starts a new file. Two calls
             ' within one second share a name.
-            Dim debugfile As String = configdir() & "\debug" & Format(Now, "yyMMdd-HHmmss") & ".txt"
+            Dim debugfile As String = configdir() & "/debug" & Format(Now, "yyMMdd-HHmmss") & ".txt"
             SyncLock ServerLogQueue
                 ServerLogQueue.Enqueue("Debug logging to " & debugfile)
             End SyncLock
@@ -563,7 +563,7 @@ Module utils
     End Function
     Sub runonstartup(ByVal activate As Boolean)
         Dim startupkey As Microsoft.Win32.RegistryKey
-        Dim runkey As String = startpath & "\RenreNex.exe"
+        Dim runkey As String = startpath & "RenreNex.exe"
         Dim currentkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
         'get software in current_user\microsoft\windows\currentversion
         startupkey = currentkey.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)

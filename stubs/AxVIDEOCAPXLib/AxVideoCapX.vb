@@ -1,0 +1,310 @@
+' Stand-in for the VideoCapX capture ActiveX control and the camera behind it; neither exists here.
+' A capture device is a sub-folder of the folder named by the environment variable
+' VIDEOCAPX_DEVICES; its frames are the .jpg and .png files in it, in name order, taken in turn.
+Imports System.IO
+Imports System.Net
+Imports System.Drawing.Imaging
+
+Namespace AxVIDEOCAPXLib
+
+    Public Class _DVideoCapXEvents_ConnectionRequestEvent
+        Public fromAddress As String
+        Public Sub New(ByVal fromAddress As String)
+            Me.fromAddress = fromAddress
+        End Sub
+    End Class
+
+    Public Class _DVideoCapXEvents_ConnectionClosedEvent
+        Public remoteAddress As String
+        Public Sub New(ByVal remoteAddress As String)
+            Me.remoteAddress = remoteAddress
+        End Sub
+    End Class
+
+    Public Class AxVideoCapX
+        Inherits Control
+        Implements System.ComponentModel.ISupportInitialize
+
+        Public Event ConnectionRequest(ByVal sender As Object, ByVal e As _DVideoCapXEvents_ConnectionRequestEvent)
+        Public Event ConnectionClosed(ByVal sender As Object, ByVal e As _DVideoCapXEvents_ConnectionClosedEvent)
+        Public Event DeviceLost(ByVal sender As Object, ByVal e As EventArgs)
+        Public Event CaptureStart(ByVal sender As Object, ByVal e As EventArgs)
+        Public Event CaptureEnd(ByVal sender As Object, ByVal e As EventArgs)
+
+        Public Property OcxState As AxHost.State
+        Public Property VideoDeviceIndex As Integer = -1
+        Public Property VideoSourceURL As String = ""
+        Public Property AudioDeviceIndex As Integer = -1
+        Public Property AudioInputIndex As Integer = -1
+        Public Property VideoInputIndex As Integer = -1
+        Public Property VideoCodecIndex As Integer = -1
+        Public Property AudioCodecIndex As Integer = -1
+        Public Property VideoCodecQuality As Integer
+        Public Property ProfileIndex As Integer
+        Public Property WMTVersion As Integer
+        Public Property WMAttributes As String = ""
+        Public Property CaptureRate As Double = 15
+        Public Property CaptureAudio As Boolean
+        Public Property PreviewAudio As Boolean
+        Public Property PreviewScale As Boolean
+        Public Property UseVideoFilter As Integer
+        Public Property UseVMR9 As Boolean
+        Public Property ColorFormat As Integer
+
+        Public ReadOnly Property Version As String
+            Get
+                Return "5,0,0,8"
+            End Get
+        End Property
+
+        Private _connected As Boolean
+        Private _preview As Boolean
+        Private frames() As String = {}
+        Private frameindex As Integer
+        Private current As Bitmap
+        Private previous As Bitmap
+        Private formatsize As Size = Size.Empty
+
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
+
+        Private Shared Function devices() As String()
+            Dim root As String = Environment.GetEnvironmentVariable("VIDEOCAPX_DEVICES")
+            If String.IsNullOrEmpty(root) OrElse Not Directory.Exists(root) Then Return New String() {}
+            Dim d() As String = Directory.GetDirectories(root)
+            Array.Sort(d, StringComparer.Ordinal)
+            Return d
+        End Function
+
+        Public Function GetVideoDeviceCount() As Integer
+            Return devices().Length
+        End Function
+        Public Function GetVideoDeviceName(ByVal index As Integer) As String
+            Return Path.GetFileName(devices()(index))
+        End Function
+
+        ''' <summary>Connecting opens the selected device folder or the Web Video URL; a missing one throws.</summary>
+        Public Property Connected As Boolean
+            Get
+                Return _connected
+            End Get
+            Set(ByVal value As Boolean)
+                If value And Not _connected Then
+                    If VideoDeviceIndex = -2 Then
+                        frames = New String() {}
+                    Else
+                        Dim d() As String = devices()
+                        If VideoDeviceIndex < 0 Or VideoDeviceIndex >= d.Length Then Throw New InvalidOperationException("no such video device")
+                        Dim f As New List(Of String)
+                        For Each file As String In Directory.GetFiles(d(VideoDeviceIndex))
+                            Dim ext As String = Path.GetExtension(file).ToLowerInvariant
+                            If ext = ".jpg" Or ext = ".png" Then f.Add(file)
+                        Next
+                        f.Sort(StringComparer.Ordinal)
+                        frames = f.ToArray
+                    End If
+                    frameindex = 0
+                    previous = Nothing
+                    current = Nothing
+                End If
+                _connected = value
+                Invalidate()
+            End Set
+        End Property
+
+        Public Property Preview As Boolean
+            Get
+                Return _preview
+            End Get
+            Set(ByVal value As Boolean)
+                _preview = value
+                Invalidate()
+            End Set
+        End Property
+
+        Public Sub SetVideoFormat(ByVal width As Integer, ByVal height As Integer)
+            formatsize = New Size(width, height)
+        End Sub
+
+        ''' <summary>Rows of width, height, bit count and colour format for each size the frames come in.</summary>
+        Public Function GetVideoCaps() As Object
+            Dim sizes As New List(Of Size)
+            For Each file As String In frames
+                Using img As Image = Image.FromFile(file)
+                    If Not sizes.Contains(img.Size) Then sizes.Add(img.Size)
+                End Using
+            Next
+            If sizes.Count = 0 Then Return Nothing
+            Dim caps(sizes.Count - 1, 3) As Integer
+            For i As Integer = 0 To sizes.Count - 1
+                caps(i, 0) = sizes(i).Width
+                caps(i, 1) = sizes(i).Height
+                caps(i, 2) = 24
+                caps(i, 3) = 0
+            Next
+            Return caps
+        End Function
+
+        Public ReadOnly Property VideoWidth As Integer
+            Get
+                If current Is Nothing Then GrabFrame()
+                Return If(current Is Nothing, 0, current.Width)
+            End Get
+        End Property
+        Public ReadOnly Property VideoHeight As Integer
+            Get
+                If current Is Nothing Then GrabFrame()
+                Return If(current Is Nothing, 0, current.Height)
+            End Get
+        End Property
+
+        Private Function nextframe() As Bitmap
+            Dim img As Image
+            If VideoDeviceIndex = -2 Then
+                Using wc As New WebClient
+                    Dim u As New Uri(VideoSourceURL)
+                    If u.UserInfo <> "" Then
+                        Dim ui() As String = Uri.UnescapeDataString(u.UserInfo).Split(":"c)
+                        wc.Credentials = New NetworkCredential(ui(0), If(ui.Length > 1, ui(1), ""))
+                    End If
+                    img = Image.FromStream(New MemoryStream(wc.DownloadData(u.GetLeftPart(UriPartial.Path))))
+                End Using
+            Else
+                If frames.Length = 0 Then Return Nothing
+                Using fs As New FileStream(frames(frameindex Mod frames.Length), FileMode.Open, FileAccess.Read)
+                    img = Image.FromStream(New MemoryStream(New BinaryReader(fs).ReadBytes(CInt(fs.Length))))
+                End Using
+                frameindex += 1
+            End If
+            Dim sz As Size = If(formatsize.IsEmpty, img.Size, formatsize)
+            Dim bmp As New Bitmap(sz.Width, sz.Height, PixelFormat.Format24bppRgb)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.DrawImage(img, 0, 0, sz.Width, sz.Height)
+            End Using
+            img.Dispose()
+            Return bmp
+        End Function
+
+        ''' <summary>The device's next frame, or Nothing when it is not connected or has none.</summary>
+        Public Function GrabFrame() As Image
+            If Not _connected Then Return Nothing
+            Dim bmp As Bitmap
+            Try
+                bmp = nextframe()
+            Catch ex As Exception
+                RaiseEvent DeviceLost(Me, EventArgs.Empty)
+                Return Nothing
+            End Try
+            If bmp Is Nothing Then Return Nothing
+            SyncLock Me
+                previous = current
+                current = bmp
+            End SyncLock
+            If _preview Then Invalidate()
+            Return New Bitmap(bmp)
+        End Function
+
+        ''' <summary>The change between the last two grabbed frames, 0..100: the share of sample
+        ''' points whose brightness moved by more than a tenth.</summary>
+        Public Function DetectMotion() As Integer
+            Dim a, b As Bitmap
+            SyncLock Me
+                If current Is Nothing OrElse previous Is Nothing Then Return 0
+                a = New Bitmap(current, 40, 30)
+                b = New Bitmap(previous, 40, 30)
+            End SyncLock
+            Dim changed As Integer = 0
+            For x As Integer = 0 To 39
+                For y As Integer = 0 To 29
+                    If Math.Abs(a.GetPixel(x, y).GetBrightness - b.GetPixel(x, y).GetBrightness) > 0.1 Then changed += 1
+                Next
+            Next
+            Return CInt(changed * 100 / 1200)
+        End Function
+
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            SyncLock Me
+                If _preview AndAlso current IsNot Nothing Then e.Graphics.DrawImage(current, ClientRectangle)
+            End SyncLock
+        End Sub
+
+        ' No audio devices, inputs, codecs or Windows Media profiles on this stand-in.
+        Public Function GetAudioDeviceCount() As Integer
+            Return 0
+        End Function
+        Public Function GetAudioDeviceName(ByVal index As Integer) As String
+            Return ""
+        End Function
+        Public Function GetAudioInputCount() As Integer
+            Return 0
+        End Function
+        Public Function GetAudioInputName(ByVal index As Integer) As String
+            Return ""
+        End Function
+        Public Function GetVideoInputCount() As Integer
+            Return 0
+        End Function
+        Public Function GetVideoInputName(ByVal index As Integer) As String
+            Return ""
+        End Function
+        Public Function GetVideoCodecCount() As Integer
+            Return 0
+        End Function
+        Public Function GetVideoCodecName(ByVal index As Integer) As String
+            Return ""
+        End Function
+        Public Function GetAudioCodecCount() As Integer
+            Return 0
+        End Function
+        Public Function GetAudioCodecName(ByVal index As Integer) As String
+            Return ""
+        End Function
+        Public Function GetProfileCount() As Integer
+            Return 0
+        End Function
+        Public Function GetProfileName(ByVal index As Integer) As String
+            Return ""
+        End Function
+
+        ' This device is not a tuner.
+        Public Function SetTunerChannel(ByVal channel As Integer) As Integer
+            Return -1
+        End Function
+        Public Function GetTunerSignal() As Integer
+            Return 0
+        End Function
+        Public Sub AutoTune(ByVal channel As Integer)
+        End Sub
+
+        ' The driver has no dialogs here.
+        Public Sub ShowVideoSourceDlg()
+        End Sub
+        Public Sub ShowVideoFormatDlg()
+        End Sub
+        Public Sub ShowVideoCodecDlg()
+        End Sub
+        Public Sub ShowAudioCodecDlg()
+        End Sub
+        Public Sub ShowTunerDlg()
+        End Sub
+
+        Public Function UploadFrame(ByVal host As String, ByVal user As String, ByVal password As String, ByVal dir As String, ByVal file As String, ByVal port As Integer, ByVal quality As Integer) As Boolean
+            Throw New NotImplementedException("capture stand-in: UploadFrame")
+        End Function
+        Public Function StartBroadcast(ByVal port As Integer, ByVal clients As Integer) As Integer
+            Throw New NotImplementedException("capture stand-in: StartBroadcast")
+        End Function
+        Public Function StartBroadcastPush(ByVal url As String, ByVal user As String, ByVal password As String) As Integer
+            Throw New NotImplementedException("capture stand-in: StartBroadcastPush")
+        End Function
+        Public Sub StopBroadcast()
+            Throw New NotImplementedException("capture stand-in: StopBroadcast")
+        End Sub
+        Public Function GetCapFileSize() As Long
+            Throw New NotImplementedException("capture stand-in: GetCapFileSize")
+        End Function
+    End Class
+End Namespace
