@@ -21,7 +21,7 @@ Namespace AxVIDEOCAPXLib
         End Sub
     End Class
 
-    Public Class AxVideoCapX
+    Partial Public Class AxVideoCapX
         Inherits Control
         Implements System.ComponentModel.ISupportInitialize
 
