@@ -2479,10 +2479,57 @@ Partial Public Class frmvcx
     End Sub
 
     ''' <summary>
-    ''' Moves the pan/tilt head toward the place of the change between the last frames.
+    ''' Moves the pan/tilt head toward the place of the change between the last frames. The newest
+    ''' frame and the one before it are compared on a 40 × 30 grid; fm_x, fm_y is the centre of
+    ''' the points whose brightness changed by more than a tenth, in picture pixels. That point is
+    ''' mapped like a click to aim, and one step (minstep) is queued toward it on each axis more
+    ''' than 5 off the centre, only while the queue is idle. A frame from before the last move is
+    ''' not compared, since the whole picture changed with the move.
     ''' </summary>
     Private Sub FollowMotion()
-        Throw New NotImplementedException("frmvcx.FollowMotion")
+        Static fm_tick As Integer
+        Try
+            Dim im As Image = picnocaption
+            If im Is Nothing Then Exit Sub
+            Dim w As Integer = im.Width
+            Dim h As Integer = im.Height
+            Dim cur As New Bitmap(im, 40, 30)
+            Dim prev As Bitmap = fm_im(0)
+            Dim prevtick As Integer = fm_tick
+            fm_im(1) = fm_im(0)
+            fm_im(0) = cur
+            fm_tick = Environment.TickCount
+            If prev Is Nothing OrElse mover.lastmoving > prevtick Then Exit Sub
+            Dim n, sx, sy As Integer
+            For x As Integer = 0 To 39
+                For y As Integer = 0 To 29
+                    If Math.Abs(cur.GetPixel(x, y).GetBrightness - prev.GetPixel(x, y).GetBrightness) > 0.1 Then
+                        n += 1
+                        sx += x
+                        sy += y
+                    End If
+                Next
+            Next
+            If n = 0 Then Exit Sub
+            fm_x = CInt((sx / n + 0.5) * w / 40)
+            fm_y = CInt((sy / n + 0.5) * h / 30)
+            Dim px, py As Integer
+            ptzCalculatePos(px, py, fm_x, fm_y, w, h)
+            If globals.debugactive Then globals.logger.write(camName() & " follow motion at " & fm_x & "," & fm_y & " -> " & px & "," & py)
+            If mover.status() <> "idle" Then Exit Sub
+            If px < -5 Then
+                ptzEnqueue("left")
+            ElseIf px > 5 Then
+                ptzEnqueue("right")
+            End If
+            If py > 5 Then
+                ptzEnqueue("up")
+            ElseIf py < -5 Then
+                ptzEnqueue("down")
+            End If
+        Catch ex As Exception
+            If globals.debugactive Then globals.logger.write(camName() & " FollowMotion error " & ex.Message)
+        End Try
     End Sub
 
 #End Region

@@ -529,6 +529,7 @@ Module main
             devicepath = CInt(CamControl.TPGetPath(bf, buffer))
             If devicepath > 0 Then
                 dcp += 1
+                ReDim Preserve tmparr(devicecounter)
                 globals.TPdevicesnames(devicecounter) = "TrackerPod-" & Trim(Str(dcp))
                 tmparr(devicecounter) = buffer
                 globals.gotspheredevices = True
