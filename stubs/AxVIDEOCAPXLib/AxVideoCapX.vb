@@ -231,18 +231,19 @@ Namespace AxVIDEOCAPXLib
             End SyncLock
         End Sub
 
-        ' No audio devices, inputs, codecs or Windows Media profiles on this stand-in.
+        ' One audio device, the silence of the frame folders, with one input; no video inputs or
+        ' codecs; one Windows Media profile, the multipart JPEG stream that the video server sends.
         Public Function GetAudioDeviceCount() As Integer
-            Return 0
+            Return 1
         End Function
         Public Function GetAudioDeviceName(ByVal index As Integer) As String
-            Return ""
+            Return If(index = 0, "Silence", "")
         End Function
         Public Function GetAudioInputCount() As Integer
-            Return 0
+            Return If(AudioDeviceIndex = 0, 1, 0)
         End Function
         Public Function GetAudioInputName(ByVal index As Integer) As String
-            Return ""
+            Return If(index = 0 And AudioDeviceIndex = 0, "Silence", "")
         End Function
         Public Function GetVideoInputCount() As Integer
             Return 0
@@ -263,10 +264,10 @@ Namespace AxVIDEOCAPXLib
             Return ""
         End Function
         Public Function GetProfileCount() As Integer
-            Return 0
+            Return 1
         End Function
         Public Function GetProfileName(ByVal index As Integer) As String
-            Return ""
+            Return If(index = 0, "Motion JPEG stream", "")
         End Function
 
         ' This device is not a tuner.
@@ -291,20 +292,190 @@ Namespace AxVIDEOCAPXLib
         Public Sub ShowTunerDlg()
         End Sub
 
+        ''' <summary>Uploads the current frame as a JPEG of that quality to the FTP server; False when it fails.</summary>
         Public Function UploadFrame(ByVal host As String, ByVal user As String, ByVal password As String, ByVal dir As String, ByVal file As String, ByVal port As Integer, ByVal quality As Integer) As Boolean
-            Throw New NotImplementedException("capture stand-in: UploadFrame")
+            Try
+                If current Is Nothing Then GrabFrame()
+                Dim jpg() As Byte = jpegbytes(quality)
+                If jpg Is Nothing Then Return False
+                Dim req As FtpWebRequest = CType(WebRequest.Create("ftp://" & host & ":" & port & "/" & (dir.Trim("/"c) & "/" & file).TrimStart("/"c)), FtpWebRequest)
+                req.Method = WebRequestMethods.Ftp.UploadFile
+                req.Credentials = New NetworkCredential(user, password)
+                req.UseBinary = True
+                req.Timeout = 30000
+                Using s As Stream = req.GetRequestStream()
+                    s.Write(jpg, 0, jpg.Length)
+                End Using
+                Using resp As FtpWebResponse = CType(req.GetResponse(), FtpWebResponse)
+                    Return resp.StatusCode = FtpStatusCode.ClosingData Or resp.StatusCode = FtpStatusCode.FileActionOK
+                End Using
+            Catch ex As Exception
+                Return False
+            End Try
         End Function
+
+        Private Function jpegbytes(ByVal quality As Integer) As Byte()
+            Dim codec As ImageCodecInfo = Nothing
+            For Each c As ImageCodecInfo In ImageCodecInfo.GetImageEncoders()
+                If c.MimeType = "image/jpeg" Then codec = c
+            Next
+            Dim ep As New EncoderParameters(1)
+            ep.Param(0) = New EncoderParameter(Encoder.Quality, CLng(If(quality > 0, quality, 75)))
+            Using ms As New MemoryStream
+                SyncLock Me
+                    If current Is Nothing Then Return Nothing
+                    current.Save(ms, codec, ep)
+                End SyncLock
+                Return ms.ToArray
+            End Using
+        End Function
+
+        ' The video server: a listener on that port of this machine that sends each client the
+        ' current frame as a multipart JPEG stream at CaptureRate; the push form posts the same
+        ' stream to a publishing URL.
+        Private listener As Sockets.TcpListener
+        Private maxclients As Integer
+        Private clients As New List(Of Sockets.TcpClient)
+        Private push As Threading.Thread
+        Private broadcasting As Boolean
+        Private Const boundary As String = "videocapxframe"
+
+        ''' <summary>Starts the server on that port for up to that many clients: 0 when it listens, else an error number.</summary>
         Public Function StartBroadcast(ByVal port As Integer, ByVal clients As Integer) As Integer
-            Throw New NotImplementedException("capture stand-in: StartBroadcast")
+            Try
+                listener = New Sockets.TcpListener(IPAddress.Loopback, port)
+                listener.Start()
+            Catch ex As Exception
+                listener = Nothing
+                Return 1
+            End Try
+            maxclients = clients
+            broadcasting = True
+            Dim t As New Threading.Thread(AddressOf acceptclients)
+            t.IsBackground = True
+            t.Start(listener)
+            Return 0
         End Function
-        Public Function StartBroadcastPush(ByVal url As String, ByVal user As String, ByVal password As String) As Integer
-            Throw New NotImplementedException("capture stand-in: StartBroadcastPush")
-        End Function
-        Public Sub StopBroadcast()
-            Throw New NotImplementedException("capture stand-in: StopBroadcast")
+
+        Private Sub acceptclients(ByVal l As Object)
+            Do
+                Dim c As Sockets.TcpClient
+                Try
+                    c = CType(l, Sockets.TcpListener).AcceptTcpClient()
+                Catch ex As Exception
+                    Exit Do
+                End Try
+                SyncLock clients
+                    If clients.Count >= maxclients Then
+                        c.Close()
+                        Continue Do
+                    End If
+                    clients.Add(c)
+                End SyncLock
+                Dim t As New Threading.Thread(AddressOf serveclient)
+                t.IsBackground = True
+                t.Start(c)
+            Loop
         End Sub
+
+        Private Sub serveclient(ByVal o As Object)
+            Dim c As Sockets.TcpClient = CType(o, Sockets.TcpClient)
+            Dim address As String = CType(c.Client.RemoteEndPoint, IPEndPoint).Address.ToString
+            raise(New _DVideoCapXEvents_ConnectionRequestEvent(address))
+            Try
+                Dim s As Stream = c.GetStream()
+                ' The request's header lines are read and ignored, up to the empty line.
+                s.ReadTimeout = 5000
+                Dim r As New StreamReader(s)
+                Dim line As String = r.ReadLine()
+                Do While line IsNot Nothing AndAlso line <> ""
+                    line = r.ReadLine()
+                Loop
+                sendstream(s)
+            Catch ex As Exception
+            End Try
+            SyncLock clients
+                clients.Remove(c)
+            End SyncLock
+            c.Close()
+            raise(New _DVideoCapXEvents_ConnectionClosedEvent(address))
+        End Sub
+
+        ''' <summary>Writes frames to the stream until the broadcast stops or the other side goes.</summary>
+        Private Sub sendstream(ByVal s As Stream)
+            Dim head() As Byte = System.Text.Encoding.ASCII.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Type: multipart/x-mixed-replace; boundary=" & boundary & vbCrLf & vbCrLf)
+            s.Write(head, 0, head.Length)
+            Do While broadcasting
+                Dim jpg() As Byte = jpegbytes(VideoCodecQuality)
+                If jpg IsNot Nothing Then
+                    Dim part() As Byte = System.Text.Encoding.ASCII.GetBytes("--" & boundary & vbCrLf & "Content-Type: image/jpeg" & vbCrLf & "Content-Length: " & jpg.Length & vbCrLf & vbCrLf)
+                    s.Write(part, 0, part.Length)
+                    s.Write(jpg, 0, jpg.Length)
+                    s.Write(New Byte() {13, 10}, 0, 2)
+                    s.Flush()
+                End If
+                Threading.Thread.Sleep(CInt(1000 / If(CaptureRate > 0, CaptureRate, 1)))
+            Loop
+        End Sub
+
+        ' The events are raised on the control's thread, as the control did.
+        Private Sub raise(ByVal e As Object)
+            If IsHandleCreated AndAlso InvokeRequired Then
+                BeginInvoke(New Action(Of Object)(AddressOf raise), e)
+            ElseIf TypeOf e Is _DVideoCapXEvents_ConnectionRequestEvent Then
+                RaiseEvent ConnectionRequest(Me, CType(e, _DVideoCapXEvents_ConnectionRequestEvent))
+            Else
+                RaiseEvent ConnectionClosed(Me, CType(e, _DVideoCapXEvents_ConnectionClosedEvent))
+            End If
+        End Sub
+
+        ''' <summary>Posts the stream to the publishing URL as that user: 0 when the URL takes it, else an error number.</summary>
+        Public Function StartBroadcastPush(ByVal url As String, ByVal user As String, ByVal password As String) As Integer
+            Dim s As Stream
+            Try
+                Dim req As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
+                req.Method = "POST"
+                req.SendChunked = True
+                req.AllowWriteStreamBuffering = False
+                req.ContentType = "multipart/x-mixed-replace; boundary=" & boundary
+                req.Headers("Authorization") = "Basic " & Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(user & ":" & password))
+                req.Timeout = 10000
+                s = req.GetRequestStream()
+            Catch ex As Exception
+                Return 1
+            End Try
+            broadcasting = True
+            push = New Threading.Thread(Sub()
+                                            Try
+                                                sendstream(s)
+                                                s.Close()
+                                            Catch ex As Exception
+                                            End Try
+                                        End Sub)
+            push.IsBackground = True
+            push.Start()
+            Return 0
+        End Function
+
+        Public Sub StopBroadcast()
+            broadcasting = False
+            If listener IsNot Nothing Then listener.Stop()
+            listener = Nothing
+            SyncLock clients
+                For Each c As Sockets.TcpClient In clients
+                    c.Close()
+                Next
+            End SyncLock
+            If push IsNot Nothing Then push.Join(5000)
+            push = Nothing
+        End Sub
+
+        ' The file that the capture part (AxVideoCapX.Capture.vb) is writing.
+        Friend capfile As String = ""
+        ''' <summary>The size in bytes of the capture file being written, 0 when there is none.</summary>
         Public Function GetCapFileSize() As Long
-            Throw New NotImplementedException("capture stand-in: GetCapFileSize")
+            If capfile = "" OrElse Not File.Exists(capfile) Then Return 0
+            Return New FileInfo(capfile).Length
         End Function
     End Class
 End Namespace
