@@ -207,7 +207,7 @@ Namespace AxVIDEOCAPXLib
         End Function
 
         ''' <summary>The change between the last two grabbed frames, 0..100: the share of sample
-        ''' points whose brightness moved by more than a tenth.</summary>
+        ''' points where a colour channel moved by more than a tenth.</summary>
         Public Function DetectMotion() As Integer
             Dim a, b As Bitmap
             SyncLock Me
@@ -218,7 +218,8 @@ Namespace AxVIDEOCAPXLib
             Dim changed As Integer = 0
             For x As Integer = 0 To 39
                 For y As Integer = 0 To 29
-                    If Math.Abs(a.GetPixel(x, y).GetBrightness - b.GetPixel(x, y).GetBrightness) > 0.1 Then changed += 1
+                    Dim p As Color = a.GetPixel(x, y), q As Color = b.GetPixel(x, y)
+                    If Math.Max(Math.Abs(CInt(p.R) - q.R), Math.Max(Math.Abs(CInt(p.G) - q.G), Math.Abs(CInt(p.B) - q.B))) > 25 Then changed += 1
                 Next
             Next
             Return CInt(changed * 100 / 1200)

@@ -85,6 +85,37 @@ Public Class CaptureTests
         End Using
     End Sub
 
+    ''' <summary>Local save with motion detection at a fixed trigger; returns the folder's pictures after a few seconds.</summary>
+    Private Function MotionPictures(ByVal ParamArray colours() As Color) As String()
+        Frames(colours)
+        CameraOn()
+        Dim ls As Global.RenreNex.frmvcx.localsavestruc = cam.localsave_property
+        ls.active = True
+        ls.saveinterval = 1
+        ls.LocalSaveDir = root & "/saved"
+        ls.LocalSaveTimeFile = True
+        ls.motion.motioncheck = True
+        ls.motion.AutoTrigger = False
+        ls.motion.MotionTrigger = 20
+        ls.motion.MotionIgnoreFirst = 0
+        ls.motion.motionbeep = True
+        cam.localsave_property = ls
+        WaitFor(Function() IO.Directory.GetFiles(root & "/saved").Length > 0, 5)
+        Return IO.Directory.GetFiles(root & "/saved")
+    End Function
+
+    <Fact>
+    Public Sub ChangingFramesSaveAMotionPicture()
+        Dim saved() As String = MotionPictures(Color.Red, Color.Blue)
+        Assert.NotEmpty(saved)
+        Assert.Matches("/saved/\d{14}\.jpg$", saved(0))
+    End Sub
+
+    <Fact>
+    Public Sub EqualFramesSaveNoMotionPicture()
+        Assert.Empty(MotionPictures(Color.Red, Color.Red))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If cam IsNot Nothing Then
             cam.halt()
