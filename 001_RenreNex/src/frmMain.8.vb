@@ -255,6 +255,11 @@ Partial Public Class frmMain
 
     Public Delegate Sub LogEntryEventHandler(ByVal line As String)
 
+    Shared Sub OnThreadEntry(ByVal name As String, ByVal mode As String, ByVal data As String, ByVal bytes As Integer)
+        ' Hands a web client's thread entry on to the listeners of ThreadEntry.
+        RaiseEvent ThreadEntry(name, mode, data, bytes)
+    End Sub
+
     Public Delegate Sub set_visibilityCallback()
     Public Sub set_visibility()
         ' Static keeps the value across calls. It starts True and changes only in the StartHidden

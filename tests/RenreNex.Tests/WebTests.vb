@@ -1,0 +1,230 @@
+Imports RenreNex.RenreNex
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+Imports System.Threading.Tasks
+
+''' <summary>
+''' The web server as server_start starts it (AsynchronousSocketListener on config.Port), asked by
+''' plain HTTP requests to 127.0.0.1.
+''' </summary>
+Public Class WebTests
+    Implements IDisposable
+
+    Private ws As AsynchronousSocketListener
+    Private port As Integer
+    Private data As String
+
+    Public Sub New()
+        TestSetup.BehindTheChecks()
+        port = FreePort()
+        data = IO.Path.Combine(IO.Path.GetTempPath(), "renrenex-web-" & port)
+        IO.Directory.CreateDirectory(data)
+        globals.config.Port = port
+        globals.config.DataDir = data
+        ' what frmMain's constructor sets up before the server can start
+        If globals.mimetypes Is Nothing Then globals.mimetypes = New Hashtable
+        If globals.app Is Nothing Then globals.app = New appclass
+        If FormGlobals.ServerLog Is Nothing Then
+            Dim box As New GroupBox
+            FormGlobals.ServerLog = New MyRichtextAutoScroll(box, box.Size, BorderStyle.None, True, RichTextBoxScrollBars.Vertical, DockStyle.Fill, True, 200)
+        End If
+    End Sub
+
+    Private Sub StartServer()
+        ' as frmMain.server_start does it
+        ws = New AsynchronousSocketListener
+        ws.StartListening(globals.config.Port, globals.config.ThreadSleepTime)
+        globals.serverrunning = True
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If ws IsNot Nothing Then ws.StopWebServer()
+        globals.serverrunning = False
+        IO.Directory.Delete(data, True)
+    End Sub
+
+    Private Shared Function FreePort() As Integer
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        FreePort = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+    End Function
+
+    ''' <summary>Sends one request and returns the whole answer, header and body.</summary>
+    Private Function Ask(ByVal path As String, Optional ByVal headers As String = "", Optional ByVal method As String = "GET", Optional ByVal body As String = "") As String
+        Dim answer As New IO.MemoryStream
+        For tries As Integer = 1 To 20
+            Try
+                Using c As New TcpClient()
+                    c.Connect("127.0.0.1", port)
+                    c.ReceiveTimeout = 10000
+                    Dim s As NetworkStream = c.GetStream()
+                    Dim req As String = method & " " & path & " HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & headers
+                    If method = "POST" Then req &= "Content-Type: application/x-www-form-urlencoded" & vbCrLf & "Content-Length: " & body.Length & vbCrLf
+                    req &= vbCrLf & body
+                    Dim b() As Byte = Encoding.ASCII.GetBytes(req)
+                    s.Write(b, 0, b.Length)
+                    s.CopyTo(answer)
+                    Return Encoding.GetEncoding(28591).GetString(answer.ToArray())
+                End Using
+            Catch ex As SocketException
+                ' the listener thread may not be listening yet
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+        Throw New Exception("no answer from 127.0.0.1:" & port)
+    End Function
+
+    ''' <summary>Ask while this thread keeps the windows' message loop going (the chat window is
+    ''' reached through Invoke).</summary>
+    Private Function AskPumping(ByVal path As String) As String
+        Dim t As Task(Of String) = Task.Run(Function() Ask(path))
+        Dim until As Date = Now.AddSeconds(15)
+        Do While Not t.IsCompleted AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Return t.Result
+    End Function
+
+    Private Shared Function StatusOf(ByVal answer As String) As String
+        Return answer.Split(" "c)(1)
+    End Function
+
+    Private Shared Function HeaderOf(ByVal answer As String, ByVal name As String) As String
+        For Each line As String In answer.Substring(0, answer.IndexOf(vbCrLf & vbCrLf)).Split(New String() {vbCrLf}, StringSplitOptions.None)
+            If line.StartsWith(name & ": ") Then Return line.Substring(name.Length + 2)
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function BodyOf(ByVal answer As String) As String
+        Return answer.Substring(answer.IndexOf(vbCrLf & vbCrLf) + 4)
+    End Function
+
+    <Fact>
+    Public Sub FileComesWithItsMimeTypeAnd304WhenUnchanged()
+        IO.File.WriteAllText(IO.Path.Combine(data, "site.css"), "body { color: red }")
+        StartServer()
+        Dim first As String = Ask("/site.css")
+        Assert.Equal("200", StatusOf(first))
+        Assert.Equal("text/css", HeaderOf(first, "Content-Type"))
+        Assert.Equal("body { color: red }", BodyOf(first))
+        Dim second As String = Ask("/site.css", "If-Modified-Since: " & HeaderOf(first, "Last-Modified") & vbCrLf)
+        Assert.Equal("304", StatusOf(second))
+        Assert.Equal("", BodyOf(second))
+    End Sub
+
+    <Fact>
+    Public Sub ShtmlPageHasItsIncludesExpanded()
+        globals.config.WebCamName = "Garden"
+        IO.File.WriteAllText(IO.Path.Combine(data, "part.inc"), "<b>included</b>")
+        IO.File.WriteAllText(IO.Path.Combine(data, "page.shtml"), "<h1><!--#servername --></h1><!--#include file=""part.inc"" -->")
+        StartServer()
+        Dim answer As String = Ask("/page.shtml")
+        Assert.Equal("200", StatusOf(answer))
+        Assert.StartsWith("<h1>Garden</h1><b>included</b>", BodyOf(answer))
+    End Sub
+
+    <Fact>
+    Public Sub MissingPageGives404()
+        StartServer()
+        Dim answer As String = Ask("/nothing-here.html")
+        Assert.Equal("404", StatusOf(answer))
+        Assert.Contains("/nothing-here.html", BodyOf(answer))
+    End Sub
+
+    <Fact>
+    Public Sub ProtectedServerWantsThePassword()
+        IO.File.WriteAllText(IO.Path.Combine(data, "a.txt"), "secret")
+        globals.config.ServerProtected = True
+        globals.config.ServerPassword = "pw1"
+        StartServer()
+        Dim without As String = Ask("/a.txt")
+        Assert.Equal("401", StatusOf(without))
+        Assert.Equal("Basic realm=""RenreNex Main""", HeaderOf(without, "WWW-Authenticate"))
+        Dim auth As String = "Authorization: Basic " & Convert.ToBase64String(Encoding.ASCII.GetBytes("me:pw1")) & vbCrLf
+        Dim withit As String = Ask("/a.txt", auth)
+        Assert.Equal("200", StatusOf(withit))
+        Assert.Equal("secret", BodyOf(withit))
+    End Sub
+
+    <Fact>
+    Public Sub WebChatReachesTheChatWindowAndComesBack()
+        globals.config.ChatEnabled = True
+        Dim chat As New Global.RenreNex.frmChat
+        StartServer()
+        Assert.Contains("username: bob: logged in", BodyOf(AskPumping("/chat-login-bob")))
+        Assert.Equal("msg done", BodyOf(AskPumping("/chat-msg-bob-hello%20there")))
+        Assert.Contains("bob: hello there", Global.RenreNex.frmChat.getChatText())
+        Assert.Contains("bob: hello there", BodyOf(AskPumping("/chat-get.html")))
+        chat.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ConfiguredCommandAnswersWithItsOutput()
+        globals.config.Commands = New String() {"'Echo','echo','/bin/echo','from the command','Text'"}
+        main.set_config(False)
+        StartServer()
+        Dim answer As String = Ask("/echo")
+        Assert.Equal("200", StatusOf(answer))
+        Assert.Equal("text/plain", HeaderOf(answer, "Content-Type"))
+        Assert.Contains("from the command", BodyOf(answer))
+    End Sub
+
+    <Fact>
+    Public Sub ProxyEntryRelaysAPageOfASecondServer()
+        Dim otherport As Integer = FreePort()
+        Dim other As New HttpListener
+        other.Prefixes.Add("http://127.0.0.1:" & otherport & "/")
+        other.Start()
+        Dim served As New Threading.Thread(Sub()
+                                               Dim ctx As HttpListenerContext = other.GetContext()
+                                               Dim b() As Byte = Encoding.ASCII.GetBytes("page of " & ctx.Request.Url.AbsolutePath)
+                                               ctx.Response.ContentType = "text/plain"
+                                               ctx.Response.ContentLength64 = b.Length
+                                               ctx.Response.OutputStream.Write(b, 0, b.Length)
+                                               ctx.Response.Close()
+                                           End Sub)
+        served.Start()
+        globals.config.Proxies = New String() {"'Other','other','http://127.0.0.1:" & otherport & "'"}
+        main.set_config(False)
+        StartServer()
+        Dim answer As String = Ask("/other/inner.txt")
+        served.Join(10000)
+        other.Close()
+        Assert.Equal("200", StatusOf(answer))
+        Assert.EndsWith("page of /inner.txt", answer)
+    End Sub
+
+    <Fact>
+    Public Sub SelfTestIsAnsweredWithoutPassword()
+        globals.config.ServerProtected = True
+        StartServer()
+        ' the self-check's probe (frmMain.5.vb) only needs an answer
+        Dim req As WebRequest = WebRequest.Create("http://127.0.0.1:" & port & "/SelfTest")
+        req.Timeout = 5000
+        Using resp As WebResponse = req.GetResponse()
+            Assert.StartsWith("SelfTest ok", New IO.StreamReader(resp.GetResponseStream()).ReadToEnd())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AccessLogGetsALinePerRequest()
+        Dim logfile As String = IO.Path.Combine(data, "access.log")
+        globals.config.LogFile = logfile
+        globals.config.LogFileActive = True
+        StartServer()
+        Ask("/missing.gif", "Referer: http://127.0.0.1/from" & vbCrLf & "User-Agent: tester" & vbCrLf)
+        ' the line is written right after the socket closes; StopWebServer closes the log file
+        Threading.Thread.Sleep(500)
+        ws.StopWebServer()
+        ws = Nothing
+        Dim lines() As String = IO.File.ReadAllLines(logfile)
+        Assert.Single(lines)
+        Assert.StartsWith("127.0.0.1 ", lines(0))
+        Assert.Contains("""GET /missing.gif HTTP/1.1"" 404 ", lines(0))
+        Assert.EndsWith("""http://127.0.0.1/from"" ""tester""", lines(0))
+    End Sub
+End Class
