@@ -41,8 +41,64 @@ Public Class WebTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If ws IsNot Nothing Then ws.StopWebServer()
         globals.serverrunning = False
+        If cam IsNot Nothing Then
+            cam.halt()
+            globals.fvcx(globals.configured(0).fvcxnr) = Nothing
+            globals.configured(0).device = ""
+        End If
+        Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", Nothing)
         IO.Directory.Delete(data, True)
     End Sub
+
+    Private cam As Global.RenreNex.frmvcx
+
+    ''' <summary>A camera on the capture stand-in (a device folder of red frames) as frmAddFvcx adds
+    ''' it behind the start's checks, switched on.</summary>
+    Private Sub CameraOn()
+        Dim device As String = IO.Path.Combine(data, "devices", "Web Camera")
+        IO.Directory.CreateDirectory(device)
+        Using b As New Bitmap(320, 240)
+            Using g As Graphics = Graphics.FromImage(b)
+                g.Clear(Color.Red)
+            End Using
+            b.Save(IO.Path.Combine(device, "0.png"), Imaging.ImageFormat.Png)
+        End Using
+        Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", IO.Path.Combine(data, "devices"))
+        globals.tfvcx = New Global.RenreNex.frmvcx
+        globals.tfvcx.SetAudioDevices()
+        globals.Hooks = New clsHooks()
+        globals.maxcams = licenser.check_cam_licenses()
+        main.init_capture_devices()
+        globals.myinitdone = True
+        globals.started = True
+        Dim add As New Global.RenreNex.frmAddFvcx
+        add.ListBoxDevices.SelectedItem = "Web Camera-1"
+        add.addDevice()
+        cam = globals.fvcx(globals.configured(0).fvcxnr)
+        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        WaitFor(Function() CBool(initdone.GetValue(cam)))
+        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
+        c.active = True
+        c.framerates = 5
+        cam.cam_property = c
+        WaitFor(Function() cam.cam_property.camrunning)
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
+        Dim t As Date = Now.AddSeconds(seconds)
+        Do Until condition() OrElse Now > t
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
+    Private Shared Function Picture(ByVal jpeg As String) As Bitmap
+        Return New Bitmap(New IO.MemoryStream(Encoding.GetEncoding(28591).GetBytes(jpeg)))
+    End Function
+
+    Private Shared Function ProgramFile(ByVal name As String) As String
+        Return Encoding.GetEncoding(28591).GetString(IO.File.ReadAllBytes(FormGlobals.startpath & name))
+    End Function
 
     Private Shared Function FreePort() As Integer
         Dim l As New TcpListener(IPAddress.Loopback, 0)
@@ -78,8 +134,8 @@ Public Class WebTests
 
     ''' <summary>Ask while this thread keeps the windows' message loop going (the chat window is
     ''' reached through Invoke).</summary>
-    Private Function AskPumping(ByVal path As String) As String
-        Dim t As Task(Of String) = Task.Run(Function() Ask(path))
+    Private Function AskPumping(ByVal path As String, Optional ByVal headers As String = "", Optional ByVal method As String = "GET", Optional ByVal body As String = "") As String
+        Dim t As Task(Of String) = Task.Run(Function() Ask(path, headers, method, body))
         Dim until As Date = Now.AddSeconds(15)
         Do While Not t.IsCompleted AndAlso Now < until
             Application.DoEvents()
@@ -226,5 +282,100 @@ Public Class WebTests
         Assert.StartsWith("127.0.0.1 ", lines(0))
         Assert.Contains("""GET /missing.gif HTTP/1.1"" 404 ", lines(0))
         Assert.EndsWith("""http://127.0.0.1/from"" ""tester""", lines(0))
+    End Sub
+
+    <Fact>
+    Public Sub CurrentJpgIsTheCamerasFrameAtTheAskedSize()
+        CameraOn()
+        StartServer()
+        Dim answer As String = AskPumping("/current.jpg?size=160x120")
+        Assert.Equal("image/jpeg", HeaderOf(answer, "Content-Type"))
+        Using p As Bitmap = Picture(BodyOf(answer))
+            Assert.Equal(New Size(160, 120), p.Size)
+            Dim c As Color = p.GetPixel(80, 60)
+            Assert.True(c.R > 200 AndAlso c.G < 60 AndAlso c.B < 60, c.ToString)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CurrentMjpgDeliversSuccessiveFrames()
+        CameraOn()
+        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
+        c.maxmjpeg = 3
+        cam.cam_property = c
+        StartServer()
+        Dim answer As String = AskPumping("/current.mjpg?fps=10")
+        Assert.Equal("multipart/x-mixed-replace; boundary=current.mjpg", HeaderOf(answer, "Content-Type"))
+        Dim parts() As String = BodyOf(answer).Split(New String() {"--current.mjpg" & vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(3, parts.Length)
+        For Each part As String In parts
+            Using p As Bitmap = Picture(BodyOf(part).Substring(0, BodyOf(part).Length - 2))
+                Assert.Equal(320, p.Width)
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CameraThatIsOffGivesTheNosuchPicture()
+        CameraOn()
+        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
+        c.active = False
+        cam.cam_property = c
+        StartServer()
+        Assert.Equal(ProgramFile("img/nosuch.jpg"), BodyOf(AskPumping("/current0.jpg")))
+    End Sub
+
+    <Fact>
+    Public Sub ScreenJpgOnlyWithPublicScreen()
+        globals.config.ServerProtected = False
+        StartServer()
+        Assert.Equal(ProgramFile("img/nosuchfeature.jpg"), BodyOf(Ask("/screen.jpg")))
+        globals.config.PublicScreen = True
+        Using p As Bitmap = Picture(BodyOf(Ask("/screen.jpg")))
+            Assert.Equal(Screen.PrimaryScreen.Bounds.Width, p.Width)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MotionMjpgReplaysTheSavedMotionPictures()
+        CameraOn()
+        Dim saved As String = IO.Path.Combine(data, "saved")
+        IO.Directory.CreateDirectory(saved)
+        For Each n As String In New String() {"20260101000001", "20260101000002", "20260101000003"}
+            Using b As New Bitmap(40 + CInt(n.Substring(13)), 30)
+                b.Save(IO.Path.Combine(saved, n & ".jpg"), Imaging.ImageFormat.Jpeg)
+            End Using
+        Next
+        Dim ls As Global.RenreNex.frmvcx.localsavestruc = cam.localsave_property
+        ls.active = True
+        ls.saveinterval = 3600
+        ls.LocalSaveDir = saved
+        ls.motion.motioncheck = False
+        ls.motion.motionreplaycount = 2
+        ls.motion.motionreplayframerate = 10
+        cam.localsave_property = ls
+        StartServer()
+        Dim parts() As String = BodyOf(AskPumping("/motion.mjpg")).Split(New String() {"--current.mjpg" & vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(2, parts.Length)
+        Using p As Bitmap = Picture(BodyOf(parts(0)))
+            Assert.Equal(42, p.Width)
+        End Using
+        Using p As Bitmap = Picture(BodyOf(parts(1)))
+            Assert.Equal(43, p.Width)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AsxAndVserverIncludeNameTheVideoServerPort()
+        CameraOn()
+        Dim v As Global.RenreNex.frmvcx.vserverstruc = cam.vserver_property
+        v.vport = "8091"
+        cam.vserver_property = v
+        IO.File.WriteAllText(IO.Path.Combine(data, "video.shtml"), "<a href=""mms://<!--#include vserver -->"">live</a>")
+        StartServer()
+        Dim asx As String = AskPumping("/current0.asx")
+        Assert.Equal("video/x-ms-asf", HeaderOf(asx, "Content-Type"))
+        Assert.Contains("<Ref href=""mms://127.0.0.1:8091""/>", BodyOf(asx))
+        Assert.StartsWith("<a href=""mms://127.0.0.1:8091"">live</a>", BodyOf(AskPumping("/video.shtml")))
     End Sub
 End Class

@@ -154,6 +154,7 @@ Partial Public Class ClientHandler
                     SendContents()
                 ElseIf request.IndexOf("server-status") > -1 Or (request.IndexOf("server-admin") > -1 And params = "Status") Then
                     handle_status()
+                ElseIf handle_picture() Then
                 Else
                     processexternal()
                 End If
@@ -164,10 +165,6 @@ Partial Public Class ClientHandler
         client_status = data_sent
         CloseConnection()
     End Sub
-
-    Private Function mmshref(ByVal full As Boolean, ByVal camnr As Integer, ByRef timemodified As Date) As String
-        Throw New NotImplementedException("ClientHandler.mmshref")
-    End Function
 
     Private Sub SendContents()
         ' the answer a handler left in contents

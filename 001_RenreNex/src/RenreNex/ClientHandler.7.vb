@@ -1,4 +1,5 @@
 Imports System.Text
+Imports System.Threading
 
 Namespace RenreNex
 Partial Public Class ClientHandler
@@ -27,6 +28,145 @@ Partial Public Class ClientHandler
         contents = sb.ToString
         SendContents()
     End Sub
+
+    Private Function handle_picture() As Boolean
+        ' the camera's own requests as AnalyzeRequest marks them; False for any other request
+        Dim cols As Integer = request.LastIndexOf("/")
+        If cols < 0 Then cols = 0
+        If request.IndexOf(ScreenCapture, cols) > -1 Or request.IndexOf(ScreenStream, cols) > -1 Then camnr = 99
+        If request.IndexOf(ImageStream, cols) > -1 Or request.IndexOf(ScreenStream, cols) > -1 Then
+            send_stream()
+        ElseIf request.IndexOf(ImageFile, cols) > -1 Or request.IndexOf(ScreenCapture, cols) > -1 Then
+            send_picture(getpicture(sendwidth, sendheight))
+        ElseIf request.IndexOf(ImageDir, cols) > -1 Or request.IndexOf(ReplayFile, cols) > -1 Then
+            send_motion()
+        ElseIf request.StartsWith("/highres.jpg") Then
+            Dim b() As Byte = Nothing
+            If camnr > -1 AndAlso camnr <= 10 AndAlso fvcx(camnr) IsNot Nothing Then
+                If fvcx(camnr).cam_property.camrunning AndAlso fvcx(camnr).cam_property.enablehighres Then b = fvcx(camnr).maximgbytes()
+            End If
+            If b Is Nothing Then b = read_bytes(nosuchfeature)
+            send_picture(b)
+        ElseIf request.IndexOf(asxfile, cols) > -1 And request.IndexOf(asxfile1, cols) > -1 Then
+            Dim t As Date
+            mimetype = "video/x-ms-asf"
+            contents = "<ASX version=""3.0"">" & vbCrLf & "<Entry><Ref href=""" & mmshref(True, camnr, t) & """/></Entry>" & vbCrLf & "</ASX>" & vbCrLf
+            SendContents()
+        Else
+            Return False
+        End If
+        Return True
+    End Function
+
+    Private Function read_bytes(ByVal imgfile As String) As Byte()
+        ' a picture of the program folder, such as nosuchimage
+        Return IO.File.ReadAllBytes(FormGlobals.startpath & imgfile)
+    End Function
+
+    Private Function getpicture(ByVal w As Integer, ByVal h As Integer) As Byte()
+        ' the current JPEG of camnr (99 the screen), w x h when h is set; else the picture that says why not
+        Dim b() As Byte = Nothing
+        If camnr = 99 Then
+            If Not config.PublicScreen Then Return read_bytes(nosuchfeature)
+            Dim area As Rectangle = Screen.PrimaryScreen.Bounds
+            Using img As New Bitmap(area.Width, area.Height)
+                Using g As Graphics = Graphics.FromImage(img)
+                    g.CopyFromScreen(area.Location, Point.Empty, area.Size)
+                End Using
+                If h > 0 Then b = img2bytes(img, w, h, 50) Else b = img2bytes(img, 50)
+            End Using
+            Return b
+        End If
+        If camnr < 0 OrElse camnr > 10 OrElse fvcx(camnr) Is Nothing Then Return read_bytes(nosuchimage)
+        If Not fvcx(camnr).cam_property.active OrElse Not fvcx(camnr).cam_property.camrunning Then
+            If fvcx(camnr).ptz_property.active Then Return read_bytes(ptzimage)
+            Return read_bytes(nosuchimage)
+        End If
+        If h > 0 Then
+            b = fvcx(camnr).getpicturestring("web", w, h, maywebsave)
+        Else
+            b = fvcx(camnr).getpicturestring("web", maywebsave)
+        End If
+        If b.Length < 2 Then Return read_bytes(nosuchimage)
+        If fvcx(camnr).cam_property.showframerate Then framesSent += 1
+        Return b
+    End Function
+
+    Private Sub send_picture(ByVal b() As Byte)
+        mimetype = "image/jpeg"
+        thisnocache = True
+        SendHeader(b.Length)
+        Send(b)
+    End Sub
+
+    Private Function send_frame(ByVal b() As Byte) As Boolean
+        ' one part of a multipart stream
+        Return Send("--" & ImageStream & vbCrLf & "Content-Type: image/jpeg" & vbCrLf & "Content-Length: " & b.Length & vbCrLf & vbCrLf) AndAlso Send(b) AndAlso Send(vbCrLf)
+    End Function
+
+    Private Sub send_stream()
+        ' current.mjpg and screen.mjpg: a frame every waittime (the camera's rate or fps=), at most maxmjpeg
+        Dim maxframes As Integer = 500
+        waittime = 1000
+        If camnr > -1 AndAlso camnr <= 10 AndAlso fvcx(camnr) IsNot Nothing Then
+            If fvcx(camnr).cam_property.framerates > 0 Then waittime = CInt(1000 / fvcx(camnr).cam_property.framerates)
+            If fvcx(camnr).cam_property.maxmjpeg > 0 Then maxframes = fvcx(camnr).cam_property.maxmjpeg
+        End If
+        If params.IndexOf("fps=") > -1 AndAlso get_waittime(params) > 0 Then waittime = get_waittime(params)
+        mimetype = "multipart/x-mixed-replace; boundary=" & ImageStream
+        thisnocache = True
+        SendHeader()
+        For frame As Integer = 1 To maxframes
+            If Not serverrunning OrElse Not send_frame(getpicture(sendwidth, sendheight)) Then Exit For
+            ' only the first frame may start a save on web access
+            maywebsave = False
+            Thread.Sleep(waittime)
+        Next
+    End Sub
+
+    Private Sub send_motion()
+        ' motion.mjpg and replay.mjpg: the last motionreplaycount pictures Local Save keeps, oldest first
+        Dim files() As String = New String() {}
+        motionwaittime = 1000
+        If camnr > -1 AndAlso camnr <= 10 AndAlso fvcx(camnr) IsNot Nothing Then
+            With fvcx(camnr).localsave_property
+                If fvcx(camnr).cam_property.active AndAlso .active AndAlso .motion.motionreplaycount > 0 AndAlso IO.Directory.Exists(.LocalSaveDir) Then
+                    files = IO.Directory.GetFiles(.LocalSaveDir, get_filter(params) & ".jpg")
+                    Array.Sort(files)
+                    If files.Length > .motion.motionreplaycount Then
+                        Array.Copy(files, files.Length - .motion.motionreplaycount, files, 0, .motion.motionreplaycount)
+                        ReDim Preserve files(.motion.motionreplaycount - 1)
+                    End If
+                    If .motion.motionreplayframerate > 0 Then motionwaittime = CInt(1000 / .motion.motionreplayframerate)
+                End If
+            End With
+        End If
+        If files.Length = 0 Then
+            send_picture(read_bytes(nosuchfeature))
+            Exit Sub
+        End If
+        mimetype = "multipart/x-mixed-replace; boundary=" & ImageStream
+        thisnocache = True
+        SendHeader()
+        For Each f As String In files
+            If Not serverrunning OrElse Not send_frame(IO.File.ReadAllBytes(f)) Then Exit For
+            Thread.Sleep(motionwaittime)
+        Next
+    End Sub
+
+    Private Function mmshref(ByVal full As Boolean, ByVal camnr As Integer, ByRef timemodified As Date) As String
+        ' the camera's video server: mms://host:port when full, else host:port
+        Dim vhost As String = host
+        If vhost = "" Then vhost = config.HostName
+        If vhost.IndexOf(":") > -1 Then vhost = vhost.Substring(0, vhost.IndexOf(":"))
+        If camnr < 0 OrElse camnr > 10 OrElse fvcx(camnr) Is Nothing Then Return ""
+        With fvcx(camnr).vserver_property
+            If .configchangedutc > timemodified Then timemodified = .configchangedutc
+            If .vsbroadcast AndAlso .vsbroadcasturl > "" Then Return .vsbroadcasturl
+            If full Then Return "mms://" & vhost & ":" & Trim(.vport)
+            Return vhost & ":" & Trim(.vport)
+        End With
+    End Function
 
 End Class
 End Namespace
