@@ -378,4 +378,55 @@ Public Class WebTests
         Assert.Contains("<Ref href=""mms://127.0.0.1:8091""/>", BodyOf(asx))
         Assert.StartsWith("<a href=""mms://127.0.0.1:8091"">live</a>", BodyOf(AskPumping("/video.shtml")))
     End Sub
+
+    Private Shared Function AdminAuth() As String
+        Return "Authorization: Basic " & Convert.ToBase64String(Encoding.ASCII.GetBytes("admin:adm1")) & vbCrLf
+    End Function
+
+    <Fact>
+    Public Sub AdminPagesWantTheAdminPassword()
+        globals.config.AdminPassword = "adm1"
+        StartServer()
+        Dim answer As String = Ask("/server-admin")
+        Assert.Equal("401", StatusOf(answer))
+        Assert.Equal("Basic realm=""RenreNex Admin""", HeaderOf(answer, "WWW-Authenticate"))
+    End Sub
+
+    <Fact>
+    Public Sub AdminFormsShowTheCurrentValues()
+        globals.config.AdminPassword = "adm1"
+        globals.config.WebCamName = "Garden"
+        CameraOn()
+        StartServer()
+        Dim main As String = BodyOf(AskPumping("/server-admin/rEgIsTeRconfigClass?acam=-1", AdminAuth()))
+        Assert.Contains("<input type=""text"" name=""WebCamName""  size=40 maxsize=250 value=""Garden"">", main)
+        Dim camera As String = BodyOf(AskPumping("/server-admin/rEgIsTeRcamClass?acam=00", AdminAuth()))
+        Assert.Contains("name=""name""  size=40 maxsize=250 value=""" & cam.cam_property.name & """>", camera)
+        Assert.Contains("<input type=hidden name=""acam"" value=""0"">", camera)
+    End Sub
+
+    <Fact>
+    Public Sub PostedValuesChangeTheRunningSettings()
+        globals.config.AdminPassword = "adm1"
+        CameraOn()
+        StartServer()
+        Dim answer As String = AskPumping("/server-admin/rEgIsTeRcamClass?12:00:00", AdminAuth(), "POST", "rEgIsTeR=camClass&acam=0&name=Front+Porch")
+        Assert.Equal("200", StatusOf(answer))
+        Assert.Contains("value=""Front Porch""", BodyOf(answer))
+        Assert.Equal("Front Porch", cam.cam_property.name)
+        ' the camera form reloads its fields when it sees Reconfigured (frmCamForm.9.vb)
+        Assert.True(cam.Reconfigured)
+        AskPumping("/server-admin/rEgIsTeRlocalsaveClass?12:00:01", AdminAuth(), "POST", "rEgIsTeR=localsaveClass&acam=0&saveinterval=42")
+        Assert.Equal(42, cam.localsave_property.saveinterval)
+    End Sub
+
+    <Fact>
+    Public Sub CameraPastTheLicenceCountIsRefused()
+        globals.config.AdminPassword = "adm1"
+        globals.maxcams = licenser.check_cam_licenses()
+        StartServer()
+        Dim answer As String = BodyOf(Ask("/server-admin/rEgIsTeRcamClass?acam=01", AdminAuth()))
+        Assert.Contains("Cam 1 is not licensed", answer)
+        Assert.DoesNotContain("name=""rEgIsTeR""", answer)
+    End Sub
 End Class

@@ -154,6 +154,8 @@ Partial Public Class ClientHandler
                     SendContents()
                 ElseIf request.IndexOf("server-status") > -1 Or (request.IndexOf("server-admin") > -1 And params = "Status") Then
                     handle_status()
+                ElseIf request.IndexOf("server-admin") > -1 Then
+                    handle_admin()
                 ElseIf handle_picture() Then
                 Else
                     processexternal()

@@ -1,5 +1,6 @@
 Imports System.Text
 Imports System.Threading
+Imports System.Text.RegularExpressions
 
 Namespace RenreNex
 Partial Public Class ClientHandler
@@ -167,6 +168,46 @@ Partial Public Class ClientHandler
             Return vhost & ":" & Trim(.vport)
         End With
     End Function
+
+    Private Sub handle_admin()
+        ' /server-admin/rEgIsTeR<Class>?acam=N: GET shows the forms, POST writes the posted fields back
+        Dim showregister As String = ""
+        Dim msg As String = ""
+        Dim foundany As Boolean = False
+        Dim acam As Integer = -1
+        Dim posted As String = ""
+        If method = "POST" AndAlso contentb IsNot Nothing Then posted = Encoding.ASCII.GetString(contentb)
+        extract_menu(content, showregister)
+        Dim m As Match = New Regex("(?:^|&)acam=(\d+)").Match(posted & "&" & params)
+        If m.Success Then acam = CInt(m.Groups(1).Value)
+        If acam >= maxcams Then
+            ' only cameras within the camera-licence count are managed
+            msg = "Cam " & Trim(Str(acam)) & " is not licensed"
+            contents = server_admin(-1, "", msg)
+        Else
+            If method = "POST" AndAlso showregister > "" Then
+                app.getConfig(acam)
+                For Each pair As String In posted.Split("&"c)
+                    Dim eq As Integer = pair.IndexOf("=")
+                    If eq > 0 Then
+                        Dim field As String = Uri.UnescapeDataString(pair.Substring(0, eq))
+                        If field <> "rEgIsTeR" AndAlso field <> "acam" Then
+                            setvalueform(acam, app.myData, field, Uri.UnescapeDataString(pair.Substring(eq + 1)), showregister, msg)
+                            foundany = True
+                        End If
+                    End If
+                Next
+            End If
+            If foundany Then
+                contents = app.postposted(acam, showregister, foundany, msg)
+                RaiseEvent LogEntry(address & " changed " & showregister & " settings")
+            Else
+                contents = server_admin(acam, showregister, msg)
+            End If
+        End If
+        thisnocache = True
+        SendContents()
+    End Sub
 
 End Class
 End Namespace
