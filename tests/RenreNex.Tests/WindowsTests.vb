@@ -13,6 +13,19 @@ Public Class WindowsTests
     End Sub
 
     <Fact>
+    Public Sub PortCheckSeesAListeningPort()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        Try
+            Assert.Equal(1, systeminfo.GetPortStatus(port))
+        Finally
+            listener.Stop()
+        End Try
+        Assert.Equal(0, systeminfo.GetPortStatus(port))
+    End Sub
+
+    <Fact>
     Public Sub StatusDialogSurvivesLosingFocus()
         Dim deactivated As Boolean = False
         Using status As New Global.RenreNex.RenreNex.Forms.Status()

@@ -1297,7 +1297,7 @@ Namespace RalveVik
                     _tcprcoll = New TcpRowCollection()
 
                     ' Increment Unmanaged Memory by number of bytes for (int)
-                    iptrCursor = New IntPtr(iptrCursor.ToInt32() + Marshal.SizeOf(GetType(UInt32)))
+                    iptrCursor = New IntPtr(iptrCursor.ToInt64() + Marshal.SizeOf(GetType(UInt32)))
 
                     ' Read each row from unmanaged memory.
                     For iCounter = 0 To iNumEntries - 1
@@ -1342,7 +1342,7 @@ Namespace RalveVik
                         _tcprcoll.Add(tcprow)
 
                         ' Reposition _MIB_TCPROWEX[n]
-                        iptrCursor = New IntPtr(iptrCursor.ToInt32() + Marshal.SizeOf(GetType(_MIB_TCPROWEX)))
+                        iptrCursor = New IntPtr(iptrCursor.ToInt64() + Marshal.SizeOf(GetType(_MIB_TCPROWEX)))
 
                     Next
 
@@ -1410,7 +1410,7 @@ Namespace RalveVik
                         ' stays Nothing.
                         _tcprcoll = New TcpRowCollection()
                         ' Increment the pointer past dwNumEntries (this is a cursor to the rows)
-                        iptrTcpTable = New IntPtr(iptrTcpTable.ToInt32() + Marshal.SizeOf(GetType(UInt32)))
+                        iptrTcpTable = New IntPtr(iptrTcpTable.ToInt64() + Marshal.SizeOf(GetType(UInt32)))
 
                         ' The rows start 4 bytes into the buffer, right after the count. With
                         ' iEntries = 2, the rows sit at offsets 4 and 24 and the buffer is at
@@ -1457,7 +1457,7 @@ Namespace RalveVik
 
                             ' Reposition at the next _MIB_TCPROW[n+1]
                             '(each is 20 in length)
-                            iptrTcpTable = New IntPtr(iptrTcpTable.ToInt32() + Marshal.SizeOf(GetType(_MIB_TCPROW)))
+                            iptrTcpTable = New IntPtr(iptrTcpTable.ToInt64() + Marshal.SizeOf(GetType(_MIB_TCPROW)))
 
                         Next
 
