@@ -24,7 +24,7 @@ Module systeminfo
                     " | " & objMO("PNPDeviceID") & " | " & objMO("ProductName") & _
                     vbCrLf
             Next
-        Catch e As ManagementException
+        Catch e As Exception
             result &= "An error occurred while querying for WMI data: " & e.Message & vbCrLf
         End Try
 
