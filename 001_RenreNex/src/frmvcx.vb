@@ -1413,6 +1413,7 @@ Partial Public Class frmvcx
                     Else
                         videosaver = New VideoSaver(camnr)
                         videosaver.videosave_property = videosave
+                        videosave = videosaver.videosave_property
                     End If
                 Else
                     ' The saver gets the inactive settings first so it can finish. Its final state
