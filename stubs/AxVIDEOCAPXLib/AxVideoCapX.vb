@@ -303,5 +303,8 @@ Namespace AxVIDEOCAPXLib
         Public Sub StopBroadcast()
             Throw New NotImplementedException("capture stand-in: StopBroadcast")
         End Sub
+        Public Function GetCapFileSize() As Long
+            Throw New NotImplementedException("capture stand-in: GetCapFileSize")
+        End Function
     End Class
 End Namespace
