@@ -3,7 +3,8 @@
 ' with MJPEG frames (RIFF AVI: hdrl/strl, movi, idx1), whatever the extension: this machine has no
 ' AVI codecs and no Windows Media writer, so a .wmv request gets the same container.
 ' Real-time capture takes the device's frames at CaptureRate on its own thread; single-frame
-' capture adds one frame per CaptureSingleFrame call and is played back at the given rate.
+' capture adds the picture of each CaptureSingleFrame call and is played back at the given rate.
+' capfile names the file being written, for GetCapFileSize.
 Imports System.IO
 Imports System.Drawing.Imaging
 
@@ -13,19 +14,18 @@ Namespace AxVIDEOCAPXLib
 
         Public Property CaptureFileName As String = ""
 
-        Private capfile As FileStream
+        Private capstream As FileStream
         Private capthread As Threading.Thread
         Private capstop As Threading.ManualResetEvent
         Private capframes As New List(Of Integer())
         Private capsize As Size
         Private capmovi As Long
-        Private capfilesize As Long
 
         ''' <summary>Starts writing the device's frames into CaptureFileName; False when not connected.</summary>
         Public Function StartCapture() As Boolean
             If Not _connected Then Return False
             SyncLock capframes
-                If capfile IsNot Nothing Then Return False
+                If capstream IsNot Nothing Then Return False
                 capopen(CaptureRate)
             End SyncLock
             capstop = New Threading.ManualResetEvent(False)
@@ -60,20 +60,14 @@ Namespace AxVIDEOCAPXLib
         ''' <summary>Opens CaptureFileName for single frames, replayed at framerate frames per second.</summary>
         Public Function StartSingleFrameCapture(ByVal framerate As Double) As Boolean
             SyncLock capframes
-                If capfile IsNot Nothing Then Return False
+                If capstream IsNot Nothing Then Return False
                 capopen(framerate)
             End SyncLock
             Return True
         End Function
 
-        ''' <summary>Adds the given picture, or the device's current frame, to the single-frame file.</summary>
-        Public Function CaptureSingleFrame(Optional ByVal frame As Image = Nothing) As Boolean
-            If frame Is Nothing Then
-                SyncLock Me
-                    If current IsNot Nothing Then frame = New Bitmap(current)
-                End SyncLock
-            End If
-            If frame Is Nothing Then Return False
+        ''' <summary>Adds the picture to the single-frame file; False when none is open.</summary>
+        Public Function CaptureSingleFrame(ByVal frame As Image) As Boolean
             Return capwrite(frame)
         End Function
 
@@ -81,25 +75,18 @@ Namespace AxVIDEOCAPXLib
             capclose()
         End Sub
 
-        ''' <summary>Bytes written to the capture file so far (its final size after the capture ended).</summary>
-        Public Function GetCapFileSize() As Long
-            SyncLock capframes
-                If capfile IsNot Nothing Then Return capfile.Length
-                Return capfilesize
-            End SyncLock
-        End Function
-
         Private Shared Sub fourcc(ByVal w As BinaryWriter, ByVal s As String)
             w.Write(System.Text.Encoding.ASCII.GetBytes(s))
         End Sub
 
         ' RIFF and LIST sizes, the frame count and the frame size are written when the file closes.
         Private Sub capopen(ByVal framerate As Double)
-            capfile = New FileStream(CaptureFileName, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
+            capstream = New FileStream(CaptureFileName, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
+            capfile = CaptureFileName
             capframes.Clear()
             capsize = Size.Empty
             If framerate <= 0 Then framerate = 1
-            Dim w As New BinaryWriter(capfile)
+            Dim w As New BinaryWriter(capstream)
             fourcc(w, "RIFF") : w.Write(0) : fourcc(w, "AVI ")
             fourcc(w, "LIST") : w.Write(4 + 8 + 56 + 8 + 4 + 8 + 56 + 8 + 40) : fourcc(w, "hdrl")
             fourcc(w, "avih") : w.Write(56)
@@ -115,13 +102,13 @@ Namespace AxVIDEOCAPXLib
             fourcc(w, "strf") : w.Write(40)
             w.Write(40) : w.Write(0) : w.Write(0) : w.Write(1S) : w.Write(24S) : fourcc(w, "MJPG")
             w.Write(0) : w.Write(0) : w.Write(0) : w.Write(0) : w.Write(0)
-            fourcc(w, "LIST") : w.Write(0) : capmovi = capfile.Position : fourcc(w, "movi")
+            fourcc(w, "LIST") : w.Write(0) : capmovi = capstream.Position : fourcc(w, "movi")
             w.Flush()
         End Sub
 
         Private Function capwrite(ByVal img As Image) As Boolean
             SyncLock capframes
-                If capfile Is Nothing Then Return False
+                If capstream Is Nothing Then Return False
                 If capsize.IsEmpty Then capsize = img.Size
                 Dim jpg As New MemoryStream
                 Using bmp As New Bitmap(img, capsize)
@@ -130,8 +117,8 @@ Namespace AxVIDEOCAPXLib
                     bmp.Save(jpg, Array.Find(ImageCodecInfo.GetImageEncoders, Function(c) c.FormatID = ImageFormat.Jpeg.Guid), p)
                 End Using
                 Dim b() As Byte = jpg.ToArray
-                Dim w As New BinaryWriter(capfile)
-                capframes.Add(New Integer() {CInt(capfile.Position - capmovi), b.Length})
+                Dim w As New BinaryWriter(capstream)
+                capframes.Add(New Integer() {CInt(capstream.Position - capmovi), b.Length})
                 fourcc(w, "00dc") : w.Write(b.Length) : w.Write(b)
                 If b.Length Mod 2 = 1 Then w.Write(CByte(0))
                 w.Flush()
@@ -141,9 +128,9 @@ Namespace AxVIDEOCAPXLib
 
         Private Sub capclose()
             SyncLock capframes
-                If capfile Is Nothing Then Exit Sub
-                Dim w As New BinaryWriter(capfile)
-                Dim moviend As Long = capfile.Position
+                If capstream Is Nothing Then Exit Sub
+                Dim w As New BinaryWriter(capstream)
+                Dim moviend As Long = capstream.Position
                 fourcc(w, "idx1") : w.Write(capframes.Count * 16)
                 For Each f() As Integer In capframes
                     fourcc(w, "00dc") : w.Write(&H10) : w.Write(f(0)) : w.Write(f(1)) ' AVIIF_KEYFRAME
@@ -153,18 +140,18 @@ Namespace AxVIDEOCAPXLib
                     biggest = Math.Max(biggest, f(1))
                 Next
                 ' Offsets: avih frame count 48, buffer and size 60; strh length 140, frame 160; strf size 176, image size 192.
-                capfile.Position = 4 : w.Write(CInt(capfile.Length - 8))
-                capfile.Position = 48 : w.Write(capframes.Count)
-                capfile.Position = 60 : w.Write(biggest) : w.Write(capsize.Width) : w.Write(capsize.Height)
-                capfile.Position = 140 : w.Write(capframes.Count) : w.Write(biggest)
-                capfile.Position = 160 : w.Write(CShort(capsize.Width)) : w.Write(CShort(capsize.Height))
-                capfile.Position = 176 : w.Write(capsize.Width) : w.Write(capsize.Height)
-                capfile.Position = 192 : w.Write(capsize.Width * capsize.Height * 3)
-                capfile.Position = capmovi - 4 : w.Write(CInt(moviend - capmovi))
+                capstream.Position = 4 : w.Write(CInt(capstream.Length - 8))
+                capstream.Position = 48 : w.Write(capframes.Count)
+                capstream.Position = 60 : w.Write(biggest) : w.Write(capsize.Width) : w.Write(capsize.Height)
+                capstream.Position = 140 : w.Write(capframes.Count) : w.Write(biggest)
+                capstream.Position = 160 : w.Write(CShort(capsize.Width)) : w.Write(CShort(capsize.Height))
+                capstream.Position = 176 : w.Write(capsize.Width) : w.Write(capsize.Height)
+                capstream.Position = 192 : w.Write(capsize.Width * capsize.Height * 3)
+                capstream.Position = capmovi - 4 : w.Write(CInt(moviend - capmovi))
                 w.Flush()
-                capfilesize = capfile.Length
-                capfile.Close()
-                capfile = Nothing
+                capstream.Close()
+                capstream = Nothing
+                capfile = ""
             End SyncLock
         End Sub
     End Class

@@ -12,6 +12,10 @@ Public Class VideoSaver
     ''' Environment.TickCount of the last frame added while keeping on recording after motion.
     ''' </summary>
     Dim lastframetick As Integer = 0
+    ''' <summary>
+    ''' The camera's picture that was added last.
+    ''' </summary>
+    Dim lastimage As Image
 
     Public Sub New(ByVal camnr As Integer)
         fvcxnr = camnr
@@ -49,67 +53,67 @@ Public Class VideoSaver
     ''' by a limit also clears active.
     ''' </summary>
     Public Sub manage_savevideo(ByVal start As Boolean)
-        SyncLock Me
-            Dim vcx As AxVIDEOCAPXLib.AxVideoCapX = fvcx(fvcxnr).vcx
-            videosave.lastsvactive = videosave.svactive
-            If start Then
-                If videosave.svactive Then Exit Sub
-                Dim ext As String = "." & LCase(videosave.svfiletype)
-                Dim f As String
-                If videosave.svfilenametimebased Then
-                    f = videosave.svdirectory & "/" & frmMain.myDateString() & ext
-                Else
-                    f = videosave.svdirectory & "/" & videosave.svfilename
-                    If IO.Path.GetExtension(f) = "" Then f = f & ext
-                End If
-                Try
-                    vcx.CaptureFileName = f
-                    If videosave.svfiletype = "WMV" Then
-                        If fvcx(fvcxnr).vserver.currentvsprofile >= 0 Then vcx.ProfileIndex = fvcx(fvcxnr).vserver.currentvsprofile
-                    Else
-                        vcx.VideoCodecQuality = videosave.svcodecquality
-                    End If
-                    Dim ok As Boolean
-                    If videosave.svrecordtype = "RealTime" Then
-                        vcx.CaptureAudio = videosave.svrecordaudio AndAlso vcx.AudioDeviceIndex >= 0
-                        ok = vcx.StartCapture()
-                    Else
-                        ok = vcx.StartSingleFrameCapture(videosave.svframerate)
-                    End If
-                    If Not ok Then Throw New IO.IOException("capture did not start")
-                    videosave.svactive = True
-                    videosave.svcaptured = 0
-                    videosave.svkeeprecordinguntil = 0
-                    If videosave.svtimelimitactive AndAlso videosave.svtimelimit > 0 Then
-                        TimerTimeLimit.Interval = videosave.svtimelimit * 1000
-                        TimerTimeLimit.AutoReset = False
-                        TimerTimeLimit.Start()
-                    End If
-                    UpdateServerLog = "Start " & videosave.svrecordtype & " Video Save " & fvcx(fvcxnr).camName & " to " & f
-                Catch ex As Exception
-                    If debugactive Then logger.write("video save start error " & ex.Message)
-                    WarningServerLog = "Video Save " & fvcx(fvcxnr).camName & " to " & f & " failed: " & ex.Message
-                    videosave.active = False
-                End Try
+        Dim vcx As AxVIDEOCAPXLib.AxVideoCapX = fvcx(fvcxnr).vcx
+        videosave.lastsvactive = videosave.svactive
+        If start Then
+            If videosave.svactive Then Exit Sub
+            Dim ext As String = "." & LCase(videosave.svfiletype)
+            Dim f As String
+            If videosave.svfilenametimebased Then
+                f = videosave.svdirectory & "/" & frmMain.myDateString() & ext
             Else
-                TimerTimeLimit.Stop()
-                If videosave.svactive Then
-                    Try
-                        If videosave.svrecordtype = "RealTime" Then
-                            vcx.StopCapture()
-                        Else
-                            vcx.StopSingleFrameCapture()
-                        End If
-                    Catch ex As Exception
-                        If debugactive Then logger.write("video save stop error " & ex.Message)
-                    End Try
-                    UpdateServerLog = "Stop Video Save " & fvcx(fvcxnr).camName & " " & vcx.CaptureFileName
-                End If
-                videosave.svactive = False
-                videosave.svkeeprecordinguntil = 0
-                videosave.active = False
+                f = videosave.svdirectory & "/" & videosave.svfilename
+                If IO.Path.GetExtension(f) = "" Then f = f & ext
             End If
-        End SyncLock
+            Try
+                vcx.CaptureFileName = f
+                If videosave.svfiletype = "WMV" Then
+                    If fvcx(fvcxnr).vserver.currentvsprofile >= 0 Then vcx.ProfileIndex = fvcx(fvcxnr).vserver.currentvsprofile
+                Else
+                    vcx.VideoCodecQuality = videosave.svcodecquality
+                End If
+                Dim ok As Boolean
+                If videosave.svrecordtype = "RealTime" Then
+                    vcx.CaptureAudio = videosave.svrecordaudio AndAlso vcx.AudioDeviceIndex >= 0
+                    ok = vcx.StartCapture()
+                Else
+                    ok = vcx.StartSingleFrameCapture(videosave.svframerate)
+                End If
+                If Not ok Then Throw New IO.IOException("capture did not start")
+                videosave.svactive = True
+                videosave.svcaptured = 0
+                videosave.svkeeprecordinguntil = 0
+                If videosave.svtimelimitactive AndAlso videosave.svtimelimit > 0 Then
+                    TimerTimeLimit.Interval = videosave.svtimelimit * 1000
+                    TimerTimeLimit.AutoReset = False
+                    TimerTimeLimit.Start()
+                End If
+                UpdateServerLog = "Start " & videosave.svrecordtype & " Video Save " & fvcx(fvcxnr).camName & " to " & f
+            Catch ex As Exception
+                If debugactive Then logger.write("video save start error " & ex.Message)
+                WarningServerLog = "Video Save " & fvcx(fvcxnr).camName & " to " & f & " failed: " & ex.Message
+                videosave.active = False
+            End Try
+        Else
+            TimerTimeLimit.Stop()
+            ' Cleared first, so dovideosave adds nothing to a file that is closing.
+            Dim wasrecording As Boolean = videosave.svactive
+            videosave.svactive = False
+            videosave.svkeeprecordinguntil = 0
+            videosave.active = False
+            If wasrecording Then
+                Try
+                    If videosave.svrecordtype = "RealTime" Then
+                        vcx.StopCapture()
+                    Else
+                        vcx.StopSingleFrameCapture()
+                    End If
+                Catch ex As Exception
+                    If debugactive Then logger.write("video save stop error " & ex.Message)
+                End Try
+                UpdateServerLog = "Stop Video Save " & fvcx(fvcxnr).camName & " " & vcx.CaptureFileName
+            End If
+        End If
     End Sub
 
     Public Sub TimerTimeLimit_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles TimerTimeLimit.Elapsed
@@ -118,34 +122,34 @@ Public Class VideoSaver
     End Sub
 
     ''' <summary>
-    ''' Single-frame modes: SingleFrameMotion adds the current picture when level reaches the
+    ''' Single-frame modes: SingleFrameMotion adds the camera's current picture, once, when level reaches the
     ''' trigger (the auto level with svautotrigger) and keeps adding at most two a second for
     ''' svkeeprecording seconds after; SingleFrameWeb adds one per call.
     ''' </summary>
     Public Sub dovideosave(ByVal level As Integer, ByVal autolevel As Integer)
-        SyncLock Me
-            If Not videosave.svactive Or videosave.svrecordtype = "RealTime" Then Exit Sub
-            If videosave.svrecordtype = "SingleFrameMotion" Then
-                Dim trigger As Integer = If(videosave.svautotrigger, autolevel, videosave.svmotiontrigger)
-                If level >= trigger Then
-                    videosave.svkeeprecordinguntil = Environment.TickCount + videosave.svkeeprecording * 1000
-                ElseIf Environment.TickCount > videosave.svkeeprecordinguntil OrElse Environment.TickCount < lastframetick + 500 Then
-                    Exit Sub
-                End If
+        If Not videosave.svactive Or videosave.svrecordtype = "RealTime" Then Exit Sub
+        Dim img As Image = fvcx(fvcxnr).getCurrentImage
+        If img Is Nothing Then Exit Sub
+        If videosave.svrecordtype = "SingleFrameMotion" Then
+            ' The level stays until the next measurement, so each picture is added once only.
+            If img Is lastimage Then Exit Sub
+            Dim trigger As Integer = If(videosave.svautotrigger, autolevel, videosave.svmotiontrigger)
+            If level >= trigger Then
+                videosave.svkeeprecordinguntil = Environment.TickCount + videosave.svkeeprecording * 1000
+            ElseIf Environment.TickCount > videosave.svkeeprecordinguntil OrElse Environment.TickCount < lastframetick + 500 Then
+                Exit Sub
             End If
-            Try
-                Dim img As Image = Nothing
-                If videosave.svstorecaption Then
-                    img = fvcx(fvcxnr).Overlay.DoOverlay(fvcx(fvcxnr).getCurrentImage, fvcx(fvcxnr).CaptionInfo_property, True)
-                End If
-                If fvcx(fvcxnr).vcx.CaptureSingleFrame(img) Then
-                    videosave.svcaptured += 1
-                    lastframetick = Environment.TickCount
-                End If
-            Catch ex As Exception
-                If debugactive Then logger.write("dovideosave error " & ex.Message)
-            End Try
-        End SyncLock
+        End If
+        Try
+            lastimage = img
+            If videosave.svstorecaption Then img = fvcx(fvcxnr).Overlay.DoOverlay(img, fvcx(fvcxnr).CaptionInfo_property, True)
+            If fvcx(fvcxnr).vcx.CaptureSingleFrame(img) Then
+                videosave.svcaptured += 1
+                lastframetick = Environment.TickCount
+            End If
+        Catch ex As Exception
+            If debugactive Then logger.write("dovideosave error " & ex.Message)
+        End Try
     End Sub
 End Class
 End Namespace
