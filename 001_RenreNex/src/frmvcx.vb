@@ -1944,6 +1944,8 @@ Partial Public Class frmvcx
             lsthread.Name = "localsaverwork 1"
             lsthread.Start()
         End If
+        ' "Record Single Frame on Web Access" adds this picture to the video.
+        If caller = "web" AndAlso Not videosaver Is Nothing AndAlso videosave.svrecordtype = "SingleFrameWeb" Then videosaver.dovideosave(0, 0)
     End Function
     ''' <summary>
     ''' Same as above, but at the stored size. If the store is not ready it returns an empty array,
@@ -1976,6 +1978,8 @@ Partial Public Class frmvcx
             lsthread.Name = "localsaverwork 2"
             lsthread.Start()
         End If
+        ' "Record Single Frame on Web Access" adds this picture to the video.
+        If caller = "web" AndAlso Not videosaver Is Nothing AndAlso videosave.svrecordtype = "SingleFrameWeb" Then videosaver.dovideosave(0, 0)
     End Function
 
     ''' <summary>
