@@ -21,7 +21,7 @@ Partial Public Class Selection
     End Sub
     Private Declare Function FlashWindow Lib "user32" (ByVal hwnd As Integer, ByVal bInvert As Integer) As Integer
     Public Sub init()
-        configdir = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Mibera System Engineering\RenreNex"
+        configdir = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "/Mibera System Engineering/RenreNex"
         System.Windows.Forms.Application.EnableVisualStyles()
 
         ' Without the folder, ConfigFolder is empty and the removal question and checkbox are
