@@ -31,6 +31,8 @@ Partial Public Class Overlay
                 WarningServerLog = "Caption File " & CaptionInfo.Text & " not found"
             Else
                 Dim d2 As New IO.FileInfo(CaptionInfo.Text)
+                ' FileInfo reads the times on first use: read them now, so dp keeps this time.
+                d2.Refresh()
                 Try
                     If dp Is Nothing OrElse d2.LastWriteTime.ToLongTimeString <> dp.LastWriteTime.ToLongTimeString Then
                         dn = read_file(CaptionInfo.Text)
