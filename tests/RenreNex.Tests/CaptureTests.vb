@@ -5,6 +5,7 @@ Public Class CaptureTests
 
     Private root As String = IO.Path.Combine(IO.Path.GetTempPath(), "capture-" & Guid.NewGuid.ToString("N"))
     Private cam As Global.RenreNex.frmvcx
+    Private smtp As Net.Sockets.TcpListener
 
     Public Sub New()
         TestSetup.BehindTheChecks()
@@ -74,6 +75,7 @@ Public Class CaptureTests
         ls.motion.MotionIgnoreFirst = 0
         cam.localsave_property = ls
         WaitFor(Function() cam.localsavelastloc = root & "/saved/current.jpg")
+        Assert.True(IO.File.Exists(root & "/saved/current.jpg"))
         ls.LocalSaveTimeFile = True
         cam.localsave_property = ls
         WaitFor(Function() cam.localsavelastloc <> root & "/saved/current.jpg")
@@ -85,10 +87,8 @@ Public Class CaptureTests
         End Using
     End Sub
 
-    ''' <summary>Local save with motion detection at a fixed trigger; returns the folder's pictures after a few seconds.</summary>
-    Private Function MotionPictures(ByVal ParamArray colours() As Color) As String()
-        Frames(colours)
-        CameraOn()
+    ''' <summary>Local save with motion detection at a fixed trigger on a camera that is on.</summary>
+    Private Sub MotionSave()
         Dim ls As Global.RenreNex.frmvcx.localsavestruc = cam.localsave_property
         ls.active = True
         ls.saveinterval = 1
@@ -100,6 +100,12 @@ Public Class CaptureTests
         ls.motion.MotionIgnoreFirst = 0
         ls.motion.motionbeep = True
         cam.localsave_property = ls
+    End Sub
+
+    Private Function MotionPictures(ByVal ParamArray colours() As Color) As String()
+        Frames(colours)
+        CameraOn()
+        MotionSave()
         WaitFor(Function() IO.Directory.GetFiles(root & "/saved").Length > 0, 5)
         Return IO.Directory.GetFiles(root & "/saved")
     End Function
@@ -116,7 +122,85 @@ Public Class CaptureTests
         Assert.Empty(MotionPictures(Color.Red, Color.Red))
     End Sub
 
+    <Fact>
+    Public Sub MotionEmailReachesTheMailServer()
+        Dim mail As New Text.StringBuilder
+        Dim port As Integer = SmtpListener(mail)
+        globals.config.UserName = "Owner"
+        globals.config.Email = "owner@example.com"
+        Frames(Color.Red, Color.Blue)
+        CameraOn()
+        Dim pm As New Global.RenreNex.frmPicturemail(cam.getCamNr, "Local Save")
+        pm.TextBoxSmtpServer.Text = "127.0.0.1:" & port
+        pm.TextBoxMotionEmail.Text = "watch@example.com"
+        pm.CheckBoxMotionEmail.Checked = True
+        pm.CheckBoxEmailPicture.Checked = True
+        pm.TextBoxEmailHours.Text = "0"
+        pm.Show()
+        pm.ValidateChildren()
+        pm.ButtonEmailTest.PerformClick()
+        Assert.Contains("Subject: RenreNex Test Email", MailText(mail))
+        pm.ButtonSave.PerformClick()
+        MotionSave()
+        WaitFor(Function() MailText(mail).Contains("motion detection"), 10)
+        Dim text As String = MailText(mail)
+        Assert.Contains("Subject: Test Camera-1 motion detection", text)
+        Assert.Contains("content-id: <apicture>", text.Substring(text.IndexOf("motion detection")).ToLower)
+    End Sub
+
+    Private Shared Function MailText(ByVal mail As Text.StringBuilder) As String
+        SyncLock mail
+            Return mail.ToString
+        End SyncLock
+    End Function
+
+    ''' <summary>An SMTP listener on 127.0.0.1 that takes up to five mails; their text lands in mail.</summary>
+    Private Function SmtpListener(ByVal mail As Text.StringBuilder) As Integer
+        smtp = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        smtp.Start()
+        Dim l As Net.Sockets.TcpListener = smtp
+        Dim t As New Threading.Thread(
+            Sub()
+                Try
+                    For n As Integer = 1 To 5
+                        Using c As Net.Sockets.TcpClient = l.AcceptTcpClient(), s As IO.Stream = c.GetStream()
+                            s.ReadTimeout = 10000
+                            Dim r As New IO.StreamReader(s)
+                            Dim w As New IO.StreamWriter(s) With {.AutoFlush = True, .NewLine = vbCrLf}
+                            Dim indata As Boolean = False
+                            w.WriteLine("220 localhost")
+                            Do
+                                Dim line As String = r.ReadLine()
+                                If line Is Nothing Then Exit Do
+                                If indata And line = "." Then
+                                    indata = False
+                                    w.WriteLine("250 OK")
+                                ElseIf indata Then
+                                    SyncLock mail
+                                        mail.AppendLine(line)
+                                    End SyncLock
+                                ElseIf line.StartsWith("DATA") Then
+                                    indata = True
+                                    w.WriteLine("354 go on")
+                                ElseIf line.StartsWith("QUIT") Then
+                                    w.WriteLine("221 bye")
+                                    Exit Do
+                                Else
+                                    w.WriteLine("250 OK")
+                                End If
+                            Loop
+                        End Using
+                    Next
+                Catch ex As Exception
+                End Try
+            End Sub)
+        t.IsBackground = True
+        t.Start()
+        Return CType(smtp.LocalEndpoint, Net.IPEndPoint).Port
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        If smtp IsNot Nothing Then smtp.Stop()
         If cam IsNot Nothing Then
             cam.halt()
             globals.fvcx(globals.configured(0).fvcxnr) = Nothing

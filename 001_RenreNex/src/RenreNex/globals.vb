@@ -444,8 +444,10 @@ Public Module globals
         lr.ContentId = "icon"
         If bodyhtml > "" Then av.LinkedResources.Add(lr)
 
-        ' Exactly one alternate view is added. With an HTML body the plain-text view is not sent.
+        ' With an HTML body the plain-text view goes first and the HTML view with its pictures
+        ' follows; Mono sends a lone view without its linked pictures.
         If bodyhtml > "" Then
+            msg.AlternateViews.Add(avplain)
             msg.AlternateViews.Add(av)
         Else
             msg.AlternateViews.Add(avplain)
