@@ -148,6 +148,98 @@ Public Class CaptureTests
         Assert.Contains("content-id: <apicture>", text.Substring(text.IndexOf("motion detection")).ToLower)
     End Sub
 
+    <Fact>
+    Public Sub WebVideoCameraShowsFramesFromItsURL()
+        Dim http As New Net.HttpListener
+        Dim port As Integer = FreePort()
+        http.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        http.Start()
+        Dim t As New Threading.Thread(
+            Sub()
+                Try
+                    For n As Integer = 1 To 20
+                        Dim ctx As Net.HttpListenerContext = http.GetContext()
+                        Using b As New Bitmap(200, 100), ms As New IO.MemoryStream
+                            b.Save(ms, Imaging.ImageFormat.Jpeg)
+                            ctx.Response.ContentType = "image/jpeg"
+                            ctx.Response.OutputStream.Write(ms.ToArray, 0, CInt(ms.Length))
+                        End Using
+                        ctx.Response.Close()
+                    Next
+                Catch ex As Exception
+                End Try
+            End Sub)
+        t.IsBackground = True
+        t.Start()
+        Try
+            WebVideoCameraOn("http://127.0.0.1:" & port & "/image.jpg")
+            WaitFor(Function() cam.cam_property.camrunning)
+            Assert.True(cam.cam_property.active)
+            Assert.Equal(320, cam.getCurrentImage.Width)
+        Finally
+            http.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>A Web Video camera added in frmAddFvcx, its URL tested and saved in frmWebVideoURL, switched on.</summary>
+    Private Sub WebVideoCameraOn(ByVal url As String)
+        globals.tfvcx = New Global.RenreNex.frmvcx
+        globals.maxcams = licenser.check_cam_licenses()
+        main.init_capture_devices()
+        globals.myinitdone = True
+        Dim add As New Global.RenreNex.frmAddFvcx
+        add.ListBoxDevices.SelectedItem = "Web Video"
+        add.addDevice()
+        cam = globals.fvcx(globals.configured(0).fvcxnr)
+        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        WaitFor(Function() CBool(initdone.GetValue(cam)))
+        Dim wv As New frmWebVideoURL(cam.getCamNr)
+        wv.Show()
+        wv.TextBoxURL.Text = url
+        wv.ButtonTest.PerformClick()
+        Assert.Equal(200, wv.PictureBoxTest.Image.Width)
+        wv.ButtonSave.PerformClick()
+        Assert.Equal(url, cam.cam_property.camurl)
+        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
+        c.active = True
+        cam.cam_property = c
+    End Sub
+
+    <Fact>
+    Public Sub VideoServerLogsItsClient()
+        Frames(Color.Red, Color.Blue)
+        CameraOn()
+        Dim vs As Global.RenreNex.frmvcx.vserverstruc = cam.vserver_property
+        vs.vport = CStr(FreePort())
+        vs.vaudiodevice = 0
+        vs.vaudiochannel = 0
+        vs.vprofile = "Motion JPEG stream"
+        vs.active = True
+        cam.vserver_property = vs
+        Assert.True(cam.vserver_property.vserverrunning)
+        Using c As New Net.Sockets.TcpClient("127.0.0.1", CInt(vs.vport))
+            Dim s As IO.Stream = c.GetStream()
+            Dim get_() As Byte = Text.Encoding.ASCII.GetBytes("GET / HTTP/1.0" & vbCrLf & vbCrLf)
+            s.Write(get_, 0, get_.Length)
+            Dim head(99) As Byte
+            Dim ar As IAsyncResult = s.BeginRead(head, 0, head.Length, Nothing, Nothing)
+            WaitFor(Function() ar.IsCompleted, 5)
+            s.EndRead(ar)
+            Assert.StartsWith("HTTP/1.0 200 OK", Text.Encoding.ASCII.GetString(head))
+            WaitFor(Function() FormGlobals.ServerLog.Text.Contains("Client 127.0.0.1 requested videostream"), 5)
+        End Using
+        WaitFor(Function() FormGlobals.ServerLog.Text.Contains("Client 127.0.0.1 ended videostream"), 5)
+        Assert.Contains("Client 127.0.0.1 requested videostream Test Camera-1: 1 client active", FormGlobals.ServerLog.Text)
+        Assert.Contains("Client 127.0.0.1 ended videostream Test Camera-1: video server idle", FormGlobals.ServerLog.Text)
+    End Sub
+
+    Private Shared Function FreePort() As Integer
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        FreePort = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+    End Function
+
     Private Shared Function MailText(ByVal mail As Text.StringBuilder) As String
         SyncLock mail
             Return mail.ToString
