@@ -2598,7 +2598,7 @@ Partial Public Class frmvcx
     ''' present; otherwise standard texts are built. A failed send switches off local save's e-mail
     ''' for that case.
     ''' </summary>
-    Public Function motionemail_send(ByVal filename As String, ByVal motion As motionstruc, ByVal motiondetected As Boolean, Optional ByVal subj As String = "", Optional ByVal msg As String = "") As Boolean
+    Public Function motionemail_send(ByVal filename As String, ByRef motion As motionstruc, ByVal motiondetected As Boolean, Optional ByVal subj As String = "", Optional ByVal msg As String = "") As Boolean
         Static emailin As Boolean
         ' A second call while an e-mail is being sent returns at once.
         If emailin Then Exit Function
