@@ -7,11 +7,17 @@ bin=tests/RenreNex.Tests/bin/Debug/net48
 runner=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 xml=$(mktemp)
 set +e
+# A private FTP server for the FTP tests: vsftpd on 127.0.0.1, user renrenex with a folder of its own.
+id renrenex >/dev/null 2>&1 || useradd -M -d / -s /bin/sh renrenex; echo renrenex:ftp-test | chpasswd
+export FTP_TEST_PORT=$((20000 + $$ % 20000)) FTP_TEST_DIR=$(mktemp -d) && mkdir "$FTP_TEST_DIR/cam" && chown -R renrenex "$FTP_TEST_DIR"
+printf '%s\n' listen=YES listen_address=127.0.0.1 listen_port=$FTP_TEST_PORT local_enable=YES write_enable=YES local_umask=022 local_root="$FTP_TEST_DIR" userlist_enable=NO seccomp_sandbox=NO pam_service_name=vsftpd secure_chroot_dir=/ > "$FTP_TEST_DIR.conf"
+vsftpd "$FTP_TEST_DIR.conf" & ftpd=$!
 # The config folder (Mono: /usr/share/<Company>) gets a private empty tmpfs for the run.
 cfg="/usr/share/Mibera System Engineering"
 mkdir -p "$cfg"
 (cd $bin && timeout 1200 unshare -m sh -c 'mount -t tmpfs none "$0" && exec xvfb-run -a mono "$@"' "$cfg" "$runner" RenreNex.Tests.dll -noshadow -parallel none -xml "$xml" "$@")
 rc=$?
+kill $ftpd
 set -e
 passed=$(grep -o 'passed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
 failed=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)

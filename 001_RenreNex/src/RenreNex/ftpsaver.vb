@@ -215,6 +215,7 @@ Partial Friend Class ftpworker
 
     Public Sub New(ByVal host As String, ByVal user As String, ByVal password As String, ByVal dir As String, ByVal file As String, ByVal port As Integer, ByVal quality As Integer, ByVal camnr As Integer, ByVal testonly As Boolean)
         ftphost = host : ftpuser = user : ftppassword = password : ftpdir = dir : ftpfile = file : ftpport = port : picturequality = quality : fvcxnr = camnr : test = testonly
+        AddHandler UploadOneFrame, AddressOf fvcx(camnr).UploadOneFrame
     End Sub
 
     Public Sub setpicture(ByVal picture() As Byte)
