@@ -17,7 +17,7 @@ cfg="/usr/share/Mibera System Engineering"
 mkdir -p "$cfg"
 (cd $bin && timeout 1200 unshare -m sh -c 'mount -t tmpfs none "$0" && exec xvfb-run -a mono "$@"' "$cfg" "$runner" RenreNex.Tests.dll -noshadow -parallel none -xml "$xml" "$@")
 rc=$?
-kill $ftpd
+kill $ftpd; rm -rf "$FTP_TEST_DIR" "$FTP_TEST_DIR.conf"
 set -e
 passed=$(grep -o 'passed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
 failed=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
