@@ -75,4 +75,13 @@ Public Class FtpTests
         cam.ftp_property = ftp
         Assert.Empty(IO.Directory.GetFiles(root, "*.tmp"))
     End Sub
+
+    <Fact>
+    Public Sub TestUploadReportsTheServersMessageForAWrongPassword()
+        startcam()
+        ' What Test Configuration starts after its checks (frmCamForm.10.vb ButtonFTPTest_Click).
+        Dim fw As New ftpworker("127.0.0.1", "renrenex", "wrong", "cam", "test.jpg", port, 80, 0, True)
+        fw.upload()
+        Assert.Contains("as renrenex on port " & port & " failed, Error 530 Login incorrect.", FormGlobals.ServerLog.Text)
+    End Sub
 End Class
