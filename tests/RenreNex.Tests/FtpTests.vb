@@ -5,6 +5,7 @@ Imports RenreNex.RenreNex
 ''' folder FTP_TEST_DIR with a sub-folder cam).
 ''' </summary>
 Public Class FtpTests
+    Implements IDisposable
     Shared ReadOnly port As Integer = CInt(Environment.GetEnvironmentVariable("FTP_TEST_PORT"))
     Shared ReadOnly root As String = Environment.GetEnvironmentVariable("FTP_TEST_DIR") & "/cam/"
 
@@ -14,8 +15,9 @@ Public Class FtpTests
     End Sub
 
     ''' <summary>Camera 0 on a stand-in device folder of two small jpgs, switched on.</summary>
-    Private Shared Function startcam() As Global.RenreNex.frmvcx
-        Dim devices As String = IO.Path.Combine(IO.Path.GetTempPath, "ftptests-" & Process.GetCurrentProcess.Id)
+    Private devices As String = IO.Path.Combine(IO.Path.GetTempPath, "ftptests-" & Guid.NewGuid.ToString("N"))
+
+    Private Function startcam() As Global.RenreNex.frmvcx
         IO.Directory.CreateDirectory(devices & "/cam")
         For Each c As Color In {Color.Red, Color.Blue}
             Using b As New Bitmap(32, 24)
@@ -83,5 +85,12 @@ Public Class FtpTests
         Dim fw As New ftpworker("127.0.0.1", "renrenex", "wrong", "cam", "test.jpg", port, 80, 0, True)
         fw.upload()
         Assert.Contains("as renrenex on port " & port & " failed, Error 530 Login incorrect.", FormGlobals.ServerLog.Text)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If globals.fvcx(0) IsNot Nothing Then globals.fvcx(0).halt()
+        globals.fvcx(0) = Nothing
+        Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", Nothing)
+        IO.Directory.Delete(devices, True)
     End Sub
 End Class
