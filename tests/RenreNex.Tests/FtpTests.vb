@@ -14,9 +14,9 @@ Public Class FtpTests
         FormGlobals.ServerLog = New MyRichtextAutoScroll() ' the main window's messages pane
     End Sub
 
-    ''' <summary>Camera 0 on a stand-in device folder of two small jpgs, switched on.</summary>
     Private devices As String = IO.Path.Combine(IO.Path.GetTempPath, "ftptests-" & Guid.NewGuid.ToString("N"))
 
+    ''' <summary>Camera 0 on a stand-in device folder of two small jpgs, switched on.</summary>
     Private Function startcam() As Global.RenreNex.frmvcx
         IO.Directory.CreateDirectory(devices & "/cam")
         For Each c As Color In {Color.Red, Color.Blue}
