@@ -566,7 +566,7 @@ Module utils
         Dim runkey As String = startpath & "RenreNex.exe"
         Dim currentkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
         'get software in current_user\microsoft\windows\currentversion
-        startupkey = currentkey.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+        startupkey = currentkey.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
         If activate Then
             ' This is a per-user Run entry, so no administrator rights are needed. An existing
             ' value is replaced.

@@ -1,0 +1,130 @@
+Imports RenreNex.RenreNex
+
+Public Class MainWindowTests
+    Public Sub New()
+        TestSetup.BehindTheChecks()
+    End Sub
+
+    ' What doit runs after the start's checks, up to the main window.
+    Private Function StartBehindTheChecks() As Global.RenreNex.frmMain
+        If globals.tfvcx Is Nothing Then globals.tfvcx = New Global.RenreNex.frmvcx
+        If globals.Hooks Is Nothing Then globals.Hooks = New clsHooks()
+        ' Closing an earlier main window of this process set abort.
+        globals.abort = False
+        main.init_config()
+        main.read_config()
+        Dim splash As Threading.Thread = Nothing
+        If Not globals.config.StartHidden Then
+            splash = New Threading.Thread(AddressOf main.runSplash)
+            splash.Start()
+        End If
+        globals.maxcams = licenser.check_cam_licenses()
+        utils.set_debug()
+        ' doit logs and passes over a failing scan.
+        For Each scan As Action In New Action() {AddressOf main.init_audio_devices, AddressOf main.init_capture_devices, AddressOf main.init_tp_devices}
+            Try
+                scan()
+            Catch ex As Exception
+            End Try
+        Next
+        main.set_config(globals.StartupAutoStart)
+        globals.FormMain = New Global.RenreNex.frmMain
+        globals.FormMain.Show()
+        If splash IsNot Nothing Then splash.Abort()
+        Return globals.FormMain
+    End Function
+
+    ' Lets the message loop run until done() or the seconds are over.
+    Private Function PumpUntil(ByVal seconds As Double, ByVal done As Func(Of Boolean)) As Boolean
+        Dim t As Date = Now
+        Do While (Now - t).TotalSeconds < seconds
+            If done() Then Return True
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return done()
+    End Function
+
+    ' A button as a person reaches it: its tab is selected first.
+    Private Sub Click(ByVal b As Button)
+        Dim c As Control = b
+        Do While c IsNot Nothing
+            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+            c = c.Parent
+        Loop
+        b.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub MainWindowOpensAndRunsItsTimer()
+        Dim f = StartBehindTheChecks()
+        SyncLock globals.ServerLogQueue
+            globals.ServerLogQueue.Enqueue("queued while running")
+        End SyncLock
+        ' The once-a-second timer moves queued lines into the server messages pane.
+        Dim moved = PumpUntil(5, Function() FormGlobals.ServerLog.Text.Contains("queued while running"))
+        Dim shown = f.Visible
+        f.Close()
+        Assert.True(shown)
+        Assert.True(moved)
+    End Sub
+
+    <Fact>
+    Public Sub HideSwitchFromTheCommandLineTakesEffect()
+        If Command().Contains("hide.xml") Then
+            ' The second run: "hide" is on its command line.
+            Dim f = StartBehindTheChecks()
+            PumpUntil(1, Function() False)
+            Dim shown = f.Visible
+            f.Close()
+            Assert.True(globals.config.StartHidden)
+            Assert.False(shown)
+            Return
+        End If
+        ' Runs this test again in a new process whose command line holds the switch.
+        Dim xml = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"), "hide.xml")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(xml))
+        Dim p As New Process
+        p.StartInfo.FileName = Process.GetCurrentProcess().MainModule.FileName
+        p.StartInfo.Arguments = """" & Environment.GetCommandLineArgs()(0) & """ RenreNex.Tests.dll -noshadow -method RenreNex.Tests.MainWindowTests.HideSwitchFromTheCommandLineTakesEffect -xml """ & xml & """"
+        p.StartInfo.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
+        p.StartInfo.UseShellExecute = False
+        p.Start()
+        If Not p.WaitForExit(120000) Then p.Kill()
+        Assert.Contains("passed=""1""", IO.File.ReadAllText(xml))
+    End Sub
+
+    <Fact>
+    Public Sub CommandsTabSaveIsReadBackBySetConfig()
+        Dim f = StartBehindTheChecks()
+        Click(f.ButtonNew)
+        f.TextBoxCommandName.Text = "Lamp"
+        f.TextBoxCommandAddress.Text = "127.0.0.1"
+        f.TextBoxCommand.Text = "echo"
+        f.TextBoxParameter.Text = "on"
+        f.rbCommandText.Checked = True
+        Click(f.ButtonSaveCommand)
+        Click(f.ButtonSaveCommandPage)
+        f.Close()
+        globals.CurrentCommands(0) = New globals.CommandEntry
+        main.init_config()
+        main.read_config()
+        main.set_config(False)
+        Assert.Equal("Lamp", globals.CurrentCommands(0).name)
+        Assert.Equal("echo", globals.CurrentCommands(0).command)
+        Assert.Equal("Text", globals.CurrentCommands(0).show)
+    End Sub
+
+    <Fact>
+    Public Sub AutostartWritesAndRemovesTheRunValue()
+        Dim f = StartBehindTheChecks()
+        Dim run = "Software\Microsoft\Windows\CurrentVersion\Run"
+        f.CheckBoxRunOnStartUp.Checked = True
+        Dim written = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(run).GetValue("RenreNex")
+        f.CheckBoxRunOnStartUp.Checked = False
+        Dim removed = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(run).GetValue("RenreNex")
+        f.Close()
+        Assert.Equal(FormGlobals.startpath & "RenreNex.exe", written)
+        Assert.Null(removed)
+    End Sub
+End Class
