@@ -1413,6 +1413,7 @@ Partial Public Class frmvcx
                     Else
                         videosaver = New VideoSaver(camnr)
                         videosaver.videosave_property = videosave
+                        videosave = videosaver.videosave_property
                     End If
                 Else
                     ' The saver gets the inactive settings first so it can finish. Its final state
@@ -1943,6 +1944,8 @@ Partial Public Class frmvcx
             lsthread.Name = "localsaverwork 1"
             lsthread.Start()
         End If
+        ' "Record Single Frame on Web Access" adds this picture to the video.
+        If caller = "web" AndAlso Not videosaver Is Nothing AndAlso videosave.svrecordtype = "SingleFrameWeb" Then videosaver.dovideosave(0, 0)
     End Function
     ''' <summary>
     ''' Same as above, but at the stored size. If the store is not ready it returns an empty array,
@@ -1975,6 +1978,8 @@ Partial Public Class frmvcx
             lsthread.Name = "localsaverwork 2"
             lsthread.Start()
         End If
+        ' "Record Single Frame on Web Access" adds this picture to the video.
+        If caller = "web" AndAlso Not videosaver Is Nothing AndAlso videosave.svrecordtype = "SingleFrameWeb" Then videosaver.dovideosave(0, 0)
     End Function
 
     ''' <summary>
@@ -2593,7 +2598,7 @@ Partial Public Class frmvcx
     ''' present; otherwise standard texts are built. A failed send switches off local save's e-mail
     ''' for that case.
     ''' </summary>
-    Public Function motionemail_send(ByVal filename As String, ByVal motion As motionstruc, ByVal motiondetected As Boolean, Optional ByVal subj As String = "", Optional ByVal msg As String = "") As Boolean
+    Public Function motionemail_send(ByVal filename As String, ByRef motion As motionstruc, ByVal motiondetected As Boolean, Optional ByVal subj As String = "", Optional ByVal msg As String = "") As Boolean
         Static emailin As Boolean
         ' A second call while an e-mail is being sent returns at once.
         If emailin Then Exit Function
