@@ -30,7 +30,11 @@ Public Class MainWindowTests
         main.set_config(globals.StartupAutoStart)
         globals.FormMain = New Global.RenreNex.frmMain
         globals.FormMain.Show()
-        If splash IsNot Nothing Then splash.Abort()
+        ' As doit leaves it once its message loop ends: no splash screen on a stopped thread.
+        If splash IsNot Nothing Then
+            splash.Abort()
+            FormGlobals.MySplashScreen = Nothing
+        End If
         Return globals.FormMain
     End Function
 
