@@ -12,14 +12,19 @@ id renrenex >/dev/null 2>&1 || useradd -M -d / -s /bin/sh renrenex; echo renrene
 export FTP_TEST_PORT=$((20000 + $$ % 20000)) FTP_TEST_DIR=$(mktemp -d) && mkdir "$FTP_TEST_DIR/cam" && chown -R renrenex "$FTP_TEST_DIR"
 printf '%s\n' listen=YES listen_address=127.0.0.1 listen_port=$FTP_TEST_PORT local_enable=YES write_enable=YES local_umask=022 local_root="$FTP_TEST_DIR" userlist_enable=NO seccomp_sandbox=NO pam_service_name=vsftpd secure_chroot_dir=/ > "$FTP_TEST_DIR.conf"
 vsftpd "$FTP_TEST_DIR.conf" & ftpd=$!
-# The config folder (Mono: /usr/share/<Company>) gets a private empty tmpfs for the run.
-cfg="/usr/share/Mibera System Engineering"
-mkdir -p "$cfg"
-(cd $bin && timeout 1200 unshare -m sh -c 'mount -t tmpfs none "$0" && exec xvfb-run -a mono "$@"' "$cfg" "$runner" RenreNex.Tests.dll -noshadow -parallel none -xml "$xml" "$@")
-rc=$?
+# The config folders (Mono: /usr/share/<Company>; in the runner's app domain Mono's own) get a
+# private empty tmpfs for the run.
+cfg="/usr/share/Mibera System Engineering" cfg2="/usr/share/Mono development team"
+mkdir -p "$cfg" "$cfg2"
+# Each test class runs in a process of its own, as the program's state is global.
+rc=0 passed=0 failed=0
+for f in tests/RenreNex.Tests/*Tests.vb; do
+  c=$(basename "$f" .vb)
+  (cd $bin && timeout 600 unshare -m sh -c 'mount -t tmpfs none "$0" && mount -t tmpfs none "$1" && shift && exec xvfb-run -a mono "$@"' "$cfg" "$cfg2" "$runner" RenreNex.Tests.dll -noshadow -parallel none -class "RenreNex.Tests.$c" -xml "$xml" "$@") || rc=1
+  p=$(grep -o 'passed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9) f=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
+  passed=$((passed + ${p:-0})) failed=$((failed + ${f:-0}))
+  : > "$xml"
+done
 kill $ftpd; rm -rf "$FTP_TEST_DIR" "$FTP_TEST_DIR.conf"
-set -e
-passed=$(grep -o 'passed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
-failed=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
-echo "${passed:-0} passed, ${failed:-0} failed"
+echo "$passed passed, $failed failed"
 exit $rc
