@@ -1,0 +1,38 @@
+Imports RenreNex.RenreNex
+
+Public Class CamFormTests
+    Private root As String = IO.Path.Combine(IO.Path.GetTempPath(), "camform-" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        TestSetup.BehindTheChecks()
+        IO.Directory.CreateDirectory(root & "/Test Camera")
+        Using b As New Bitmap(320, 240)
+            b.Save(root & "/Test Camera/0.png", Imaging.ImageFormat.Png)
+        End Using
+        Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", root)
+        FormGlobals.ServerLog = New MyRichtextAutoScroll(New GroupBox, New Size(400, 300), BorderStyle.None, True, RichTextBoxScrollBars.Vertical, DockStyle.Fill, True, 200)
+    End Sub
+
+    <Fact>
+    Public Sub CameraFormOpensForAnAddedCamera()
+        globals.tfvcx = New Global.RenreNex.frmvcx
+        globals.tfvcx.SetAudioDevices()
+        globals.Hooks = New clsHooks()
+        globals.maxcams = licenser.check_cam_licenses()
+        main.init_capture_devices()
+        globals.myinitdone = True
+        globals.started = True
+        Dim add As New Global.RenreNex.frmAddFvcx
+        add.ListBoxDevices.SelectedItem = "Test Camera-1"
+        add.addDevice()
+        Dim f As New Global.RenreNex.frmCamForm(globals.configured(0).device, globals.configured(0).fvcxnr)
+        f.Show()
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
+        Assert.True(f.Visible)
+        ' the capture control moves into the form's live view while it is open
+        Assert.False(globals.fvcx(f.fvcxnr).Controls.Contains(globals.fvcx(f.fvcxnr).vcx))
+    End Sub
+End Class
