@@ -13,8 +13,8 @@ Public Class CamFormTests
         FormGlobals.ServerLog = New MyRichtextAutoScroll(New GroupBox, New Size(400, 300), BorderStyle.None, True, RichTextBoxScrollBars.Vertical, DockStyle.Fill, True, 200)
     End Sub
 
-    <Fact>
-    Public Sub CameraFormOpensForAnAddedCamera()
+    ' Adds the test camera as the camera list's add button does.
+    Private Sub AddCamera()
         globals.tfvcx = New Global.RenreNex.frmvcx
         globals.tfvcx.SetAudioDevices()
         globals.Hooks = New clsHooks()
@@ -25,14 +25,39 @@ Public Class CamFormTests
         Dim add As New Global.RenreNex.frmAddFvcx
         add.ListBoxDevices.SelectedItem = "Test Camera-1"
         add.addDevice()
-        Dim f As New Global.RenreNex.frmCamForm(globals.configured(0).device, globals.configured(0).fvcxnr)
-        f.Show()
+    End Sub
+
+    ' Lets the message loop run a bounded while.
+    Private Sub Pump()
         For i As Integer = 1 To 20
             Application.DoEvents()
             Threading.Thread.Sleep(50)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub CameraFormOpensForAnAddedCamera()
+        AddCamera()
+        Dim f As New Global.RenreNex.frmCamForm(globals.configured(0).device, globals.configured(0).fvcxnr)
+        f.Show()
+        Pump()
         Assert.True(f.Visible)
         ' the capture control moves into the form's live view while it is open
         Assert.False(globals.fvcx(f.fvcxnr).Controls.Contains(globals.fvcx(f.fvcxnr).vcx))
+    End Sub
+
+    <Fact>
+    Public Sub VideoServerOptionsAndMailSettingsOpen()
+        AddCamera()
+        Dim nr As Integer = globals.configured(0).fvcxnr
+        ' As the camera form's video server options and e-mail settings buttons open them.
+        Dim vs As New Global.RenreNex.frmVSOptions(nr)
+        vs.Show()
+        Dim mail As New Global.RenreNex.frmPicturemail(nr, "FTP")
+        mail.Show()
+        mail.BringToFront()
+        Pump()
+        Assert.True(vs.Visible)
+        Assert.True(mail.Visible)
     End Sub
 End Class
