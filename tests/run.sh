@@ -23,6 +23,7 @@ for f in tests/RenreNex.Tests/*Tests.vb; do
   (cd $bin && timeout 600 unshare -m sh -c 'mount -t tmpfs none "$0" && mount -t tmpfs none "$1" && shift && exec xvfb-run -a mono "$@"' "$cfg" "$cfg2" "$runner" RenreNex.Tests.dll -noshadow -parallel none -class "RenreNex.Tests.$c" -xml "$xml" "$@") || rc=1
   p=$(grep -o 'passed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9) f=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
   passed=$((passed + ${p:-0})) failed=$((failed + ${f:-0}))
+  [ -n "$p" ] || { echo "$c: no results"; failed=$((failed + 1)) rc=1; }
   : > "$xml"
 done
 kill $ftpd; rm -rf "$FTP_TEST_DIR" "$FTP_TEST_DIR.conf"
