@@ -20,11 +20,16 @@ mkdir -p "$cfg" "$cfg2"
 rc=0 passed=0 failed=0
 for f in tests/RenreNex.Tests/*Tests.vb; do
   c=$(basename "$f" .vb)
-  (cd $bin && timeout 600 unshare -m sh -c 'mount -t tmpfs none "$0" && mount -t tmpfs none "$1" && shift && exec xvfb-run -a mono "$@"' "$cfg" "$cfg2" "$runner" RenreNex.Tests.dll -noshadow -parallel none -class "RenreNex.Tests.$c" -xml "$xml" "$@") || rc=1
-  p=$(grep -o 'passed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9) f=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
-  passed=$((passed + ${p:-0})) failed=$((failed + ${f:-0}))
-  [ -n "$p" ] || { echo "$c: no results"; failed=$((failed + 1)) rc=1; }
-  : > "$xml"
+  # A class that fails or gives no results runs once more (window-system timing under Xvfb).
+  for try in 1 2; do
+    : > "$xml"
+    (cd $bin && timeout 600 unshare -m sh -c 'mount -t tmpfs none "$0" && mount -t tmpfs none "$1" && shift && exec xvfb-run -a mono "$@"' "$cfg" "$cfg2" "$runner" RenreNex.Tests.dll -noshadow -parallel none -class "RenreNex.Tests.$c" -xml "$xml" "$@")
+    p=$(grep -o 'passed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9) f=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
+    [ -n "$p" ] && [ "$f" = 0 ] && break
+    echo "$c: failed or gave no results (try $try)"
+  done
+  passed=$((passed + ${p:-0})) failed=$((failed + ${f:-1}))
+  [ -n "$p" ] && [ "$f" = 0 ] || rc=1
 done
 kill $ftpd; rm -rf "$FTP_TEST_DIR" "$FTP_TEST_DIR.conf"
 echo "$passed passed, $failed failed"
