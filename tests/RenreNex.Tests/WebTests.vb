@@ -136,11 +136,12 @@ Public Class WebTests
     ''' reached through Invoke).</summary>
     Private Function AskPumping(ByVal path As String, Optional ByVal headers As String = "", Optional ByVal method As String = "GET", Optional ByVal body As String = "") As String
         Dim t As Task(Of String) = Task.Run(Function() Ask(path, headers, method, body))
-        Dim until As Date = Now.AddSeconds(15)
+        Dim until As Date = Now.AddSeconds(30)
         Do While Not t.IsCompleted AndAlso Now < until
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop
+        If Not t.IsCompleted Then Throw New TimeoutException(path)
         Return t.Result
     End Function
 
