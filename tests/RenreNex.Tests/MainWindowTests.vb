@@ -32,7 +32,11 @@ Public Class MainWindowTests
         globals.FormMain.Show()
         ' As doit leaves it once its message loop ends: no splash screen on a stopped thread.
         If splash IsNot Nothing Then
-            splash.Abort()
+            ' The expired version's splash waits for its OK; a person presses it.
+            PumpUntil(10, Function() FormGlobals.MySplashScreen IsNot Nothing AndAlso FormGlobals.MySplashScreen.IsHandleCreated)
+            Dim s = FormGlobals.MySplashScreen
+            If s IsNot Nothing Then s.Invoke(New MethodInvoker(AddressOf s.ButtonOK.PerformClick))
+            If Not splash.Join(5000) Then splash.Abort()
             FormGlobals.MySplashScreen = Nothing
         End If
         Return globals.FormMain
