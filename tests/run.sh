@@ -23,7 +23,7 @@ for f in tests/RenreNex.Tests/*Tests.vb; do
   # A class that fails or gives no results runs once more (window-system timing under Xvfb).
   for try in 1 2; do
     : > "$xml"
-    (cd $bin && timeout 600 unshare -m sh -c 'mount -t tmpfs none "$0" && mount -t tmpfs none "$1" && shift && exec xvfb-run -a mono "$@"' "$cfg" "$cfg2" "$runner" RenreNex.Tests.dll -noshadow -parallel none -class "RenreNex.Tests.$c" -xml "$xml" "$@")
+    (cd $bin && timeout 180 unshare -m sh -c 'mount -t tmpfs none "$0" && mount -t tmpfs none "$1" && shift && exec xvfb-run -a mono "$@"' "$cfg" "$cfg2" "$runner" RenreNex.Tests.dll -noshadow -parallel none -class "RenreNex.Tests.$c" -xml "$xml" "$@")
     p=$(grep -o 'passed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9) f=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
     [ -n "$p" ] && [ "$f" = 0 ] && break
     echo "$c: failed or gave no results (try $try)"
