@@ -286,6 +286,20 @@ Public Class WebTests
     End Sub
 
     <Fact>
+    Public Sub BareConnectionLeavesTheServerAnswering()
+        globals.config.LogFile = IO.Path.Combine(data, "access.log")
+        globals.config.LogFileActive = True
+        IO.File.WriteAllText(IO.Path.Combine(data, "a.txt"), "still here")
+        StartServer()
+        Ask("/a.txt")
+        ' connects and leaves without a request
+        Using c As New TcpClient("127.0.0.1", port)
+        End Using
+        Threading.Thread.Sleep(1000)
+        Assert.Equal("still here", BodyOf(Ask("/a.txt")))
+    End Sub
+
+    <Fact>
     Public Sub CurrentJpgIsTheCamerasFrameAtTheAskedSize()
         CameraOn()
         StartServer()

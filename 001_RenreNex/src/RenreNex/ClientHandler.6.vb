@@ -15,6 +15,8 @@ Partial Public Class ClientHandler
         client_status = starting
         camnr = -1
         user = ""
+        request = ""
+        orequest = ""
         myVbCrLf = New Char() {Chr(13), Chr(10)}
         status = New String() {"inactive", "starting", "started", "request received", "sending content", "data sent", "stopping", "stopped", "aborted"}
         ' the moves has_move looks for, as mover takes them: left-5, up2-10, home-1, pos-10,20
