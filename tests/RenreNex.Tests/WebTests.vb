@@ -220,6 +220,24 @@ Public Class WebTests
     End Sub
 
     <Fact>
+    Public Sub WebLoginsWithAudioFeedbackLeaveTheServerUp()
+        globals.config.ChatEnabled = True
+        globals.config.AudioFeedback = True
+        globals.myinitdone = True
+        Dim chat As New Global.RenreNex.frmChat
+        StartServer()
+        AskPumping("/chat-login-ann")
+        ' a sound plays at most every half second
+        Threading.Thread.Sleep(600)
+        AskPumping("/chat-login-bob")
+        Threading.Thread.Sleep(1000)
+        Assert.Contains(":ann:bob:", BodyOf(AskPumping("/chat-getusers.html")))
+        ' without a sound card Mono's player loops until it is stopped
+        Global.RenreNex.frmChat.playerlogin.Stop()
+        chat.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ConfiguredCommandAnswersWithItsOutput()
         globals.config.Commands = New String() {"'Echo','echo','/bin/echo','from the command','Text'"}
         main.set_config(False)
