@@ -238,6 +238,21 @@ Public Class WebTests
     End Sub
 
     <Fact>
+    Public Sub ChatLineIsInTheChatLogWithinSixSeconds()
+        globals.config.ChatEnabled = True
+        globals.config.ChatLog = True
+        Dim chat As New Global.RenreNex.frmChat
+        StartServer()
+        AskPumping("/chat-msg-bob-hello%20log")
+        Dim file As String = utils.configdir() & "/chatlog.txt"
+        WaitFor(Function() New IO.FileInfo(file).Length > 0, 6)
+        Using r As New IO.StreamReader(New IO.FileStream(file, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+            Assert.Contains("bob: hello log", r.ReadToEnd())
+        End Using
+        chat.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ConfiguredCommandAnswersWithItsOutput()
         globals.config.Commands = New String() {"'Echo','echo','/bin/echo','from the command','Text'"}
         main.set_config(False)

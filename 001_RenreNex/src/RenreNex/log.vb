@@ -29,6 +29,15 @@ Public Class log
     End Property
 
     Public Sub flush()
+        ' writes the lines the writer holds to the file
+        Try
+            If opened AndAlso Not isTrace Then
+                SyncLock writer
+                    writer.Flush()
+                End SyncLock
+            End If
+        Catch
+        End Try
     End Sub
     Dim d As String
     Dim flushmode As Boolean
