@@ -4,6 +4,8 @@ set -e
 cd "$(dirname "$0")/.."
 dotnet build RenreNex.slnx -nologo -v q -clp:ErrorsOnly
 bin=tests/RenreNex.Tests/bin/Debug/net48
+# php-cgi for the .php pages with cgi.force_redirect off (php/renrenex.ini), as the README gives it
+export PHP_INI_SCAN_DIR=:$PWD/php
 runner=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 xml=$(mktemp)
 set +e

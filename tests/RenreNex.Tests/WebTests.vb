@@ -185,6 +185,17 @@ Public Class WebTests
     End Sub
 
     <Fact>
+    Public Sub PhpPageComesBackAsItsOutput()
+        ' as doit finds php-cgi on this system; tests/run.sh gives it php/renrenex.ini
+        globals.webphpsupport = True
+        IO.File.WriteAllText(IO.Path.Combine(data, "sum.php"), "<?php echo 2+3; ?>")
+        StartServer()
+        Dim answer As String = Ask("/sum.php")
+        Assert.Equal("200", StatusOf(answer))
+        Assert.Equal("5", BodyOf(answer))
+    End Sub
+
+    <Fact>
     Public Sub MissingPageGives404()
         StartServer()
         Dim answer As String = Ask("/nothing-here.html")
