@@ -185,6 +185,17 @@ Public Class WebTests
     End Sub
 
     <Fact>
+    Public Sub PhpPageComesBackAsItsOutput()
+        ' as doit finds php-cgi on this system; tests/run.sh gives it php/renrenex.ini
+        globals.webphpsupport = True
+        IO.File.WriteAllText(IO.Path.Combine(data, "sum.php"), "<?php echo 2+3; ?>")
+        StartServer()
+        Dim answer As String = Ask("/sum.php")
+        Assert.Equal("200", StatusOf(answer))
+        Assert.Equal("5", BodyOf(answer))
+    End Sub
+
+    <Fact>
     Public Sub MissingPageGives404()
         StartServer()
         Dim answer As String = Ask("/nothing-here.html")
@@ -216,6 +227,39 @@ Public Class WebTests
         Assert.Equal("msg done", BodyOf(AskPumping("/chat-msg-bob-hello%20there")))
         Assert.Contains("bob: hello there", Global.RenreNex.frmChat.getChatText())
         Assert.Contains("bob: hello there", BodyOf(AskPumping("/chat-get.html")))
+        chat.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub WebLoginsWithAudioFeedbackLeaveTheServerUp()
+        globals.config.ChatEnabled = True
+        globals.config.AudioFeedback = True
+        globals.myinitdone = True
+        Dim chat As New Global.RenreNex.frmChat
+        StartServer()
+        AskPumping("/chat-login-ann")
+        ' a sound plays at most every half second
+        Threading.Thread.Sleep(600)
+        AskPumping("/chat-login-bob")
+        Threading.Thread.Sleep(1000)
+        Assert.Contains(":ann:bob:", BodyOf(AskPumping("/chat-getusers.html")))
+        ' without a sound card Mono's player loops until it is stopped
+        Global.RenreNex.frmChat.playerlogin.Stop()
+        chat.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ChatLineIsInTheChatLogWithinSixSeconds()
+        globals.config.ChatEnabled = True
+        globals.config.ChatLog = True
+        Dim chat As New Global.RenreNex.frmChat
+        StartServer()
+        AskPumping("/chat-msg-bob-hello%20log")
+        Dim file As String = utils.configdir() & "/chatlog.txt"
+        WaitFor(Function() New IO.FileInfo(file).Length > 0, 6)
+        Using r As New IO.StreamReader(New IO.FileStream(file, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+            Assert.Contains("bob: hello log", r.ReadToEnd())
+        End Using
         chat.Dispose()
     End Sub
 
@@ -283,6 +327,20 @@ Public Class WebTests
         Assert.StartsWith("127.0.0.1 ", lines(0))
         Assert.Contains("""GET /missing.gif HTTP/1.1"" 404 ", lines(0))
         Assert.EndsWith("""http://127.0.0.1/from"" ""tester""", lines(0))
+    End Sub
+
+    <Fact>
+    Public Sub BareConnectionLeavesTheServerAnswering()
+        globals.config.LogFile = IO.Path.Combine(data, "access.log")
+        globals.config.LogFileActive = True
+        IO.File.WriteAllText(IO.Path.Combine(data, "a.txt"), "still here")
+        StartServer()
+        Ask("/a.txt")
+        ' connects and leaves without a request
+        Using c As New TcpClient("127.0.0.1", port)
+        End Using
+        Threading.Thread.Sleep(1000)
+        Assert.Equal("still here", BodyOf(Ask("/a.txt")))
     End Sub
 
     <Fact>
