@@ -579,7 +579,7 @@ Partial Public Class frmCamForm
 
     Private Sub PictureBoxSent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBoxSent.Click
         If globals.serverrunning Then
-            System.Diagnostics.Process.Start(globals.config_property.RenreNexURL)
+            OpenUrlOrFolder(globals.config_property.RenreNexURL)
         Else
             myMsgBox("This will start a browser to look at your pages" & vbCrLf & "once the webserver is on.", MsgBoxStyle.Information, "Start Browser")
 

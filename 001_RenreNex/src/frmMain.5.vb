@@ -353,11 +353,11 @@ Partial Public Class frmMain
 
 
     Private Sub LinkLabelProgramDir_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelProgramDir.LinkClicked
-        System.Diagnostics.Process.Start(startpath)
+        OpenUrlOrFolder(startpath)
     End Sub
 
     Private Sub LinkLabelConfigDir_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelConfigDir.LinkClicked
-        System.Diagnostics.Process.Start(configdir)
+        OpenUrlOrFolder(configdir)
     End Sub
 
     Private Sub ButtonRemoveCam_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonRemoveCam.Click

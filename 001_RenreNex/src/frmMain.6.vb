@@ -228,16 +228,16 @@ Partial Public Class frmMain
     End Sub
     Private Sub ButtonTestServer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonTestServer.Click
         Try
-            Process.Start(config.RenreNexURL)
+            OpenUrlOrFolder(config.RenreNexURL)
         Catch ex As Exception
         End Try
 
     End Sub
     Private Sub ButtonTestPicture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonTestPicture.Click
-        Process.Start(config.WebCamPic)
+        OpenUrlOrFolder(config.WebCamPic)
     End Sub
     Private Sub ButtonTestCam_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonTestCam.Click
-        Process.Start(config.WebCamPage)
+        OpenUrlOrFolder(config.WebCamPage)
     End Sub
     Private Sub TextBoxHost_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxHost.TextChanged
         If Not initdone Then Return

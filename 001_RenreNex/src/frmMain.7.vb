@@ -270,7 +270,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ButtonProxyTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonProxyTest.Click
-        Process.Start(TextBoxProxyURL.Text)
+        OpenUrlOrFolder(TextBoxProxyURL.Text)
     End Sub
 #End Region
 

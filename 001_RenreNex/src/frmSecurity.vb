@@ -82,7 +82,7 @@ Public Class frmSecurity
 
     Private Sub PictureBox1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PictureBox1.Click
 
-        System.Diagnostics.Process.Start(globals.config.RenreNexURL & "/server-admin?Status")
+        OpenUrlOrFolder(globals.config.RenreNexURL & "/server-admin?Status")
     End Sub
 
 End Class

@@ -146,7 +146,7 @@ Public Class frmSplashScreen
             "?owner=" & HttpUtility.UrlEncode(licenser.holder) & _
             "&license=" & licenser.key
         ' A URL passed here opens in the user's default browser.
-        System.Diagnostics.Process.Start(strURL)
+        OpenUrlOrFolder(strURL)
         Me.Close()
 
     End Sub

@@ -245,7 +245,7 @@ Public Class license
             Me.Close()
         Else
             If validating_entries(True) Then
-                Process.Start("http://www.softwareshop.example/buySoftware")
+                OpenUrlOrFolder("http://www.softwareshop.example/buySoftware")
             End If
         End If
     End Sub

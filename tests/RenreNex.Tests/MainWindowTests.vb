@@ -135,4 +135,24 @@ Public Class MainWindowTests
         Assert.Equal(FormGlobals.startpath & "RenreNex.exe", written)
         Assert.Null(removed)
     End Sub
+
+    <Fact>
+    Public Sub ProxyTestOpensItsAddressWithTheSystemsOpener()
+        ' A stand-in xdg-open on PATH that records its argument.
+        Dim bin = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(bin)
+        IO.File.WriteAllText(bin & "/xdg-open", "#!/bin/sh" & vbLf & "echo ""$1"" > """ & bin & "/opened""" & vbLf)
+        Process.Start("chmod", "+x """ & bin & "/xdg-open""").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim f = StartBehindTheChecks()
+        Click(f.ButtonProxyNew)
+        f.TextBoxProxyURL.Text = "http://127.0.0.1:8080/current.jpg?size=2&x=1"
+        Click(f.ButtonProxyTest)
+        Dim opened = PumpUntil(10, Function() IO.File.Exists(bin & "/opened"))
+        Dim shown = f.Visible
+        f.Close()
+        Assert.True(opened)
+        Assert.Equal("http://127.0.0.1:8080/current.jpg?size=2&x=1", IO.File.ReadAllText(bin & "/opened").TrimEnd())
+        Assert.True(shown)
+    End Sub
 End Class

@@ -533,7 +533,7 @@ Public Module licenser
                         Try
                             Dim target As Uri = Nothing
                             If Uri.TryCreate(ss(0), UriKind.Absolute, target) AndAlso (target.Scheme = Uri.UriSchemeHttp OrElse target.Scheme = Uri.UriSchemeHttps) Then
-                                Process.Start(target.AbsoluteUri)
+                                OpenUrlOrFolder(target.AbsoluteUri)
                             Else
                                 If debugactive Then logger.write("msg error: not a web address " + ss(0))
                                 myMsgBox("I was not able to show " & ss(0), MsgBoxStyle.Information, "Error showing URL")

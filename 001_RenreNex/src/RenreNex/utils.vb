@@ -670,6 +670,17 @@ Module utils
         controlrectangle = Nothing
         centerrectangle = Nothing
     End Sub
+    ''' <summary>
+    ''' Opens a web address or a folder with the system's handler. Mono starts no handler for
+    ''' them and throws, so there xdg-open is asked.
+    ''' </summary>
+    Public Sub OpenUrlOrFolder(ByVal target As String)
+        Try
+            Process.Start(target)
+        Catch ex As System.ComponentModel.Win32Exception
+            Process.Start("xdg-open", """" & target & """")
+        End Try
+    End Sub
     Public Function myMsgBox(ByVal prompt As Object, Optional ByVal buttons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal title As Object = Nothing) As Integer
         If Not runsAsService Then
             Return MsgBox(prompt, buttons, title)
