@@ -166,7 +166,11 @@ Partial Public Class frmMain
         ' A hidden form means it was sent to the tray, so it is shown again and the chat window
         ' with it.
         If Not Me.Visible Then
+            ' Mono raises Resize while the form is still minimized when it is shown; tray() must
+            ' not hide it again then.
+            RemoveHandler Me.Resize, AddressOf tray
             Me.Visible = True
+            AddHandler Me.Resize, AddressOf tray
             Me.WindowState = FormWindowState.Normal
 
             If chat IsNot Nothing Then

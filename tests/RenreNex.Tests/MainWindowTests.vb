@@ -155,4 +155,27 @@ Public Class MainWindowTests
         Assert.Equal("http://127.0.0.1:8080/current.jpg?size=2&x=1", IO.File.ReadAllText(bin & "/opened").TrimEnd())
         Assert.True(shown)
     End Sub
+
+    <Fact>
+    Public Sub OneTrayClickRestoresTheWindow()
+        ' Minimizing needs a window manager.
+        Dim wm = Process.Start("openbox")
+        Try
+            Dim f = StartBehindTheChecks()
+            f.CheckBoxTray.Checked = True
+            Dim hidden = PumpUntil(10, Function()
+                                           f.WindowState = FormWindowState.Minimized
+                                           Return Not f.Visible
+                                       End Function)
+            ' NotifyIcon raises Click as the tray icon is clicked.
+            GetType(NotifyIcon).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.NotifyIcon1, New Object() {EventArgs.Empty})
+            PumpUntil(2, Function() False)
+            Dim restored = f.Visible AndAlso f.WindowState = FormWindowState.Normal
+            f.Close()
+            Assert.True(hidden)
+            Assert.True(restored)
+        Finally
+            wm.Kill()
+        End Try
+    End Sub
 End Class
