@@ -529,18 +529,15 @@ Partial Public Class frmvcx
     Private Sub DevInit()
         If globals.debugactive Then globals.logger.write(camName() & " DevInit")
         PictureMemory.setCamNr(camnr)
-        Application.DoEvents()
         refreshvideosizes(True)
         Overlay = New Overlay
         If globals.debugactive Then globals.logger.write(camName() & " DevInit zoomer")
         zoomer = New ImageZoomer(camnr)
-        Application.DoEvents()
         If globals.debugactive Then globals.logger.write(camName() & " DevInit mover")
         mover = New mover(camnr, globals.debugactive)
         mover.invertleftright = ptz.invertleftright
         mover.invertupdown = ptz.invertupdown
         If globals.debugactive Then globals.logger.write(camName() & " DevInit set configured values")
-        Application.DoEvents()
         set_read_values()
         If globals.debugactive Then globals.logger.write(camName() & " DevInit done")
         DevInitThread.Priority = Threading.ThreadPriority.Normal

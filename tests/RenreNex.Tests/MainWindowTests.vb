@@ -178,4 +178,20 @@ Public Class MainWindowTests
             wm.Kill()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub MessagesPaneShowsTheNewestLine()
+        Dim f = StartBehindTheChecks()
+        SyncLock globals.ServerLogQueue
+            For i As Integer = 1 To 30
+                globals.ServerLogQueue.Enqueue("message " & i)
+            Next
+        End SyncLock
+        Dim pane = FormGlobals.ServerLog
+        Dim moved = PumpUntil(5, Function() pane.Text.Contains("message 30"))
+        Dim y = pane.GetPositionFromCharIndex(pane.TextLength - 1).Y
+        f.Close()
+        Assert.True(moved)
+        Assert.InRange(y, 0, pane.ClientSize.Height - 1)
+    End Sub
 End Class

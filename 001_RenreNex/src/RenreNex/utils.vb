@@ -289,6 +289,13 @@ Module utils
             Else
                 If debugactive Then logger.write("control scrolldown Can't set info (Err: " & Marshal.GetLastWin32Error() & ")")
             End If
+            ' Where no scroll bar moved (an X window under Mono, whose text boxes also ignore
+            ' WM_VSCROLL), the text box is scrolled to its end by the framework.
+            Dim box As TextBoxBase = TryCast(control, TextBoxBase)
+            If box IsNot Nothing AndAlso GetScrollPos(control.Handle, SBS_VERT) = 0 Then
+                box.Select(box.TextLength, 0)
+                box.ScrollToCaret()
+            End If
 
         Catch ex As Exception
             If debugactive Then logger.write("error control scrolldown " & ex.Message)
