@@ -18,19 +18,10 @@ Partial Public Class frmMain
         Dim i As Integer
 
         Dim mysel As ListView.SelectedIndexCollection = Me.ListViewDevices.SelectedIndices
-        Dim p As Integer
-        Dim pp As Integer
         Dim mycam As String
         Dim myitem As String
-        myitem = ListViewDevices.SelectedItems(0).ToString
-        ' Takes the text between the braces of the item's ToString as the window title, e.g.
-        ' "ListViewItem: {Cam A}" gives p=15, pp=20 and "Cam A". Without braces pp is -1 and the
-        ' full text is kept.
-        p = myitem.IndexOf("{") + 1
-        pp = myitem.IndexOf("}")
-        If pp > p Then
-            myitem = myitem.Substring(p, pp - p)
-        End If
+        ' The item's text is the window title.
+        myitem = ListViewDevices.SelectedItems(0).Text
         i = mysel(0)
         mycam = configured(i).device
         ' The selected row is resolved again to the first slot from 0 to 10 whose device matches,

@@ -194,4 +194,33 @@ Public Class MainWindowTests
         Assert.True(moved)
         Assert.InRange(y, 0, pane.ClientSize.Height - 1)
     End Sub
+
+    <Fact>
+    Public Sub LiveViewTitleIsTheCamerasName()
+        Dim devices = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(devices & "/Door")
+        Using b As New Bitmap(320, 240)
+            b.Save(devices & "/Door/0.png", Imaging.ImageFormat.Png)
+        End Using
+        Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", devices)
+        Dim f = StartBehindTheChecks()
+        Dim add As New Global.RenreNex.frmAddFvcx
+        add.ListBoxDevices.SelectedItem = "Door-1"
+        add.addDevice()
+        Dim cam = globals.fvcx(globals.configured(0).fvcxnr)
+        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        PumpUntil(20, Function() CBool(initdone.GetValue(cam)))
+        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
+        c.active = True
+        c.framerates = 5
+        cam.cam_property = c
+        ' The main window's timer lists and selects the camera; a double click on it opens the
+        ' live view.
+        f.TabControl.SelectedTab = f.DevicesPage
+        PumpUntil(10, Function() f.ListViewDevices.SelectedItems.Count > 0)
+        f.liveview_popup()
+        Dim title = cam.Text
+        f.Close()
+        Assert.Equal("Door-1", title)
+    End Sub
 End Class
