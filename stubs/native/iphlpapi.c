@@ -92,7 +92,8 @@ static int compare(const void *a, const void *b)
 }
 
 /* Fills table (a DWORD count, then the rows) when *size bytes hold it; otherwise writes the size
-   needed into *size and answers ERROR_INSUFFICIENT_BUFFER. */
+   needed, with room for 64 more rows that may open before the caller's next call, into *size and
+   answers ERROR_INSUFFICIENT_BUFFER. */
 unsigned int GetTcpTable(void *table, unsigned int *size, int order)
 {
     row_t *rows = NULL;
@@ -106,7 +107,7 @@ unsigned int GetTcpTable(void *table, unsigned int *size, int order)
     read_table("/proc/net/tcp6", 1, &rows, &n, &cap);
     needed = sizeof(unsigned int) + n * sizeof(row_t);
     if (table == NULL || *size < needed) {
-        *size = (unsigned int)needed;
+        *size = (unsigned int)(needed + 64 * sizeof(row_t));
         free(rows);
         return ERROR_INSUFFICIENT_BUFFER;
     }

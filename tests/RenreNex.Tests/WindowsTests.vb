@@ -26,6 +26,38 @@ Public Class WindowsTests
     End Sub
 
     <Fact>
+    Public Sub PortCheckHoldsWhileConnectionsOpen()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        Dim results As New List(Of Integer)
+        Dim opening As Boolean = True
+        ' A failed read shows a message box that waits for a click, so the check runs apart.
+        Dim checker As New Threading.Thread(Sub()
+                                                Do While opening
+                                                    results.Add(systeminfo.GetPortStatus(port))
+                                                Loop
+                                            End Sub)
+        checker.IsBackground = True
+        checker.Start()
+        ' Rows that open between GetTcpTable's size call and its fill call.
+        Dim more As New List(Of Net.Sockets.TcpListener)
+        For i As Integer = 1 To 300
+            more.Add(New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0))
+            more(more.Count - 1).Start()
+            Threading.Thread.Sleep(1)
+        Next
+        opening = False
+        Dim ended = checker.Join(10000)
+        For Each l In more
+            l.Stop()
+        Next
+        listener.Stop()
+        Assert.True(ended)
+        Assert.All(results, Sub(r) Assert.Equal(1, r))
+    End Sub
+
+    <Fact>
     Public Sub StatusDialogSurvivesLosingFocus()
         Dim deactivated As Boolean = False
         Using status As New Global.RenreNex.RenreNex.Forms.Status()
