@@ -135,4 +135,92 @@ Public Class MainWindowTests
         Assert.Equal(FormGlobals.startpath & "RenreNex.exe", written)
         Assert.Null(removed)
     End Sub
+
+    <Fact>
+    Public Sub ProxyTestOpensItsAddressWithTheSystemsOpener()
+        ' A stand-in xdg-open on PATH that records its argument.
+        Dim bin = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(bin)
+        IO.File.WriteAllText(bin & "/xdg-open", "#!/bin/sh" & vbLf & "echo ""$1"" > """ & bin & "/opened""" & vbLf)
+        Process.Start("chmod", "+x """ & bin & "/xdg-open""").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim f = StartBehindTheChecks()
+        Click(f.ButtonProxyNew)
+        f.TextBoxProxyURL.Text = "http://127.0.0.1:8080/current.jpg?size=2&x=1"
+        Click(f.ButtonProxyTest)
+        Dim opened = PumpUntil(10, Function() IO.File.Exists(bin & "/opened"))
+        Dim shown = f.Visible
+        f.Close()
+        Assert.True(opened)
+        Assert.Equal("http://127.0.0.1:8080/current.jpg?size=2&x=1", IO.File.ReadAllText(bin & "/opened").TrimEnd())
+        Assert.True(shown)
+    End Sub
+
+    <Fact>
+    Public Sub OneTrayClickRestoresTheWindow()
+        ' Minimizing needs a window manager.
+        Dim wm = Process.Start("openbox")
+        Try
+            Dim f = StartBehindTheChecks()
+            f.CheckBoxTray.Checked = True
+            Dim hidden = PumpUntil(10, Function()
+                                           f.WindowState = FormWindowState.Minimized
+                                           Return Not f.Visible
+                                       End Function)
+            ' NotifyIcon raises Click as the tray icon is clicked.
+            GetType(NotifyIcon).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.NotifyIcon1, New Object() {EventArgs.Empty})
+            PumpUntil(2, Function() False)
+            Dim restored = f.Visible AndAlso f.WindowState = FormWindowState.Normal
+            f.Close()
+            Assert.True(hidden)
+            Assert.True(restored)
+        Finally
+            wm.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MessagesPaneShowsTheNewestLine()
+        Dim f = StartBehindTheChecks()
+        SyncLock globals.ServerLogQueue
+            For i As Integer = 1 To 30
+                globals.ServerLogQueue.Enqueue("message " & i)
+            Next
+        End SyncLock
+        Dim pane = FormGlobals.ServerLog
+        Dim moved = PumpUntil(5, Function() pane.Text.Contains("message 30"))
+        Dim y = pane.GetPositionFromCharIndex(pane.TextLength - 1).Y
+        f.Close()
+        Assert.True(moved)
+        Assert.InRange(y, 0, pane.ClientSize.Height - 1)
+    End Sub
+
+    <Fact>
+    Public Sub LiveViewTitleIsTheCamerasName()
+        Dim devices = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(devices & "/Door")
+        Using b As New Bitmap(320, 240)
+            b.Save(devices & "/Door/0.png", Imaging.ImageFormat.Png)
+        End Using
+        Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", devices)
+        Dim f = StartBehindTheChecks()
+        Dim add As New Global.RenreNex.frmAddFvcx
+        add.ListBoxDevices.SelectedItem = "Door-1"
+        add.addDevice()
+        Dim cam = globals.fvcx(globals.configured(0).fvcxnr)
+        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        PumpUntil(20, Function() CBool(initdone.GetValue(cam)))
+        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
+        c.active = True
+        c.framerates = 5
+        cam.cam_property = c
+        ' The main window's timer lists and selects the camera; a double click on it opens the
+        ' live view.
+        f.TabControl.SelectedTab = f.DevicesPage
+        PumpUntil(10, Function() f.ListViewDevices.SelectedItems.Count > 0)
+        f.liveview_popup()
+        Dim title = cam.Text
+        f.Close()
+        Assert.Equal("Door-1", title)
+    End Sub
 End Class

@@ -289,6 +289,13 @@ Module utils
             Else
                 If debugactive Then logger.write("control scrolldown Can't set info (Err: " & Marshal.GetLastWin32Error() & ")")
             End If
+            ' Where no scroll bar moved (an X window under Mono, whose text boxes also ignore
+            ' WM_VSCROLL), the text box is scrolled to its end by the framework.
+            Dim box As TextBoxBase = TryCast(control, TextBoxBase)
+            If box IsNot Nothing AndAlso GetScrollPos(control.Handle, SBS_VERT) = 0 Then
+                box.Select(box.TextLength, 0)
+                box.ScrollToCaret()
+            End If
 
         Catch ex As Exception
             If debugactive Then logger.write("error control scrolldown " & ex.Message)
@@ -669,6 +676,17 @@ Module utils
         canvasrectangle = Nothing
         controlrectangle = Nothing
         centerrectangle = Nothing
+    End Sub
+    ''' <summary>
+    ''' Opens a web address or a folder with the system's handler. Mono starts no handler for
+    ''' them and throws, so there xdg-open is asked.
+    ''' </summary>
+    Public Sub OpenUrlOrFolder(ByVal target As String)
+        Try
+            Process.Start(target)
+        Catch ex As System.ComponentModel.Win32Exception
+            Process.Start("xdg-open", """" & target & """")
+        End Try
     End Sub
     Public Function myMsgBox(ByVal prompt As Object, Optional ByVal buttons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal title As Object = Nothing) As Integer
         If Not runsAsService Then
