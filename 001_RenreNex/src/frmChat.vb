@@ -439,7 +439,7 @@ Public Class frmChat
 	Public shared Sub Link_Clicked(byval sender as object, byval e as LinkClickedEventArgs) Handles labelchat.LinkClicked
 		Dim target As String = LinkTarget(e.LinkText)
 		If target Is Nothing Then Return
-		Process.Start(target) ' This could have been done in a procedure with a delegate as well but why?
+		OpenUrlOrFolder(target) ' This could have been done in a procedure with a delegate as well but why?
 	End Sub
 
 	Private Shared Function LinkTarget(ByVal linktext As String) As String
