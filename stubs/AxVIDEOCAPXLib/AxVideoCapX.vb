@@ -343,6 +343,8 @@ Namespace AxVIDEOCAPXLib
 
         ''' <summary>Starts the server on that port for up to that many clients: 0 when it listens, else an error number.</summary>
         Public Function StartBroadcast(ByVal port As Integer, ByVal clients As Integer) As Integer
+            ' A running server stays as it is.
+            If listener IsNot Nothing Then Return 0
             Try
                 listener = New Sockets.TcpListener(IPAddress.Loopback, port)
                 listener.Start()

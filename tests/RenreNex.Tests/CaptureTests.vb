@@ -205,8 +205,8 @@ Public Class CaptureTests
         cam.cam_property = c
     End Sub
 
-    <Fact>
-    Public Sub VideoServerLogsItsClient()
+    ''' <summary>The camera's video server on a free port, switched on as the main window's light does it.</summary>
+    Private Function VideoServerOn() As Global.RenreNex.frmvcx.vserverstruc
         Frames(Color.Red, Color.Blue)
         CameraOn()
         Dim vs As Global.RenreNex.frmvcx.vserverstruc = cam.vserver_property
@@ -217,6 +217,12 @@ Public Class CaptureTests
         vs.active = True
         cam.vserver_property = vs
         Assert.True(cam.vserver_property.vserverrunning)
+        Return vs
+    End Function
+
+    <Fact>
+    Public Sub VideoServerLogsItsClient()
+        Dim vs As Global.RenreNex.frmvcx.vserverstruc = VideoServerOn()
         Using c As New Net.Sockets.TcpClient("127.0.0.1", CInt(vs.vport))
             Dim s As IO.Stream = c.GetStream()
             Dim get_() As Byte = Text.Encoding.ASCII.GetBytes("GET / HTTP/1.0" & vbCrLf & vbCrLf)
@@ -231,6 +237,18 @@ Public Class CaptureTests
         WaitFor(Function() FormGlobals.ServerLog.Text.Contains("Client 127.0.0.1 ended videostream"), 5)
         Assert.Contains("Client 127.0.0.1 requested videostream Test Camera-1: 1 client active", FormGlobals.ServerLog.Text)
         Assert.Contains("Client 127.0.0.1 ended videostream Test Camera-1: video server idle", FormGlobals.ServerLog.Text)
+    End Sub
+
+    <Fact>
+    Public Sub VideoServerSwitchedOffNoLongerAnswers()
+        ' the messages pane has its window, as on the main window
+        Assert.NotEqual(IntPtr.Zero, FormGlobals.ServerLog.Handle)
+        Dim port As Integer = CInt(VideoServerOn().vport)
+        Dim vs As Global.RenreNex.frmvcx.vserverstruc = cam.vserver_property
+        vs.active = False
+        cam.vserver_property = vs
+        WaitFor(Function() Not cam.vserver_property.vserverrunning, 5)
+        Assert.Throws(Of Net.Sockets.SocketException)(Sub() Call New Net.Sockets.TcpClient("127.0.0.1", port).Close())
     End Sub
 
     Private Shared Function FreePort() As Integer
