@@ -1,6 +1,8 @@
 ' Stand-in for the VideoCapX capture ActiveX control and the camera behind it; neither exists here.
 ' A capture device is a sub-folder of the folder named by the environment variable
 ' VIDEOCAPX_DEVICES; its frames are the .jpg and .png files in it, in name order, taken in turn.
+' Its sub-folders, if any, are its video inputs; an input named Tuner makes it a TV tuner, whose
+' channels are the Tuner folder's sub-folders named by number.
 Imports System.IO
 Imports System.Net
 Imports System.Drawing.Imaging
@@ -36,7 +38,6 @@ Namespace AxVIDEOCAPXLib
         Public Property VideoSourceURL As String = ""
         Public Property AudioDeviceIndex As Integer = -1
         Public Property AudioInputIndex As Integer = -1
-        Public Property VideoInputIndex As Integer = -1
         Public Property VideoCodecIndex As Integer = -1
         Public Property AudioCodecIndex As Integer = -1
         Public Property VideoCodecQuality As Integer
@@ -71,12 +72,49 @@ Namespace AxVIDEOCAPXLib
         End Sub
 
         Private Shared Function devices() As String()
-            Dim root As String = Environment.GetEnvironmentVariable("VIDEOCAPX_DEVICES")
-            If String.IsNullOrEmpty(root) OrElse Not Directory.Exists(root) Then Return New String() {}
-            Dim d() As String = Directory.GetDirectories(root)
+            Return subfolders(Environment.GetEnvironmentVariable("VIDEOCAPX_DEVICES"))
+        End Function
+
+        ' The sub-folders of that folder in name order, none when it is missing.
+        Private Shared Function subfolders(ByVal folder As String) As String()
+            If String.IsNullOrEmpty(folder) OrElse Not Directory.Exists(folder) Then Return New String() {}
+            Dim d() As String = Directory.GetDirectories(folder)
             Array.Sort(d, StringComparer.Ordinal)
             Return d
         End Function
+
+        Private Function inputs() As String()
+            Dim d() As String = devices()
+            Return If(VideoDeviceIndex >= 0 And VideoDeviceIndex < d.Length, subfolders(d(VideoDeviceIndex)), New String() {})
+        End Function
+
+        ' The selected input's folder (the device's own without inputs); on the tuner, that
+        ' channel's sub-folder where one exists.
+        Private Sub loadframes()
+            Dim folder As String = devices()(VideoDeviceIndex)
+            Dim i() As String = inputs()
+            If VideoInputIndex >= 0 And VideoInputIndex < i.Length Then folder = i(VideoInputIndex)
+            If folder = tuner() AndAlso Directory.Exists(Path.Combine(folder, CStr(tunerchannel))) Then folder = Path.Combine(folder, CStr(tunerchannel))
+            Dim f As New List(Of String)
+            For Each file As String In Directory.GetFiles(folder)
+                Dim ext As String = Path.GetExtension(file).ToLowerInvariant
+                If ext = ".jpg" Or ext = ".png" Then f.Add(file)
+            Next
+            f.Sort(StringComparer.Ordinal)
+            frames = f.ToArray
+        End Sub
+
+        Private _videoinput As Integer = -1
+        ''' <summary>The input whose frames are captured; a connected device switches at once.</summary>
+        Public Property VideoInputIndex As Integer
+            Get
+                Return _videoinput
+            End Get
+            Set(ByVal value As Integer)
+                _videoinput = value
+                If _connected And VideoDeviceIndex >= 0 Then loadframes()
+            End Set
+        End Property
 
         Public Function GetVideoDeviceCount() As Integer
             Return devices().Length
@@ -95,15 +133,8 @@ Namespace AxVIDEOCAPXLib
                     If VideoDeviceIndex = -2 Then
                         frames = New String() {}
                     Else
-                        Dim d() As String = devices()
-                        If VideoDeviceIndex < 0 Or VideoDeviceIndex >= d.Length Then Throw New InvalidOperationException("no such video device")
-                        Dim f As New List(Of String)
-                        For Each file As String In Directory.GetFiles(d(VideoDeviceIndex))
-                            Dim ext As String = Path.GetExtension(file).ToLowerInvariant
-                            If ext = ".jpg" Or ext = ".png" Then f.Add(file)
-                        Next
-                        f.Sort(StringComparer.Ordinal)
-                        frames = f.ToArray
+                        If VideoDeviceIndex < 0 Or VideoDeviceIndex >= devices().Length Then Throw New InvalidOperationException("no such video device")
+                        loadframes()
                     End If
                     frameindex = 0
                     previous = Nothing
@@ -232,8 +263,9 @@ Namespace AxVIDEOCAPXLib
             End SyncLock
         End Sub
 
-        ' One audio device, the silence of the frame folders, with one input; no video inputs or
-        ' codecs; one Windows Media profile, the multipart JPEG stream that the video server sends.
+        ' One audio device, the silence of the frame folders, with one input; the device folder's
+        ' video inputs; no codecs; one Windows Media profile, the multipart JPEG stream that the
+        ' video server sends.
         Public Function GetAudioDeviceCount() As Integer
             Return 1
         End Function
@@ -247,10 +279,11 @@ Namespace AxVIDEOCAPXLib
             Return If(index = 0 And AudioDeviceIndex = 0, "Silence", "")
         End Function
         Public Function GetVideoInputCount() As Integer
-            Return 0
+            Return inputs().Length
         End Function
         Public Function GetVideoInputName(ByVal index As Integer) As String
-            Return ""
+            Dim i() As String = inputs()
+            Return If(index >= 0 And index < i.Length, Path.GetFileName(i(index)), "")
         End Function
         Public Function GetVideoCodecCount() As Integer
             Return 0
@@ -271,17 +304,30 @@ Namespace AxVIDEOCAPXLib
             Return If(index = 0, "Motion JPEG stream", "")
         End Function
 
-        ' This device is not a tuner.
+        ' The tuner: the device's input named Tuner, Nothing on a device that is no tuner. It
+        ' starts on channel 1; a channel with a sub-folder of its number has a signal.
+        Private Function tuner() As String
+            Return Array.Find(inputs(), Function(i) Path.GetFileName(i) = "Tuner")
+        End Function
+        Private tunerchannel As Integer = 1
+
+        ''' <summary>Tunes that channel when it is 0 or more; answers the channel, -1 on a device that is no tuner.</summary>
         Public Function SetTunerChannel(ByVal channel As Integer) As Integer
-            Return -1
+            If tuner() Is Nothing Then Return -1
+            If channel >= 0 Then
+                tunerchannel = channel
+                If _connected Then loadframes()
+            End If
+            Return tunerchannel
         End Function
         Public Function GetTunerSignal() As Integer
-            Return 0
+            Return If(tuner() IsNot Nothing AndAlso Directory.Exists(Path.Combine(tuner(), CStr(tunerchannel))), 1, 0)
         End Function
         Public Sub AutoTune(ByVal channel As Integer)
+            SetTunerChannel(channel)
         End Sub
 
-        ' The driver has no dialogs here.
+        ' The driver has no dialogs here; the tuner's names the channel.
         Public Sub ShowVideoSourceDlg()
         End Sub
         Public Sub ShowVideoFormatDlg()
@@ -291,6 +337,7 @@ Namespace AxVIDEOCAPXLib
         Public Sub ShowAudioCodecDlg()
         End Sub
         Public Sub ShowTunerDlg()
+            MessageBox.Show("TV channel " & tunerchannel, "TV Tuner")
         End Sub
 
         ''' <summary>Uploads the current frame as a JPEG of that quality to the FTP server; False when it fails.</summary>

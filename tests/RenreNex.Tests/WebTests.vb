@@ -55,14 +55,7 @@ Public Class WebTests
     ''' <summary>A camera on the capture stand-in (a device folder of red frames) as frmAddFvcx adds
     ''' it behind the start's checks, switched on.</summary>
     Private Sub CameraOn()
-        Dim device As String = IO.Path.Combine(data, "devices", "Web Camera")
-        IO.Directory.CreateDirectory(device)
-        Using b As New Bitmap(320, 240)
-            Using g As Graphics = Graphics.FromImage(b)
-                g.Clear(Color.Red)
-            End Using
-            b.Save(IO.Path.Combine(device, "0.png"), Imaging.ImageFormat.Png)
-        End Using
+        Frame(IO.Path.Combine(data, "devices", "Web Camera"), Color.Red)
         Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", IO.Path.Combine(data, "devices"))
         globals.tfvcx = New Global.RenreNex.frmvcx
         globals.tfvcx.SetAudioDevices()
@@ -82,6 +75,17 @@ Public Class WebTests
         c.framerates = 5
         cam.cam_property = c
         WaitFor(Function() cam.cam_property.camrunning)
+    End Sub
+
+    ''' <summary>A folder of the capture stand-in holding one frame of that colour.</summary>
+    Private Shared Sub Frame(ByVal folder As String, ByVal colour As Color)
+        IO.Directory.CreateDirectory(folder)
+        Using b As New Bitmap(320, 240)
+            Using g As Graphics = Graphics.FromImage(b)
+                g.Clear(colour)
+            End Using
+            b.Save(IO.Path.Combine(folder, "0.png"), Imaging.ImageFormat.Png)
+        End Using
     End Sub
 
     Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
@@ -314,6 +318,39 @@ Public Class WebTests
                 Assert.Equal(320, p.Width)
             End Using
         Next
+    End Sub
+
+    ''' <summary>The colour amid current.jpg once the camera has grabbed its next frames.</summary>
+    Private Function CurrentColour() As Color
+        WaitFor(Function() False, 1)
+        Using p As Bitmap = Picture(BodyOf(AskPumping("/current.jpg")))
+            Return p.GetPixel(p.Width \ 2, p.Height \ 2)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub VideoInputIsSwitchedFromTheWeb()
+        Dim device As String = IO.Path.Combine(data, "devices", "Web Camera")
+        Frame(IO.Path.Combine(device, "Composite"), Color.Blue)
+        Frame(IO.Path.Combine(device, "S-Video"), Color.Lime)
+        CameraOn()
+        StartServer()
+        Assert.True(CurrentColour().B > 200)
+        Assert.StartsWith("Set Video Input to S-Video", BodyOf(AskPumping("/videoinput=+")))
+        Assert.True(CurrentColour().G > 200)
+    End Sub
+
+    <Fact>
+    Public Sub TunerSeeksTheNextChannelFromTheWeb()
+        ' a tuner input whose own frame is the picture without signal, and channel 4
+        Dim tuner As String = IO.Path.Combine(data, "devices", "Web Camera", "Tuner")
+        Frame(tuner, Color.Gray)
+        Frame(IO.Path.Combine(tuner, "4"), Color.Blue)
+        CameraOn()
+        StartServer()
+        ' the web page's channel-up link
+        Assert.Equal("Set TV channel to  4", BodyOf(AskPumping("/channel=++A")))
+        Assert.True(CurrentColour().B > 200)
     End Sub
 
     <Fact>

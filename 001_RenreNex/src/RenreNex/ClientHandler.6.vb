@@ -77,7 +77,8 @@ Partial Public Class ClientHandler
                 params = orequest.Substring(pos + 1)
                 orequest = orequest.Substring(0, pos)
             End If
-            request = System.Web.HttpUtility.UrlDecode(orequest)
+            ' A path keeps its + (the channel and video input links send it); only %XX is decoded.
+            request = Uri.UnescapeDataString(orequest)
             referer = headervalue("Referer")
             browser = headervalue("User-Agent")
             host = headervalue("Host")
