@@ -264,8 +264,8 @@ Namespace AxVIDEOCAPXLib
         End Sub
 
         ' One audio device, the silence of the frame folders, with one input; the device folder's
-        ' video inputs; no codecs; one Windows Media profile, the multipart JPEG stream that the
-        ' video server sends.
+        ' video inputs; one video codec, the Motion JPEG that the capture writes, and no audio codec;
+        ' one Windows Media profile, the multipart JPEG stream that the video server sends.
         Public Function GetAudioDeviceCount() As Integer
             Return 1
         End Function
@@ -286,10 +286,10 @@ Namespace AxVIDEOCAPXLib
             Return If(index >= 0 And index < i.Length, Path.GetFileName(i(index)), "")
         End Function
         Public Function GetVideoCodecCount() As Integer
-            Return 0
+            Return 1
         End Function
         Public Function GetVideoCodecName(ByVal index As Integer) As String
-            Return ""
+            Return If(index = 0, "Motion JPEG", "")
         End Function
         Public Function GetAudioCodecCount() As Integer
             Return 0
@@ -327,12 +327,13 @@ Namespace AxVIDEOCAPXLib
             SetTunerChannel(channel)
         End Sub
 
-        ' The driver has no dialogs here; the tuner's names the channel.
+        ' The driver has no dialogs here; the codec and tuner ones name the codec or the channel.
         Public Sub ShowVideoSourceDlg()
         End Sub
         Public Sub ShowVideoFormatDlg()
         End Sub
         Public Sub ShowVideoCodecDlg()
+            MessageBox.Show("Video codec: " & GetVideoCodecName(0), "Video Codec")
         End Sub
         Public Sub ShowAudioCodecDlg()
         End Sub

@@ -47,6 +47,21 @@ Public Class CamFormTests
     End Sub
 
     <Fact>
+    Public Sub VideoSaveTabListsTheMotionJpegCodec()
+        AddCamera()
+        Dim f As New Global.RenreNex.frmCamForm(globals.configured(0).device, globals.configured(0).fvcxnr)
+        f.Show()
+        ' the Video Save tab with AVI chosen
+        f.TabControl.SelectedTab = f.VideoSave
+        f.RadioButtonAVI.Checked = True
+        Pump()
+        Assert.Equal(New Object() {"Motion JPEG"}, f.ComboBoxVideoCodec.Items.Cast(Of Object).ToArray)
+        Assert.Equal(0, f.ComboBoxAudioCodec.Items.Count)
+        f.ComboBoxVideoCodec.SelectedIndex = 0
+        Assert.Equal("Motion JPEG", globals.fvcx(f.fvcxnr).videosave_property.svvideocodec)
+    End Sub
+
+    <Fact>
     Public Sub VideoServerOptionsAndMailSettingsOpen()
         AddCamera()
         Dim nr As Integer = globals.configured(0).fvcxnr
