@@ -2153,7 +2153,10 @@ Partial Public Class frmvcx
     ''' </summary>
     Public Sub recordvideo_checksize()
         If vcx.GetCapFileSize() / 1024 > videosave.svsizelimit * 1024 Then
-            videosaver.manage_savevideo(False)
+            ' Ended as the camera form's Stop ends it, so the saver is let go.
+            Dim vs As videosavestruc = videosave_property
+            vs.active = False
+            videosave_property = vs
         End If
     End Sub
 

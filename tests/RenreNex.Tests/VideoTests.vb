@@ -130,11 +130,46 @@ Public Class VideoTests
         vs.svtimelimit = 1
         vs.active = True
         cam.videosave_property = vs
-        WaitFor(Function() Not cam.videosave_property.svactive, 6)
+        WaitFor(Function() cam.videosaver Is Nothing, 6)
         Assert.False(cam.videosave_property.svactive)
         Assert.False(cam.videosave_property.active)
         Dim first As Bitmap = Nothing
         Assert.True(ReadAvi(dir & "/rec.avi", first) > 0)
+    End Sub
+
+    ''' <summary>Recording started as the camera form's Record button starts it, with the name and limits set as its boxes set them.</summary>
+    Private Sub Record(ByVal name As String, ByVal timelimit As Boolean, ByVal sizelimit As Boolean)
+        Dim vs As Global.RenreNex.frmvcx.videosavestruc = cam.videosave_property
+        vs.svfilename = name
+        vs.svtimelimitactive = timelimit
+        vs.svsizelimitactive = sizelimit
+        cam.videosave_property = vs
+        vs = cam.videosave_property
+        vs.active = True
+        cam.videosave_property = vs
+    End Sub
+
+    <Fact>
+    Public Sub SettingsMadeAfterALimitStopHold()
+        StartCamera()
+        Dim vs As Global.RenreNex.frmvcx.videosavestruc = Settings("RealTime")
+        vs.svtimelimit = 1
+        vs.svsizelimit = 0
+        cam.videosave_property = vs
+        ' each limit stop lets go of the recording's saver, as the form's Stop does
+        Record("first", True, False)
+        WaitFor(Function() cam.videosaver Is Nothing, 6)
+        Record("second", False, True)
+        WaitFor(Function() cam.videosaver Is Nothing, 6)
+        Record("third", False, False)
+        WaitFor(Function() False, 2)
+        Assert.True(cam.videosave_property.svactive)
+        vs = cam.videosave_property
+        vs.active = False
+        cam.videosave_property = vs
+        Dim first As Bitmap = Nothing
+        Assert.True(ReadAvi(dir & "/second.avi", first) > 0)
+        Assert.True(ReadAvi(dir & "/third.avi", first) > 5)
     End Sub
 
     <Fact>

@@ -118,7 +118,10 @@ Public Class VideoSaver
 
     Public Sub TimerTimeLimit_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles TimerTimeLimit.Elapsed
         UpdateServerLog = "Video Save " & fvcx(fvcxnr).camName & " reached its time limit"
-        manage_savevideo(False)
+        ' Ended as the camera form's Stop ends it, so the camera lets go of this saver.
+        Dim vs As frmvcx.videosavestruc = fvcx(fvcxnr).videosave_property
+        vs.active = False
+        fvcx(fvcxnr).videosave_property = vs
     End Sub
 
     ''' <summary>
