@@ -13,20 +13,6 @@ Public Class CamFormTests
         FormGlobals.ServerLog = New MyRichtextAutoScroll(New GroupBox, New Size(400, 300), BorderStyle.None, True, RichTextBoxScrollBars.Vertical, DockStyle.Fill, True, 200)
     End Sub
 
-    ' Adds the test camera as the camera list's add button does.
-    Private Sub AddCamera()
-        globals.tfvcx = New Global.RenreNex.frmvcx
-        globals.tfvcx.SetAudioDevices()
-        globals.Hooks = New clsHooks()
-        globals.maxcams = licenser.check_cam_licenses()
-        main.init_capture_devices()
-        globals.myinitdone = True
-        globals.started = True
-        Dim add As New Global.RenreNex.frmAddFvcx
-        add.ListBoxDevices.SelectedItem = "Test Camera-1"
-        add.addDevice()
-    End Sub
-
     ' Lets the message loop run a bounded while.
     Private Sub Pump()
         For i As Integer = 1 To 20
@@ -37,7 +23,7 @@ Public Class CamFormTests
 
     <Fact>
     Public Sub CameraFormOpensForAnAddedCamera()
-        AddCamera()
+        AddCamera("Test Camera-1")
         Dim f As New Global.RenreNex.frmCamForm(globals.configured(0).device, globals.configured(0).fvcxnr)
         f.Show()
         Pump()
@@ -48,7 +34,7 @@ Public Class CamFormTests
 
     <Fact>
     Public Sub VideoSaveTabListsTheMotionJpegCodec()
-        AddCamera()
+        AddCamera("Test Camera-1")
         Dim f As New Global.RenreNex.frmCamForm(globals.configured(0).device, globals.configured(0).fvcxnr)
         f.Show()
         ' the Video Save tab with AVI chosen
@@ -63,7 +49,7 @@ Public Class CamFormTests
 
     <Fact>
     Public Sub VideoServerOptionsAndMailSettingsOpen()
-        AddCamera()
+        AddCamera("Test Camera-1")
         Dim nr As Integer = globals.configured(0).fvcxnr
         ' As the camera form's video server options and e-mail settings buttons open them.
         Dim vs As New Global.RenreNex.frmVSOptions(nr)

@@ -30,32 +30,8 @@ Public Class CaptureTests
 
     ''' <summary>What doit does after its checks, the camera added in frmAddFvcx and switched on.</summary>
     Private Sub CameraOn()
-        globals.tfvcx = New Global.RenreNex.frmvcx
-        globals.tfvcx.SetAudioDevices()
-        globals.Hooks = New clsHooks()
-        globals.maxcams = licenser.check_cam_licenses()
-        main.init_capture_devices()
-        ' as New frmMain leaves them
-        globals.myinitdone = True
-        globals.started = True
-        Dim add As New Global.RenreNex.frmAddFvcx
-        add.ListBoxDevices.SelectedItem = "Test Camera-1"
-        add.addDevice()
-        cam = globals.fvcx(globals.configured(0).fvcxnr)
-        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        WaitFor(Function() CBool(initdone.GetValue(cam)))
-        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
-        c.active = True
-        c.framerates = 5
-        cam.cam_property = c
-    End Sub
-
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
-        Dim t As Date = Now.AddSeconds(seconds)
-        Do Until condition() OrElse Now > t
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop
+        cam = AddCamera("Test Camera-1")
+        SwitchOn(cam)
     End Sub
 
     <Fact>
@@ -183,16 +159,7 @@ Public Class CaptureTests
 
     ''' <summary>A Web Video camera added in frmAddFvcx, its URL tested and saved in frmWebVideoURL, switched on.</summary>
     Private Sub WebVideoCameraOn(ByVal url As String)
-        globals.tfvcx = New Global.RenreNex.frmvcx
-        globals.maxcams = licenser.check_cam_licenses()
-        main.init_capture_devices()
-        globals.myinitdone = True
-        Dim add As New Global.RenreNex.frmAddFvcx
-        add.ListBoxDevices.SelectedItem = "Web Video"
-        add.addDevice()
-        cam = globals.fvcx(globals.configured(0).fvcxnr)
-        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        WaitFor(Function() CBool(initdone.GetValue(cam)))
+        cam = AddCamera("Web Video")
         Dim wv As New frmWebVideoURL(cam.getCamNr)
         wv.Show()
         wv.TextBoxURL.Text = url

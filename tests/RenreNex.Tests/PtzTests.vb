@@ -38,14 +38,6 @@ Public Class PtzTests
         IO.Directory.Delete(root, True)
     End Sub
 
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
-        Dim t As Date = Now.AddSeconds(seconds)
-        Do Until condition() OrElse Now > t
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop
-    End Sub
-
     ''' <summary>Frames of the device folder: grey, with a white block in the top left corner on the
     ''' frames asked for.</summary>
     Private Sub Frames(ByVal ParamArray block() As Boolean)
@@ -63,19 +55,8 @@ Public Class PtzTests
     ''' <summary>What doit does after its checks, the camera added, and in its form the head chosen
     ''' from the list and Use PTZ ticked.</summary>
     Private Sub CameraWithHead(ByVal followmotion As Boolean)
-        globals.tfvcx = New Global.RenreNex.frmvcx
-        globals.Hooks = New clsHooks()
-        globals.maxcams = licenser.check_cam_licenses()
-        main.init_capture_devices()
         main.init_tp_devices()
-        globals.myinitdone = True
-        globals.started = True
-        Dim add As New Global.RenreNex.frmAddFvcx
-        add.ListBoxDevices.SelectedItem = "Test Camera-1"
-        add.addDevice()
-        cam = globals.fvcx(globals.configured(0).fvcxnr)
-        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        WaitFor(Function() CBool(initdone.GetValue(cam)))
+        cam = AddCamera("Test Camera-1")
         Dim p As Global.RenreNex.frmvcx.ptzstruc = cam.ptz_property
         p.devicename = "Logitech PTZ-1"
         p.tpdevice = cam.getTPDevice("Logitech PTZ-1")

@@ -16,4 +16,41 @@ Public Module TestSetup
         Next
         main.init_config()
     End Sub
+
+    ''' <summary>Waits, at most the seconds given, with the message loop running as the main window keeps it.</summary>
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Double = 20)
+        Dim t As Date = Now.AddSeconds(seconds)
+        Do Until condition() OrElse Now > t
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ''' <summary>What doit does after its checks, then the device added in frmAddFvcx as the camera
+    ''' list's Add Cam does it; the camera once its start-up is done.</summary>
+    Public Function AddCamera(ByVal device As String) As Global.RenreNex.frmvcx
+        globals.tfvcx = New Global.RenreNex.frmvcx
+        globals.tfvcx.SetAudioDevices()
+        globals.Hooks = New clsHooks()
+        globals.maxcams = licenser.check_cam_licenses()
+        main.init_capture_devices()
+        ' as New frmMain leaves them
+        globals.myinitdone = True
+        globals.started = True
+        Dim add As New Global.RenreNex.frmAddFvcx
+        add.ListBoxDevices.SelectedItem = device
+        add.addDevice()
+        Dim cam As Global.RenreNex.frmvcx = globals.fvcx(globals.configured(0).fvcxnr)
+        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        WaitFor(Function() CBool(initdone.GetValue(cam)))
+        Return cam
+    End Function
+
+    ''' <summary>The camera's capture switched on at 5 frames a second.</summary>
+    Public Sub SwitchOn(ByVal cam As Global.RenreNex.frmvcx)
+        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
+        c.active = True
+        c.framerates = 5
+        cam.cam_property = c
+    End Sub
 End Module

@@ -28,31 +28,9 @@ Public Class VideoTests
         Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", dir & "/devices")
         ' the server messages pane that New frmMain makes
         FormGlobals.ServerLog = New MyRichtextAutoScroll(New GroupBox, New Size(400, 300), BorderStyle.None, True, RichTextBoxScrollBars.Vertical, DockStyle.Fill, True, 200)
-        globals.tfvcx = New Global.RenreNex.frmvcx
-        globals.maxcams = licenser.check_cam_licenses()
-        main.init_capture_devices()
-        globals.myinitdone = True
-        globals.started = True
-        Dim add As New Global.RenreNex.frmAddFvcx
-        add.ListBoxDevices.SelectedItem = globals.devicelist(0)
-        add.addDevice()
-        cam = globals.fvcx(globals.configured(0).fvcxnr)
-        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        WaitFor(Function() CBool(initdone.GetValue(cam)), 10)
-        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
-        c.active = True
-        c.framerates = 5
-        cam.cam_property = c
+        cam = AddCamera("cam-1")
+        SwitchOn(cam)
         Assert.True(cam.cam_property.active)
-    End Sub
-
-    ''' <summary>Waits with the message loop running, as the program's main window keeps it.</summary>
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal seconds As Double)
-        Dim t As Date = Now.AddSeconds(seconds)
-        Do Until condition() OrElse Now > t
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

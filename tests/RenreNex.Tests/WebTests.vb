@@ -57,23 +57,8 @@ Public Class WebTests
     Private Sub CameraOn()
         Frame(IO.Path.Combine(data, "devices", "Web Camera"), Color.Red)
         Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", IO.Path.Combine(data, "devices"))
-        globals.tfvcx = New Global.RenreNex.frmvcx
-        globals.tfvcx.SetAudioDevices()
-        globals.Hooks = New clsHooks()
-        globals.maxcams = licenser.check_cam_licenses()
-        main.init_capture_devices()
-        globals.myinitdone = True
-        globals.started = True
-        Dim add As New Global.RenreNex.frmAddFvcx
-        add.ListBoxDevices.SelectedItem = "Web Camera-1"
-        add.addDevice()
-        cam = globals.fvcx(globals.configured(0).fvcxnr)
-        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        WaitFor(Function() CBool(initdone.GetValue(cam)))
-        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
-        c.active = True
-        c.framerates = 5
-        cam.cam_property = c
+        cam = AddCamera("Web Camera-1")
+        SwitchOn(cam)
         WaitFor(Function() cam.cam_property.camrunning)
     End Sub
 
@@ -86,14 +71,6 @@ Public Class WebTests
             End Using
             b.Save(IO.Path.Combine(folder, "0.png"), Imaging.ImageFormat.Png)
         End Using
-    End Sub
-
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
-        Dim t As Date = Now.AddSeconds(seconds)
-        Do Until condition() OrElse Now > t
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop
     End Sub
 
     Private Shared Function Picture(ByVal jpeg As String) As Bitmap
