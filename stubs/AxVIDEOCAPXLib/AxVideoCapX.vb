@@ -68,6 +68,8 @@ Namespace AxVIDEOCAPXLib
         Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
         End Sub
         Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+            ' As the ActiveX host does, the parent control's window is created here.
+            If Parent IsNot Nothing Then Dim h As IntPtr = Parent.Handle
         End Sub
 
         Private Shared Function devices() As String()

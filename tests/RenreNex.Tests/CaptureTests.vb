@@ -87,6 +87,27 @@ Public Class CaptureTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CameraKeepsTakingFramesWhileItsFormIsOpen()
+        Frames(Color.Red, Color.Blue)
+        CameraOn()
+        WaitFor(Function() cam.cam_property.camrunning)
+        ' as the camera list's Config button opens it
+        Dim f As New Global.RenreNex.frmCamForm(globals.configured(0).device, cam.getCamNr)
+        f.Show()
+        ' the capture control moves into the form's live view
+        WaitFor(Function() Not cam.Controls.Contains(cam.vcx))
+        Dim blue As Func(Of Boolean) = Function() New Bitmap(New IO.MemoryStream(cam.getpicturestring("web", False))).GetPixel(160, 120).B > 128
+        Dim first As Boolean = blue()
+        Dim changed As Boolean
+        WaitFor(Function()
+                    changed = blue() <> first
+                    Return changed
+                End Function, 5)
+        f.Close()
+        Assert.True(changed)
+    End Sub
+
     ''' <summary>Local save with motion detection at a fixed trigger on a camera that is on.</summary>
     Private Sub MotionSave()
         Dim ls As Global.RenreNex.frmvcx.localsavestruc = cam.localsave_property
