@@ -273,7 +273,7 @@ Partial Public Class frmCamForm
 
         ' InvokeRequired compares the thread ID of the calling thread to the thread ID 
         ' of the creating thread. If these threads are different, it returns true. 
-        If (LabelRecording.InvokeRequired) Then
+        If (Me.InvokeRequired) Then
             Dim d As New LabelRecordingSetVisibleCallback(AddressOf LabelRecordingSetVisible)
             Try
                 Me.Invoke(d, New Object() {visible})

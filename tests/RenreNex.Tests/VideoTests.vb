@@ -123,6 +123,25 @@ Public Class VideoTests
     End Sub
 
     <Fact>
+    Public Sub StartRecordingOnTheCameraFormRecordsUntilStop()
+        StartCamera()
+        ' as doit makes it: setting up the form's local save reaches the keyboard hook
+        globals.Hooks = New clsHooks()
+        cam.videosave_property = Settings("RealTime")
+        ' as the camera list's Config button opens the form; then its Video Save tab
+        Dim f As New Global.RenreNex.frmCamForm(globals.configured(0).device, cam.getCamNr)
+        f.Show()
+        f.TabControl.SelectedTab = f.VideoSave
+        f.ButtonRecording.PerformClick()
+        Dim size1 As Long = New IO.FileInfo(dir & "/rec.avi").Length
+        WaitFor(Function() False, 2)
+        Assert.True(New IO.FileInfo(dir & "/rec.avi").Length > size1)
+        f.ButtonRecording.PerformClick()
+        f.Close()
+        Assert.False(cam.videosave_property.svactive)
+    End Sub
+
+    <Fact>
     Public Sub TimeLimitStopsTheRecording()
         StartCamera()
         Dim vs As Global.RenreNex.frmvcx.videosavestruc = Settings("RealTime")
