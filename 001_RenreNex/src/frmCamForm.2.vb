@@ -51,6 +51,11 @@ Partial Public Class frmCamForm
 
     End Sub
 
+    ' Mono validates every box before a form closes; as on Windows, only the one with focus.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Validate(True)
+    End Function
+
     ''' <summary>
     ''' Both timers are stopped first so their Elapsed handlers do not run while the save prompt is
     ''' open or the form is closing.

@@ -47,6 +47,18 @@ Public Class CamFormTests
     End Sub
 
     <Fact>
+    Public Sub NewCameraFormCloses()
+        AddCamera()
+        Dim f As New Global.RenreNex.frmCamForm(globals.configured(0).device, globals.configured(0).fvcxnr)
+        f.Show()
+        Pump()
+        ' its local and video save folders are not set yet
+        f.Close()
+        Pump()
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
     Public Sub VideoServerOptionsAndMailSettingsOpen()
         AddCamera()
         Dim nr As Integer = globals.configured(0).fvcxnr
