@@ -204,16 +204,8 @@ Public Class MainWindowTests
         End Using
         Environment.SetEnvironmentVariable("VIDEOCAPX_DEVICES", devices)
         Dim f = StartBehindTheChecks()
-        Dim add As New Global.RenreNex.frmAddFvcx
-        add.ListBoxDevices.SelectedItem = "Door-1"
-        add.addDevice()
-        Dim cam = globals.fvcx(globals.configured(0).fvcxnr)
-        Dim initdone = GetType(Global.RenreNex.frmvcx).GetField("initdone", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        PumpUntil(20, Function() CBool(initdone.GetValue(cam)))
-        Dim c As Global.RenreNex.frmvcx.camstruc = cam.cam_property
-        c.active = True
-        c.framerates = 5
-        cam.cam_property = c
+        Dim cam = AddDevice("Door-1")
+        SwitchOn(cam)
         ' The main window's timer lists and selects the camera; a double click on it opens the
         ' live view.
         f.TabControl.SelectedTab = f.DevicesPage

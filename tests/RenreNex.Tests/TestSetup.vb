@@ -26,8 +26,7 @@ Public Module TestSetup
         Loop
     End Sub
 
-    ''' <summary>What doit does after its checks, then the device added in frmAddFvcx as the camera
-    ''' list's Add Cam does it; the camera once its start-up is done.</summary>
+    ''' <summary>What doit does after its checks, then the device added (AddDevice).</summary>
     Public Function AddCamera(ByVal device As String) As Global.RenreNex.frmvcx
         globals.tfvcx = New Global.RenreNex.frmvcx
         globals.tfvcx.SetAudioDevices()
@@ -37,6 +36,12 @@ Public Module TestSetup
         ' as New frmMain leaves them
         globals.myinitdone = True
         globals.started = True
+        Return AddDevice(device)
+    End Function
+
+    ''' <summary>The device added in frmAddFvcx as the camera list's Add Cam does it; the camera once
+    ''' its start-up is done.</summary>
+    Public Function AddDevice(ByVal device As String) As Global.RenreNex.frmvcx
         Dim add As New Global.RenreNex.frmAddFvcx
         add.ListBoxDevices.SelectedItem = device
         add.addDevice()
