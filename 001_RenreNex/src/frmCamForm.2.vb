@@ -51,9 +51,9 @@ Partial Public Class frmCamForm
 
     End Sub
 
-    ' Mono validates every box before a form closes; as on Windows, only the one with focus.
+    ' Mono validates every box before a form closes; Windows only the one with focus.
     Public Overrides Function ValidateChildren() As Boolean
-        Return Validate(True)
+        Return RenreNex.utils.ValidateFocusedBox(Me)
     End Function
 
     ''' <summary>

@@ -174,6 +174,11 @@ Partial Public Class frmMain
 
 
 
+    ' Mono validates every box before a form closes; Windows only the one with focus.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return utils.ValidateFocusedBox(Me)
+    End Function
+
     Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If abort Then
             stop_application()

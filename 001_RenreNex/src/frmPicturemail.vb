@@ -95,6 +95,11 @@ Public Class frmPicturemail
         Return retval
     End Function
 
+    ' Mono validates every box before a form closes; Windows only the one with focus.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return utils.ValidateFocusedBox(Me)
+    End Function
+
     Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
         cancel = True
         Me.Visible = False

@@ -398,6 +398,11 @@ Public Class frmVSOptions
         isClosed = True
     End Sub
 
+    ' Mono validates every box before a form closes; Windows only the one with focus.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return RenreNex.utils.ValidateFocusedBox(Me)
+    End Function
+
     ''' <summary>
     ''' Hides the form instead of closing it. isClosed tells the owner the form is done.
     ''' </summary>

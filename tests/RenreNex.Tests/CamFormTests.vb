@@ -73,4 +73,41 @@ Public Class CamFormTests
         Assert.True(vs.Visible)
         Assert.True(mail.Visible)
     End Sub
+
+    <Fact>
+    Public Sub MainWindowVideoServerOptionsAndMailSettingsCloseWithoutAMessageBox()
+        AddCamera("Test Camera-1")
+        Dim nr As Integer = globals.configured(0).fvcxnr
+        ' The boxes that service mode holds back are logged; the log is read after the closes.
+        Dim logfile As String = root & "/debug.log"
+        globals.logger = New log(False, False, False)
+        globals.logger.file = logfile
+        globals.logger.setFlushmode(True)
+        globals.debugactive = True
+        ' The main window last, as its close ends the program.
+        Dim windows As Form() = {New Global.RenreNex.frmVSOptions(nr), New Global.RenreNex.frmPicturemail(nr, "FTP"), New Global.RenreNex.frmMain}
+        For Each w As Form In windows
+            w.Show()
+            Pump()
+            w.Close()
+            Pump()
+        Next
+        globals.debugactive = False
+        Assert.All(windows, Sub(w) Assert.True(w.IsDisposed, w.Text))
+        Assert.DoesNotContain("MsgBox", If(IO.File.Exists(logfile), IO.File.ReadAllText(logfile), ""))
+    End Sub
+
+    <Fact>
+    Public Sub VideoServerOptionsStayOpenWithAWrongBroadCastUrlInTheFocusedBox()
+        AddCamera("Test Camera-1")
+        Dim vs As New Global.RenreNex.frmVSOptions(globals.configured(0).fvcxnr)
+        vs.Show()
+        Pump()
+        ' a wrong URL typed into the box, which keeps the focus
+        vs.ActiveControl = vs.TextBoxBroadCastUrl
+        vs.TextBoxBroadCastUrl.Text = "ftp://127.0.0.1/"
+        vs.Close()
+        Pump()
+        Assert.False(vs.IsDisposed)
+    End Sub
 End Class

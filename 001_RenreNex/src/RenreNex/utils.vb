@@ -688,6 +688,14 @@ Module utils
             Process.Start("xdg-open", """" & target & """")
         End Try
     End Sub
+    ''' <summary>
+    ''' What a form's close validates on Windows: only the box with focus, as leaving it does. False
+    ''' when that box refuses its value.
+    ''' </summary>
+    Public Function ValidateFocusedBox(ByVal form As ContainerControl) As Boolean
+        Dim focused As Control = form.ActiveControl
+        Return focused Is Nothing OrElse Not form.SelectNextControl(focused, True, True, True, True) OrElse form.ActiveControl IsNot focused
+    End Function
     Public Function myMsgBox(ByVal prompt As Object, Optional ByVal buttons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal title As Object = Nothing) As Integer
         If Not runsAsService Then
             Return MsgBox(prompt, buttons, title)
