@@ -86,7 +86,7 @@ Partial Public Class ClientHandler
         System.Environment.SetEnvironmentVariable("CAMRESOLUTION", outputsize)
         System.Environment.SetEnvironmentVariable("CAMFPS", framerates)
 
-        result = command_results(If(IO.Path.DirectorySeparatorChar = "/"c, "/usr/bin/php-cgi", "c:\php\php-cgi.exe"), filename)
+        result = command_results(phpcgi, filename)
         ChDir(FormGlobals.startpath)
 
         ttag = result.ToLower.IndexOf("content-type:")

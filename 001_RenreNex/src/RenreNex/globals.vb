@@ -207,6 +207,8 @@ Public Module globals
     Public debugactive As Boolean = False
     Public webthreadswindow As Boolean = False
     Public webphpsupport As Boolean = False
+    ' php-cgi, which the web server starts for .php pages: the system's where paths use "/".
+    Public phpcgi As String = If(IO.Path.DirectorySeparatorChar = "/"c, "/usr/bin/php-cgi", "c:\php\php-cgi.exe")
     Public started As Boolean = False
     Public timerselfcheckinterval As Integer = 600
     Public timercontinueinterval As Integer = 7200000

@@ -103,7 +103,7 @@ Module main
                 FormGlobals.MySplashScreen.LabelProjectSetText(globals.Projectinfo)
             End If
 
-            If File.Exists(If(IO.Path.DirectorySeparatorChar = "/"c, "/usr/bin/php-cgi", "c:\php\php-cgi.exe")) Then
+            If File.Exists(globals.phpcgi) Then
                 globals.webphpsupport = True
             End If
             globals.maxcams = licenser.check_cam_licenses()
