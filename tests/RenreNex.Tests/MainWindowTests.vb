@@ -215,4 +215,38 @@ Public Class MainWindowTests
         f.Close()
         Assert.Equal("Door-1", title)
     End Sub
+
+    ' The listener's "Could not open port" box comes from its own thread while the server log
+    ' scrolls; OK closes it and the main window answers again.
+    <Fact>
+    Public Sub WebServerOnAPortTakenMeanwhileShowsItsBoxAndTheWindowGoesOn()
+        Dim f = StartBehindTheChecks()
+        SyncLock globals.ServerLogQueue
+            For i As Integer = 1 To 30
+                globals.ServerLogQueue.Enqueue("message " & i)
+            Next
+        End SyncLock
+        PumpUntil(5, Function() FormGlobals.ServerLog.Text.Contains("message 30"))
+        Dim other As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        other.Start()
+        globals.config.Port = CType(other.LocalEndpoint, Net.IPEndPoint).Port
+        globals.runsAsService = False
+        ' OK pressed on the box, from the main window's message loop
+        Dim box As Boolean
+        Dim ok As New Timer With {.Interval = 300}
+        AddHandler ok.Tick, Sub()
+                                Dim b = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Text = "Web Server Start")
+                                If b IsNot Nothing Then box = True : b.Close()
+                            End Sub
+        ok.Start()
+        f.TabControl.SelectedTab = f.ServerPage
+        f.CheckBoxServer.Checked = True
+        ' The main window's message loop runs the timer that presses OK.
+        Dim closed = PumpUntil(20, Function() box)
+        ok.Stop()
+        other.Stop()
+        globals.runsAsService = True
+        f.Close()
+        Assert.True(closed)
+    End Sub
 End Class

@@ -698,6 +698,11 @@ Module utils
     End Function
     Public Function myMsgBox(ByVal prompt As Object, Optional ByVal buttons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal title As Object = Nothing) As Integer
         If Not runsAsService Then
+            ' Under Mono a box's message loop on a background thread takes the window events that
+            ' the main window's thread waits for, and the windows freeze; so that thread shows it.
+            If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso FormMain IsNot Nothing AndAlso FormMain.IsHandleCreated AndAlso FormMain.InvokeRequired Then
+                Return CInt(FormMain.Invoke(New Func(Of Object, MsgBoxStyle, Object, Integer)(AddressOf myMsgBox), prompt, buttons, title))
+            End If
             Return MsgBox(prompt, buttons, title)
         Else
             If debugactive Then logger.write("running as service, supressed MsgBox with prompt " & prompt.ToString)
