@@ -33,24 +33,13 @@ Public Class MainWindowTests
         ' As doit leaves it once its message loop ends: no splash screen on a stopped thread.
         If splash IsNot Nothing Then
             ' The expired version's splash waits for its OK; a person presses it.
-            PumpUntil(10, Function() FormGlobals.MySplashScreen IsNot Nothing AndAlso FormGlobals.MySplashScreen.IsHandleCreated)
+            WaitFor(Function() FormGlobals.MySplashScreen IsNot Nothing AndAlso FormGlobals.MySplashScreen.IsHandleCreated, 10)
             Dim s = FormGlobals.MySplashScreen
             If s IsNot Nothing Then s.Invoke(New MethodInvoker(AddressOf s.ButtonOK.PerformClick))
             If Not splash.Join(5000) Then splash.Abort()
             FormGlobals.MySplashScreen = Nothing
         End If
         Return globals.FormMain
-    End Function
-
-    ' Lets the message loop run until done() or the seconds are over.
-    Private Function PumpUntil(ByVal seconds As Double, ByVal done As Func(Of Boolean)) As Boolean
-        Dim t As Date = Now
-        Do While (Now - t).TotalSeconds < seconds
-            If done() Then Return True
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Return done()
     End Function
 
     ' A button as a person reaches it: its tab is selected first.
@@ -70,7 +59,7 @@ Public Class MainWindowTests
             globals.ServerLogQueue.Enqueue("queued while running")
         End SyncLock
         ' The once-a-second timer moves queued lines into the server messages pane.
-        Dim moved = PumpUntil(5, Function() FormGlobals.ServerLog.Text.Contains("queued while running"))
+        Dim moved = WaitFor(Function() FormGlobals.ServerLog.Text.Contains("queued while running"), 5)
         Dim shown = f.Visible
         f.Close()
         Assert.True(shown)
@@ -82,7 +71,7 @@ Public Class MainWindowTests
         If Command().Contains("hide.xml") Then
             ' The second run: "hide" is on its command line.
             Dim f = StartBehindTheChecks()
-            PumpUntil(1, Function() False)
+            WaitFor(Function() False, 1)
             Dim shown = f.Visible
             f.Close()
             Assert.True(globals.config.StartHidden)
@@ -148,7 +137,7 @@ Public Class MainWindowTests
         Click(f.ButtonProxyNew)
         f.TextBoxProxyURL.Text = "http://127.0.0.1:8080/current.jpg?size=2&x=1"
         Click(f.ButtonProxyTest)
-        Dim opened = PumpUntil(10, Function() IO.File.Exists(bin & "/opened"))
+        Dim opened = WaitFor(Function() IO.File.Exists(bin & "/opened"), 10)
         Dim shown = f.Visible
         f.Close()
         Assert.True(opened)
@@ -163,13 +152,13 @@ Public Class MainWindowTests
         Try
             Dim f = StartBehindTheChecks()
             f.CheckBoxTray.Checked = True
-            Dim hidden = PumpUntil(10, Function()
-                                           f.WindowState = FormWindowState.Minimized
-                                           Return Not f.Visible
-                                       End Function)
+            Dim hidden = WaitFor(Function()
+                                     f.WindowState = FormWindowState.Minimized
+                                     Return Not f.Visible
+                                 End Function, 10)
             ' NotifyIcon raises Click as the tray icon is clicked.
             GetType(NotifyIcon).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.NotifyIcon1, New Object() {EventArgs.Empty})
-            PumpUntil(2, Function() False)
+            WaitFor(Function() False, 2)
             Dim restored = f.Visible AndAlso f.WindowState = FormWindowState.Normal
             f.Close()
             Assert.True(hidden)
@@ -188,7 +177,7 @@ Public Class MainWindowTests
             Next
         End SyncLock
         Dim pane = FormGlobals.ServerLog
-        Dim moved = PumpUntil(5, Function() pane.Text.Contains("message 30"))
+        Dim moved = WaitFor(Function() pane.Text.Contains("message 30"), 5)
         Dim y = pane.GetPositionFromCharIndex(pane.TextLength - 1).Y
         f.Close()
         Assert.True(moved)
@@ -209,7 +198,7 @@ Public Class MainWindowTests
         ' The main window's timer lists and selects the camera; a double click on it opens the
         ' live view.
         f.TabControl.SelectedTab = f.DevicesPage
-        PumpUntil(10, Function() f.ListViewDevices.SelectedItems.Count > 0)
+        WaitFor(Function() f.ListViewDevices.SelectedItems.Count > 0, 10)
         f.liveview_popup()
         Dim title = cam.Text
         f.Close()
@@ -226,7 +215,7 @@ Public Class MainWindowTests
                 globals.ServerLogQueue.Enqueue("message " & i)
             Next
         End SyncLock
-        PumpUntil(5, Function() FormGlobals.ServerLog.Text.Contains("message 30"))
+        WaitFor(Function() FormGlobals.ServerLog.Text.Contains("message 30"), 5)
         Dim other As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         other.Start()
         globals.config.Port = CType(other.LocalEndpoint, Net.IPEndPoint).Port
@@ -242,7 +231,7 @@ Public Class MainWindowTests
         f.TabControl.SelectedTab = f.ServerPage
         f.CheckBoxServer.Checked = True
         ' The main window's message loop runs the timer that presses OK.
-        Dim closed = PumpUntil(20, Function() box)
+        Dim closed = WaitFor(Function() box, 20)
         ok.Stop()
         other.Stop()
         globals.runsAsService = True

@@ -17,14 +17,16 @@ Public Module TestSetup
         main.init_config()
     End Sub
 
-    ''' <summary>Waits, at most the seconds given, with the message loop running as the main window keeps it.</summary>
-    Public Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Double = 20)
+    ''' <summary>Waits, at most the seconds given, with the message loop running as the main window
+    ''' keeps it; whether the condition came true.</summary>
+    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Double = 20) As Boolean
         Dim t As Date = Now.AddSeconds(seconds)
         Do Until condition() OrElse Now > t
             Application.DoEvents()
             Threading.Thread.Sleep(50)
         Loop
-    End Sub
+        Return condition()
+    End Function
 
     ''' <summary>What doit does after its checks, then the device added (AddDevice).</summary>
     Public Function AddCamera(ByVal device As String) As Global.RenreNex.frmvcx
