@@ -168,16 +168,21 @@ Public Class MainWindowTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub MessagesPaneShowsTheNewestLine()
-        Dim f = StartBehindTheChecks()
+    ' 30 lines queued, more than the messages pane shows; whether the timer moved them all in.
+    Private Function FillMessagesPane() As Boolean
         SyncLock globals.ServerLogQueue
             For i As Integer = 1 To 30
                 globals.ServerLogQueue.Enqueue("message " & i)
             Next
         End SyncLock
+        Return WaitFor(Function() FormGlobals.ServerLog.Text.Contains("message 30"), 5)
+    End Function
+
+    <Fact>
+    Public Sub MessagesPaneShowsTheNewestLine()
+        Dim f = StartBehindTheChecks()
+        Dim moved = FillMessagesPane()
         Dim pane = FormGlobals.ServerLog
-        Dim moved = WaitFor(Function() pane.Text.Contains("message 30"), 5)
         Dim y = pane.GetPositionFromCharIndex(pane.TextLength - 1).Y
         f.Close()
         Assert.True(moved)
@@ -210,12 +215,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub WebServerOnAPortTakenMeanwhileShowsItsBoxAndTheWindowGoesOn()
         Dim f = StartBehindTheChecks()
-        SyncLock globals.ServerLogQueue
-            For i As Integer = 1 To 30
-                globals.ServerLogQueue.Enqueue("message " & i)
-            Next
-        End SyncLock
-        WaitFor(Function() FormGlobals.ServerLog.Text.Contains("message 30"), 5)
+        FillMessagesPane()
         Dim other As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         other.Start()
         globals.config.Port = CType(other.LocalEndpoint, Net.IPEndPoint).Port
