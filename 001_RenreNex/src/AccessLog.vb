@@ -37,7 +37,8 @@ Public Class AccessLog
 
         Try
             ' Opens in append mode, so earlier entries are kept.
-            writer = New StreamWriter(RenreNex.globals.config.LogFile, True)
+            logfile = filename
+            writer = New StreamWriter(logfile, True)
             opened = True
         Catch ex As Exception
             ' After the message, End stops the whole application.
