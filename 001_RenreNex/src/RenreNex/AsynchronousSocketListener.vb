@@ -88,7 +88,7 @@ Public Class AsynchronousSocketListener
         Dim ipHostInfo As IPHostEntry = Dns.GetHostEntry(Dns.GetHostName())
         Dim localIp As IPAddress = GetIPAddress()
         Dim portNum As Integer = config.Port
-        Dim localEndPoint As New IPEndPoint(localIp, portNum)
+        Dim localEndPoint As New IPEndPoint(localIp, Me.portNum)
 
         Dim always As Boolean = True
 
@@ -102,7 +102,7 @@ Public Class AsynchronousSocketListener
             listener.Bind(localEndPoint)
             listener.Listen(100)
         Catch ex As Exception
-            myMsgBox("Could not open port " & Trim(Str(config.Port)) & " " & ex.Message, MsgBoxStyle.Critical, "Web Server Start")
+            myMsgBox("Could not open port " & Trim(Str(Me.portNum)) & " " & ex.Message, MsgBoxStyle.Critical, "Web Server Start")
             always = False
         End Try
 
@@ -161,6 +161,13 @@ Public Class AsynchronousSocketListener
 
             Dim ch As New ClientHandler(listener, ClientNbr, ar, aclogger, logging)
             ch.Start()
+        Else
+            Try
+                Dim acceptedSocket As Socket = CType(ar.AsyncState, Socket).EndAccept(ar)
+                acceptedSocket.Close()
+            Catch ex As Exception
+                If debugactive Then logger.write(ex.Message)
+            End Try
         End If
 
     End Sub 'AcceptCallback
