@@ -133,7 +133,7 @@ Namespace RenreNex
 
         Private Sub handle_tuner(ByVal req As String)
             Static inhandletuner As Boolean
-            Dim trythis As Integer
+            Dim trythis As Integer = -1
 
             Dim channelcount As Integer = 100
             Dim step_Renamed As Integer = 0
@@ -438,7 +438,7 @@ Namespace RenreNex
                                     ' values are dropped without a message. The queued value is
                                     ' mzoom*100-100, so 1.5 gives 50 and 1.0 gives 0.
                                     If (mzoom <= globals.fvcx(camno).cam_property.maxzoom And mzoom >= globals.fvcx(camno).cam_property.minzoom) Then
-                                        globals.fvcx(camnr).ptzEnqueue("zoom", CInt(mzoom * 100) - 100)
+                                        globals.fvcx(camno).ptzEnqueue("zoom", CInt(mzoom * 100) - 100)
                                         globals.fvcx(camno).zoomer.zoom = mzoom
                                     End If
                                 Else
@@ -454,7 +454,7 @@ Namespace RenreNex
                     End If
                 End If
             Else
-                contents = contents & "cam" & globals.fvcx(camno).camName & " not active"
+                contents = contents & "zoom request not recognised"
             End If
         End Sub ' handle_zoom
 
