@@ -371,7 +371,7 @@ Namespace RenreNex
                     If newurl.IndexOf(ppathname) > -1 Then newurl = newurl.Replace(ppathname, "")
                     'replace absolute references
                     If newurl.StartsWith("/") Then
-                        newurl = serveraddress & newurl.Substring(1)
+                        newurl = newurl.Substring(1)
                     End If
                     newurl = serveraddress & newurl
                     src = src.Substring(0, match.Groups(1).Index + offset) + newurl + src.Substring(match.Groups(1).Index + offset + match.Groups(1).Value.Length)
@@ -444,7 +444,7 @@ Namespace RenreNex
                 'Setup the request
                 request1 = HttpWebRequest.Create(proxyurl)
 
-                request1.Headers.Add("HTTP_X_FORWARDED_FOR", address)
+                request1.Headers.Add("X-Forwarded-For", address)
 
                 request1.Timeout = 30000
                 request1.UserAgent = config.Projectinfo
@@ -455,6 +455,7 @@ Namespace RenreNex
                 End If
                 'Get the response
                 response1 = request1.GetResponse
+                Try
                 databytesread = 0
                 x = 0
                 bufsize = 0
@@ -462,6 +463,8 @@ Namespace RenreNex
                 mimetype = response1.ContentType
                 Dim headers As String
 
+                ' The body is passed on whole, not in chunks.
+                response1.Headers.Remove("Transfer-Encoding")
                 headers = ""
                 i = 0
                 Do While i < response1.Headers.Count
@@ -474,12 +477,16 @@ Namespace RenreNex
                 Send(httpversion & " " & returncode & vbNewLine _
                           & cookies & headers & vbNewLine _
                           & vbNewLine)
-                If contentlength > 0 Then
+                If contentlength <> 0 Then
                     If mimetype.ToLower.IndexOf("text") > -1 Then
                         proxyreader = New StreamReader(response1.GetResponseStream)
                         proxystring = proxyreader.ReadToEnd()
                         Send(proxystring)
                         proxyreader.Close()
+                    ElseIf contentlength < 0 Then
+                        Dim ms As New MemoryStream()
+                        response1.GetResponseStream.CopyTo(ms)
+                        Send(ms.ToArray())
                     Else
                         data = New Byte(contentlength - 1) {}
                         BytesRead = contentlength
@@ -501,10 +508,13 @@ Namespace RenreNex
                 End If
 
                 response1.GetResponseStream.Close()
+                Finally
+                    response1.Close()
+                End Try
                 client_status = 5
 
                 success = True
-            Catch ex As System.Net.WebException
+            Catch ex As System.Net.WebException When TypeOf ex.Response Is System.Net.HttpWebResponse
                 Dim response2 As System.Net.HttpWebResponse
                 response2 = CType(ex.Response, System.Net.HttpWebResponse)
                 retcode = Trim(response2.StatusCode)
@@ -542,7 +552,7 @@ Namespace RenreNex
                       & "<h1>HTTP 404 Not Found</h1>" & vbNewLine _
                       & "<h3>the page cannot be found</h3>" & vbNewLine _
                       & "<p>Please accept our apologies for this inconvenience. The page <br>" & vbNewLine _
-                      & "<b>" & orequest & "</b>" & vbNewLine _
+                      & "<b>" & System.Web.HttpUtility.HtmlEncode(orequest) & "</b>" & vbNewLine _
                       & "<br> may have been removed, its name may have changed, or it is temporarily unavailable.</p>" _
                       & "<p><a href=""" & projecturl & """>" & config.Projectinfo & "</a></p>"
             End If
