@@ -82,7 +82,7 @@ Partial Public Class ClientHandler
         If fsetcam > -1 Then
             Try  'includes camera in 
                 Dim camin As Integer
-                camin = CType(AspFile.Substring(fsetcam, AspFile.IndexOf(" -->", fsetcam + setcamlen) - fsetcam - setcamlen), Integer)
+                camin = CType(AspFile.Substring(fsetcam + setcamlen, AspFile.IndexOf(" -->", fsetcam + setcamlen) - fsetcam - setcamlen), Integer)
                 camnr = camin
             Catch ex As Exception
             End Try
@@ -94,7 +94,7 @@ Partial Public Class ClientHandler
         ssiinitial = 150
         Try
             'recurisly resolve ssi for cgi
-            Do While (index > -1 Or fexec > -1 Or fvserver > -1 Or fframerate > 0 Or includeframeratescreen > -1 Or fblock > -1 Or inputindex > -1) And ssiinitial > 0
+            Do While (index > -1 Or fexec > -1 Or fvserver > -1 Or fframerate > -1 Or includeframeratescreen > -1 Or fblock > -1 Or inputindex > -1) And ssiinitial > 0
                 ssiinitial -= 1
                 ' Blocks are handled before every other marker. Includes inside a block that is
                 ' removed are never executed.
@@ -255,7 +255,7 @@ Partial Public Class ClientHandler
                 includeframeratescreen = AspFile.IndexOf("<!--#include tuner -->")
                 inputindex = AspFile.IndexOf("<!--#include videoinput -->")
                 fblock = AspFile.IndexOf("<!--#include start ")
-                If debugactive AndAlso fblock > -1 Then logger.write("found ssi " & AspFile.Substring(fblock + ("<!--#include start ").Length, 10))
+                If debugactive AndAlso fblock > -1 Then logger.write("found ssi " & AspFile.Substring(fblock + ("<!--#include start ").Length, Math.Min(10, AspFile.Length - fblock - ("<!--#include start ").Length)))
             Loop
 
             ' These markers are replaced only once, after the loop. Markers inside the inserted
@@ -350,7 +350,7 @@ Partial Public Class ClientHandler
         ' ssiinitial reached 0 only when all 150 passes were used, so a visible error is added to
         ' the page.
         If ssiinitial = 0 Then
-            AspFile = AspFile & "<div style=""position: fixed; top: 5px; left: 5px color:#f00; font-size: large;"" > ssi error: too many includes max " & Str(ssiincludecount) & " </div>" & vbCrLf
+            AspFile = AspFile & "<div style=""position: fixed; top: 5px; left: 5px; color:#f00; font-size: large;"" > ssi error: too many includes max " & Str(ssiincludecount) & " </div>" & vbCrLf
         ElseIf ssiinitial <> ssiincludecount Then
             ' Example: 3 passes leave ssiinitial at 147, giving "SSI:3 includes replaced".
             AspFile = AspFile & "<!-- SSI:" & ssiincludecount - ssiinitial & " includes replaced -->"
@@ -415,7 +415,7 @@ Partial Public Class ClientHandler
         Dim camlineinputname As String
         camlineinputname = ""
 
-        If camnr > fvcx.GetLength(0) Then Return camlineinputname
+        If camnr < 0 OrElse camnr >= fvcx.GetLength(0) Then Return camlineinputname
         If fvcx(camnr) Is Nothing OrElse (Not fvcx(camnr).cam_property.active) Then Return camlineinputname
 
         For teller = 0 To fvcx(camnr).VideoInputsText.GetLength(0) - 1
@@ -500,7 +500,7 @@ Partial Public Class ClientHandler
     Private Function VideoInputOptions() As String
         Dim inputstring As String
         Dim inputindex As Integer
-        If fvcx(camnr).cam_property.hasVideoInputs Then
+        If fvcx(camnr) IsNot Nothing AndAlso fvcx(camnr).cam_property.hasVideoInputs Then
             inputindex = fvcx(camnr).vcx.VideoInputIndex
             If camnr <= 10 AndAlso fvcx(camnr) IsNot Nothing Then
 
@@ -558,6 +558,8 @@ Partial Public Class ClientHandler
         Catch ex As Exception
             If debugactive Then logger.write("ws sendfile Error " & filename & " " & ex.Message)
             b = False
+        Finally
+            If img IsNot Nothing Then img.Dispose()
         End Try
         If close Then
             ' The client is marked 5 even when sending failed.
