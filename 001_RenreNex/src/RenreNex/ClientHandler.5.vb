@@ -12,6 +12,8 @@ Partial Public Class ClientHandler
 
     ' **************************  private  fucntions     ***************************************
 
+    Private Shared ReadOnly phpEnvLock As New Object()
+
     Private Function phpfile(ByVal filename As String, ByRef tag As String) As String
         Dim ttag As Integer
         Dim dirname As String
@@ -26,6 +28,7 @@ Partial Public Class ClientHandler
         Dim sname As String = IO.Path.GetFileName(filename)
         ' This changes the process-wide current directory so the script runs in its own folder.
         ' The ChDir after command_results restores startpath.
+        SyncLock phpEnvLock
         ChDir(dirname)
 
         camname = ""
@@ -75,6 +78,7 @@ Partial Public Class ClientHandler
         System.Environment.SetEnvironmentVariable("SCRIPT_NAME", sname)
         System.Environment.SetEnvironmentVariable("USER_AGENT", Me.browser)
         System.Environment.SetEnvironmentVariable("SERVER_PROTOCOLL", Me.httpversion)
+        System.Environment.SetEnvironmentVariable("SERVER_PROTOCOL", Me.httpversion)
         System.Environment.SetEnvironmentVariable("HTTP_REFERER", Me.referer)
         System.Environment.SetEnvironmentVariable("SCRIPT_FILENAME", sname)
         System.Environment.SetEnvironmentVariable("QUERY_STRING", params)
@@ -88,6 +92,7 @@ Partial Public Class ClientHandler
 
         result = command_results(phpcgi, filename)
         ChDir(FormGlobals.startpath)
+        End SyncLock
 
         ttag = result.ToLower.IndexOf("content-type:")
         If ttag > -1 Then
@@ -100,7 +105,7 @@ Partial Public Class ClientHandler
             ' tag takes the header lines between the Content-Type line and the blank line. With no
             ' other headers the blank line is at index 0, tag is empty and SendHeader adds
             ' nothing.
-            tag = result.Substring(1, result.IndexOf(vbCrLf & vbCrLf))
+            tag = result.Substring(2, Math.Max(result.IndexOf(vbCrLf & vbCrLf) - 2, 0))
             ' +4 skips the CRLF CRLF that ends the headers; the loop below strips any further
             ' leading CRLF pairs from the body.
             result = result.Substring(result.IndexOf(vbCrLf & vbCrLf) + 4)
@@ -190,9 +195,9 @@ Partial Public Class ClientHandler
                     get304()
                     Return True
                 Else
+                    Dim fs As FileStream = Nothing
                     Try
                         Dim br As BinaryReader
-                        Dim fs As FileStream
                         totalbytes = 0
                         fs = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
                         br = New BinaryReader(fs)
@@ -215,6 +220,7 @@ Partial Public Class ClientHandler
                         Send(byData)
                     Catch ex As Exception
                         If debugactive Then logger.write("ws sendfile Error " & filename & " " & ex.Message)
+                        If fs IsNot Nothing Then fs.Close()
                         ContinueProcess = False
                     End Try
                     If close Then client_status = 5
@@ -339,7 +345,10 @@ Partial Public Class ClientHandler
             End If
 
             'shutdown the connection
-            handler.Shutdown(SocketShutdown.Both)
+            Try
+                handler.Shutdown(SocketShutdown.Both)
+            Catch
+            End Try
             handler.Close()
             If handler.Connected Then
                 logger.write("ws Winsock error: " & System.Convert.ToString(Marshal.GetLastWin32Error()))
@@ -383,7 +392,7 @@ Partial Public Class ClientHandler
             waitcount = 0
             ' Only a successful pass reaches this increment. If EndSend throws, that send still
             ' counts as outstanding for the wait loop in Send.
-            sendcount = sendcount + 1
+            Interlocked.Increment(sendcount)
 
         Catch ex As Exception
             If debugactive Then logger.write(Str(Me.number) & ": sendcallback error " & ex.Message & "  " & Thread.CurrentThread.GetHashCode)
@@ -488,7 +497,7 @@ Partial Public Class ClientHandler
         If c > -1 Then
             Dim cc As String = content.Substring(c + 7, content.IndexOf(vbCr, c + 7) - c - 7)
             c = cc.IndexOf("cam=""") + 5
-            If c > -1 Then
+            If c > 4 Then
                 Dim letter As Integer = cc.IndexOf("""", c + 1)
                 If letter > c Then
                     Try
@@ -567,6 +576,7 @@ Partial Public Class ClientHandler
                     End If
 
                     If debugactive Then logger.write("found cam nr from parameter " & params & " :" & Str(camnr) & " but fvcx is not active")
+                    camnr = -1
 
                 End If
             Catch ex As Exception
@@ -611,7 +621,7 @@ Partial Public Class ClientHandler
                 ' and the quoted value is the form the parser above reads.
                 cookies = "Set-Cookie: cam=""" & Trim(Str(camnr)) & """; path=/" & vbCrLf
                 If debugactive Then logger.write("set cam cookie to " & camnr.ToString)
-            ElseIf camnr > 10 Then
+            ElseIf camnr > 10 OrElse fvcx(camnr) Is Nothing Then
                 camnr = -1
                 getCamNr = False
             End If
@@ -659,12 +669,14 @@ Partial Public Class ClientHandler
             ut.tick = timeout
             ut.user = user
             Dim found As Boolean = False
+            SyncLock frmChat.users.SyncRoot
             For Each utmp In frmChat.users
                 If utmp.user = ut.user Then
                     found = True
                     Exit For
                 End If
             Next
+            End SyncLock
             If (found = False) Then
                 SyncLock frmChat.users.SyncRoot
                     frmChat.users.Add(ut)
