@@ -119,7 +119,7 @@ Public Class MyRichtextAutoScroll
                         pos = Me.Text.Length
                         lasttextadded = Value
                         MeAddText(Value)
-                        Dim nStart As Integer = Me.Find(Value, pos, RichTextBoxFinds.NoHighlight)
+                        Dim nStart As Integer = Me.Find(Value, 0, RichTextBoxFinds.NoHighlight Or RichTextBoxFinds.Reverse)
                         If nStart > -1 Then
                             Me.Select(nStart, Value.Length)
                             Me.SelectionColor = Color.Red
@@ -176,12 +176,14 @@ Public Class MyRichtextAutoScroll
                 SyncLock Me
 
                     If Me.Lines.Length > maxlines + 1 Then
-                        Array.Copy(Me.Lines, 1, ar, 0, maxlines + 1)
-                        Me.Text = Join(ar, vbNewLine) & vbNewLine & text
+                        ' The lines before the newest maxlines + 1 are cut away.
+                        Me.Select(0, Me.GetFirstCharIndexFromLine(Me.Lines.Length - (maxlines + 1)))
+                        Me.SelectedText = ""
+                        Me.AppendText(vbNewLine & text)
                     Else
                         Try
                             If Me.Text.Length > 0 Then
-                                Me.Text += vbNewLine & text
+                                Me.AppendText(vbNewLine & text)
                             Else
                                 Me.Text = text
                             End If
@@ -190,6 +192,9 @@ Public Class MyRichtextAutoScroll
                         End Try
 
                     End If
+                    ' Appended text takes the colour of the text before it, which may be a red warning.
+                    Me.Select(Me.TextLength - text.Length, text.Length)
+                    Me.SelectionColor = Me.ForeColor
 
                     Try
                         control_scrolldown(Me, 999)
