@@ -12,6 +12,8 @@ Public Class VideoCapXReplacement
         'Tested with VideoCapX version 5.0.0.8.
         Const stepvalue As Integer = 1
         Dim percentdiff As Integer = -1
+        Dim img1 As Bitmap = Nothing
+        Dim img2 As Bitmap = Nothing
         If sensitivity > 100 Then sensitivity = 100
         If sensitivity < 0 Then sensitivity = 0
 
@@ -23,12 +25,14 @@ Public Class VideoCapXReplacement
             ' size are compared as they are.
             If (((Picture1.Width > width) Or (Picture1.Height > height)) Or ((Picture1.Height <> Picture2.Height) Or (Picture1.Width <> Picture2.Width))) Then
                 Dim destRect As New Rectangle((0), (0), (width), (height))
-                Dim img1 As New Bitmap(width, height)
-                Dim img2 As New Bitmap(width, height)
+                img1 = New Bitmap(width, height)
+                img2 = New Bitmap(width, height)
                 Dim g1 As Graphics = Graphics.FromImage(img1)
                 Dim g2 As Graphics = Graphics.FromImage(img2)
                 g1.DrawImage(Picture1, destRect)
                 g2.DrawImage(Picture2, destRect)
+                g1.Dispose()
+                g2.Dispose()
                 Picture1 = img1
                 Picture2 = img2
             End If
@@ -55,6 +59,10 @@ Public Class VideoCapXReplacement
             CompareImages = percentdiff
         Catch ex As Exception
             If debugactive Then logger.write("CompareImages Error " & ex.Message)
+            CompareImages = -1
+        Finally
+            If img1 IsNot Nothing Then img1.Dispose()
+            If img2 IsNot Nothing Then img2.Dispose()
         End Try
     End Function
 End Class
