@@ -179,14 +179,15 @@ Namespace RenreNex
                     strer &= "</select>"
                 Case "RgbRed"
                     Try
-                        ' The path is relative to the current directory, not startpath. A failed
-                        ' read is ignored and the template from an earlier call is used.
-                        Dim f As TextReader = File.OpenText(ColorPickerFile)
+                        ' The path is relative to startpath. A failed read is ignored and the
+                        ' template from an earlier call is used, if there is one.
+                        Dim f As TextReader = File.OpenText(startpath & ColorPickerFile)
                         colorpickerform = f.ReadToEnd
                         f.Close()
 
                     Catch ex As Exception
                     End Try
+                    If colorpickerform Is Nothing Then Exit Select
                     ' Str gives non-negative numbers a leading space, and Trim removes it before
                     ' the value goes into the placeholder.
                     Dim pickerhtml As String = colorpickerform.Replace("ReplaceRgbRed", Trim(Str(app.myData.caption.RgbRed)))
@@ -345,7 +346,7 @@ Namespace RenreNex
                     If app.myData.videosave.svfiletype = "WMV" Then
                         strer = "Codec of Video Server will be used"
                     Else
-                        strer = "<select name=""" & field & """ size=""" & Trim(Str(fvcx(camnr).vcx.GetAudioCodecCount)) & """ > """
+                        strer = "<select name=""" & field & """ size=""" & Trim(Str(fvcx(camnr).vcx.GetAudioCodecCount)) & """>"
                         Try
                             ' Option values are indices in the order GetAudioCodecName returns
                             ' them, and setspecialfieldVideoSave relies on that order.
@@ -367,7 +368,7 @@ Namespace RenreNex
                     If app.myData.videosave.svfiletype = "WMV" Then
                         strer = "Codec of Video Server will be used"
                     Else
-                        strer = "<select name=""" & field & """ size=""" & Trim(Str(fvcx(camnr).vcx.GetVideoCodecCount)) & """ > """
+                        strer = "<select name=""" & field & """ size=""" & Trim(Str(fvcx(camnr).vcx.GetVideoCodecCount)) & """>"
                         Try
                             ' Option values are indices in the order GetVideoCodecName returns
                             ' them, and setspecialfieldVideoSave relies on that order.
@@ -619,8 +620,8 @@ Namespace RenreNex
                     Case Else
                         fvcx(camnr).write_config()
                 End Select
-                dosave = False
             End If
+            dosave = False
         End Function
 
         Public Sub vserver_restart(ByVal camnr As Integer)
