@@ -258,6 +258,7 @@ Public Class videosaveClass
         svfiletype = videosave.svfiletype
         svaudiocodec = videosave.svaudiocodec
         svvideocodec = videosave.svvideocodec
+        svrecordaudio = videosave.svrecordaudio
         svcodecquality = videosave.svcodecquality
         svkeeprecording = videosave.svkeeprecording
         svstorecaption = videosave.svstorecaption
@@ -285,6 +286,7 @@ Public Class videosaveClass
         videosave.svfiletype = svfiletype
         videosave.svaudiocodec = svaudiocodec
         videosave.svvideocodec = svvideocodec
+        videosave.svrecordaudio = svrecordaudio
         videosave.svcodecquality = svcodecquality
         videosave.svkeeprecording = svkeeprecording
         videosave.svstorecaption = svstorecaption
