@@ -69,6 +69,7 @@ Public Class clsPicture
         loop1 = 10
         While loop1 > 0
             Try
+                ms.SetLength(0)
                 image.Save(ms, mycodec, ep)
                 ' Rewound so the next reader starts at the first byte.
                 ms.Seek(0, SeekOrigin.Begin)
@@ -120,16 +121,16 @@ Public Class clsPicture
                 With Me
                     .setimage(.getimage, fvcx(camnr).cam_property.videoquality)
                 End With
+
+                si = picture.Length
+                picture.Seek(0, SeekOrigin.Begin)
+                read = True  '    read from ms
+                ReDim bytes(si - 1)
+                While picture.Position < si
+                    picture.Read(bytes, 0, bytes.Length)
+                End While
             End SyncLock
             ready = True
-
-            si = picture.Length
-            picture.Seek(0, SeekOrigin.Begin)
-            read = True  '    read from ms
-            ReDim bytes(si)
-            While picture.Position < si
-                picture.Read(bytes, 0, bytes.Length)
-            End While
         Catch ex As Exception
             If debugactive Then logger.write("get picture error " & vbCrLf & ex.Message & ex.StackTrace)
         End Try
@@ -162,6 +163,7 @@ Public Class clsPicture
             While (imgwidth = 0) AndAlso (loop1 > 0)
                 Try
                     loop1 -= 1
+                    If oImg IsNot Nothing Then oImg.Dispose() : oImg = Nothing
                     oImg = CType(image.Clone(), Image)
                     imgwidth = oImg.Width
                     If (imgwidth = 0) Then
@@ -179,7 +181,7 @@ Public Class clsPicture
                 si = ms.Length
                 ms.Seek(0, SeekOrigin.Begin)
                 read = True  '    read from ms
-                ReDim bytes(si)
+                ReDim bytes(si - 1)
                 While ms.Position < si
                     ms.Read(bytes, 0, bytes.Length)
                 End While
@@ -188,6 +190,9 @@ Public Class clsPicture
             End If
         Catch ex As Exception
             If debugactive Then logger.write("get picture(w x h) error max" & Trim(Str(loop1)) & vbCrLf & ex.Message & " " & ex.StackTrace)
+        Finally
+            If img IsNot Nothing Then img.Dispose()
+            If oImg IsNot Nothing Then oImg.Dispose()
         End Try
         Return bytes
     End Function
@@ -198,7 +203,7 @@ Public Class clsPicture
     ''' </summary>
     Public Function scaler(ByVal oImg As Image, ByVal newwidth As Integer, ByVal newheight As Integer) As Image
         Dim nImg As Bitmap = Nothing
-        Dim gfx As Graphics
+        Dim gfx As Graphics = Nothing
         Dim rect As Rectangle
         Dim scaled As Boolean = False
         Dim loop1 As Integer
@@ -207,6 +212,7 @@ Public Class clsPicture
         While scaled = False AndAlso loop1 > 0
             Try
                 loop1 -= 1
+                If nImg IsNot Nothing Then nImg.Dispose() : nImg = Nothing
                 nImg = New Bitmap(newwidth, newheight)
                 gfx = Graphics.FromImage(nImg)
                 gfx.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
@@ -214,8 +220,10 @@ Public Class clsPicture
                 gfx.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
                 rect = New Rectangle(0, 0, newwidth, newheight)
                 gfx.DrawImage(oImg, rect)
+                gfx.Dispose() : gfx = Nothing
                 scaled = True
             Catch ex As Exception
+                If gfx IsNot Nothing Then gfx.Dispose() : gfx = Nothing
                 If debugactive Then logger.write("scaler waiting " & Str(loop1) & vbCrLf & ex.Message & " " & ex.StackTrace & " " & ex.Source)
                 System.Threading.Thread.Sleep(100)
             End Try
