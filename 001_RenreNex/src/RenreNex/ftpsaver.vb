@@ -70,7 +70,7 @@ Public Class ftpSaver
             FTPClient.RemotePort = ftp.ftpport
             Try
                 If FTPClient.Login Then
-                    TimerGrabFrame.Interval = ftp.saveinterval * 1000
+                    If ftp.saveinterval > 0 Then TimerGrabFrame.Interval = ftp.saveinterval * 1000
                     TimerGrabFrame.AutoReset = True
                     UpdateServerLog = "Start FTP Upload timer " & fvcx(fvcxnr).camName
                     TimerGrabFrame.Start()
@@ -80,6 +80,7 @@ Public Class ftpSaver
                 End If
             Catch a As Exception
                 If debugactive Then logger.write("ftp login failed during config read " & a.Message)
+                UpdateServerLog = fvcx(fvcxnr).camName & " FTP login failed during config read: " & a.Message
             End Try
             FTPClient.CloseConnection()
             dontSaveUntil = Environment.TickCount + ftp.motion.MotionIgnoreFirst * 1000
@@ -233,6 +234,7 @@ Partial Friend Class ftpworker
     Sub upload()
 
         Dim errfound As Boolean = False
+        Dim FTPClient As clsFTP = Nothing
         Try
             'first upload a temp file, then rename it
             Dim ftpfile2 As String = ftpfile & ".tmp"
@@ -244,7 +246,7 @@ Partial Friend Class ftpworker
             End If
 
             If havepicture Then ' internal upload
-                Dim FTPClient As New clsFTP(ftphost, ftpdir, ftpuser, ftppassword, ftpport)
+                FTPClient = New clsFTP(ftphost, ftpdir, ftpuser, ftppassword, ftpport)
                 If Not FTPClient.ChangeDirectory(ftpdir) Then myMsgBox("FTP Change Directory failed", MsgBoxStyle.Exclamation, "FTP Upload")
                 FTPClient.DeleteFile(ftpfile2)
                 FTPClient.SetBinaryMode(True)
@@ -278,6 +280,12 @@ Partial Friend Class ftpworker
             WarningServerLog = "FTP Upload to " & ftphost & " as " & ftpuser & " on port " & ftpport & " failed, Error " & e.Message
             If test Then myMsgBox("Upload to " & ftphost & " as " & ftpuser & " failed " & e.Message, MsgBoxStyle.Critical, "FTP Upload")
             errfound = True
+            If Not FTPClient Is Nothing Then
+                Try
+                    FTPClient.CloseConnection()
+                Catch
+                End Try
+            End If
         End Try
         If test And Not errfound Then myMsgBox("Upload to " & ftphost & " as " & ftpuser & " succeeded ", MsgBoxStyle.Information, "FTP Upload")
     End Sub
