@@ -411,6 +411,8 @@ Public Module globals
                 server = server.Substring(0, server.IndexOf(":"))
             Catch ex As Exception
                 utils.WarningServerLog = "Sending Email to " & receiver & ": Could not convert " & server & " to Server Name and Port"
+                msg.Dispose()
+                mclient.Dispose()
                 Return False
             End Try
         End If
@@ -444,7 +446,7 @@ Public Module globals
 
         Dim lr As New LinkedResource(FormGlobals.startpath & "/img/icon.gif", "image/gif")
         lr.ContentId = "icon"
-        If bodyhtml > "" Then av.LinkedResources.Add(lr)
+        If bodyhtml > "" Then av.LinkedResources.Add(lr) Else lr.Dispose()
 
         ' With an HTML body the plain-text view goes first and the HTML view with its pictures
         ' follows; Mono sends a lone view without its linked pictures.
@@ -462,6 +464,9 @@ Public Module globals
             allok = False
             utils.WarningServerLog = "send email error : " & ex.Message
             If debugactive Then logger.write("problems sending email: " & ex.Message)
+        Finally
+            msg.Dispose()
+            mclient.Dispose()
         End Try
         Return allok
     End Function
