@@ -14,14 +14,15 @@ Public Class log
     Dim isTrace As Boolean
     Dim writer As System.IO.StreamWriter
     Dim myTraceLog As System.IO.FileStream
+    Private ReadOnly lockobj As New Object
     Public Property file() As String
         ' for setting and getting the filename
         Get
             Return logfile
         End Get
         Set(ByVal Value As String)
-            'if set to empty then close file
-            If (Value = "") And opened Then
+            'if changed then close file
+            If (Value <> logfile) And opened Then
                 Me.close()
             End If
             logfile = Value
@@ -54,12 +55,13 @@ Public Class log
         Dim needhandling As Boolean
         Try
             If (logfile > "") AndAlso (Not RenreNex.globals.abort) Then
+                SyncLock lockobj
                 If Not opened Then
                     Try
                         If isTrace Then
                             ' Trace mode uses a stream opened by the logger itself; the listener
                             ' then writes every Trace line to it.
-                            myTraceLog = New System.IO.FileStream(logfile, System.IO.FileMode.OpenOrCreate)
+                            myTraceLog = New System.IO.FileStream(logfile, System.IO.FileMode.Append)
                             If isTrace Then
                                 ' set trace to be onle if wanted
                                 Trace.Listeners.Add(New System.Diagnostics.TextWriterTraceListener(myTraceLog))
@@ -137,6 +139,7 @@ Public Class log
                         End SyncLock
                     End If
                 End If
+                End SyncLock
             End If
         Catch
         End Try
@@ -148,6 +151,7 @@ Public Class log
             If isTrace Then
                 ' This removes every trace listener, not only the one added by this logger.
                 Trace.Listeners.Clear()
+                myTraceLog.Close()
 
             Else
                 writer.Close()
