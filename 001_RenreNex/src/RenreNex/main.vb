@@ -177,6 +177,8 @@ Module main
                         ' loop.
                         Application.Run(context)
                     Catch ex5 As Exception
+                        globals.logger.write("Error in form eventqueue : " & ex5.Message & " " & ex5.StackTrace)
+                        globals.logger.flush()
                         End
                     End Try
                 Else : utils.myMsgBox("This version has reached it's life time end," & vbCrLf & " download the latest version, please.", 64, Nothing)
