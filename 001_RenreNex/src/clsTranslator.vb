@@ -20,7 +20,7 @@ Public Class clsTranslator
 
     Public Function Open(ByVal fn As String) As String
         Open = ""
-        Dim fs As FileStream
+        Dim fs As FileStream = Nothing
         Dim br As BinaryReader
         Dim aline As String
         Dim parts(1) As String
@@ -34,7 +34,7 @@ Public Class clsTranslator
                 fs = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
                 br = New BinaryReader(fs)
                 onebyteonechar = ""
-                bytes = br.ReadBytes(fs.Length - 1)
+                bytes = br.ReadBytes(fs.Length)
                 For Each b In bytes
                     Try
                         ' Each byte becomes the char with that code, 0 to 255, so multi-byte UTF-8
@@ -58,6 +58,7 @@ Public Class clsTranslator
                 Next aline
                 fs.Close()
             Catch ex As Exception
+                If fs IsNot Nothing Then fs.Close()
                 canTranslate = False
                 ' Returns the error text and turns translation off. On success the function
                 ' returns "".
