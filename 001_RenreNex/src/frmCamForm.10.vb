@@ -359,8 +359,8 @@ Partial Public Class frmCamForm
             clsFTP.RemotePassword = ftppassword.Text
             clsFTP.RemoteUser = ftpuser.Text
             clsFTP.RemotePath = TextBoxFtpdir.Text
-            clsFTP.RemotePort = CInt(ftpport.Text)
             Try
+                clsFTP.RemotePort = CInt(ftpport.Text)
                 If clsFTP.Login Then
                     Rem ok
                 Else
@@ -421,8 +421,8 @@ Partial Public Class frmCamForm
             clsFTP.RemotePassword = ftppassword.Text
             clsFTP.RemoteUser = ftpuser.Text
             clsFTP.RemotePath = TextBoxFtpdir.Text
-            clsFTP.RemotePort = CInt(ftpport.Text)
             Try
+                clsFTP.RemotePort = CInt(ftpport.Text)
                 If clsFTP.Login Then
                 Else
                     utils.myMsgBox("FTP Login failed" & vbCrLf & clsFTP.MessageString, MsgBoxStyle.Exclamation, GroupBoxFTP.Text & " Test 2 failed")
