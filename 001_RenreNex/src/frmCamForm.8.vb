@@ -74,6 +74,7 @@ Partial Public Class frmCamForm
         ' The request is refused here and vserver_property is left as it was.
         If fvcx(fvcxnr).videosave_property.active Then
             utils.myMsgBox("You can't start the Video Server while Video Save is active", MsgBoxStyle.Information, "Video Server can't start")
+            CheckBoxVserver.Checked = fvcx(fvcxnr).vserver_property.active
             boolvserverchanged = False
             Exit Sub
         End If
@@ -530,15 +531,18 @@ Partial Public Class frmCamForm
             frmWebVideoURL.Show()
         End If
         Me.Cursor = Cursors.Default
-        frmWebVideoURL.Activate()
+        Dim webform As frmWebVideoURL = frmWebVideoURL
+        webform.Activate()
         ' Poll until the URL form reports closed. The form is then disposed and cleared so the
         ' next click builds a new one.
-        Do While Not frmWebVideoURL.isClosed
+        Do While Not webform.isClosed
             Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         Loop
-        frmWebVideoURL.Close()
-        frmWebVideoURL = Nothing
+        webform.Close()
+        If frmWebVideoURL Is webform Then
+            frmWebVideoURL = Nothing
+        End If
         ' Only refresh the frame-rate box when the URL form changed the stored rate.
         If oldframerate <> fvcx(fvcxnr).cam_property.framerates Then
             FrameRate.Text = CStr(fvcx(fvcxnr).cam_property.framerates)
