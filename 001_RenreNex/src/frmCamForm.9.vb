@@ -3,15 +3,29 @@ Imports RenreNex.RenreNex
 Partial Public Class frmCamForm
     Inherits System.Windows.Forms.Form
 
+    Private ReadOnly timerFlagsLock As New Object
+
+    Private Delegate Sub SetDeliverImageCallback(ByVal box As PictureBox, ByVal img As Image)
+
+    Private Sub SetDeliverImage(ByVal box As PictureBox, ByVal img As Image)
+        If box.InvokeRequired Then
+            box.Invoke(New SetDeliverImageCallback(AddressOf SetDeliverImage), New Object() {box, img})
+        Else
+            box.Image = img
+        End If
+    End Sub
+
     Public Sub TimerManage_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles TimerManage.Elapsed
         ' System.Timers.Timer raises Elapsed on pool threads, so a slow tick can overlap the next
         ' one. While this flag is set, an overlapping tick logs and returns at once.
-        If isrunning1 Then ' mutex hack - programmers will need to find a better one
-            If debugactive Then logger.write("Timer CamForm TimerManage still running?")
-            Exit Sub
-        Else
-            isrunning1 = True
-        End If
+        SyncLock timerFlagsLock
+            If isrunning1 Then ' mutex hack - programmers will need to find a better one
+                If debugactive Then logger.write("Timer CamForm TimerManage still running?")
+                Exit Sub
+            Else
+                isrunning1 = True
+            End If
+        End SyncLock
         Dim del1 As set_read_valuesCallback
         Try
             Try
@@ -175,12 +189,14 @@ Partial Public Class frmCamForm
     Public Sub TimerCamFormFrame_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles TimerCamFormFrame.Elapsed
         ' This uses the same overlap guard as TimerManage_Elapsed, with a separate flag for this
         ' timer.
-        If isrunning2 Then
-            If debugactive Then logger.write("Timer CamForm TimerCamFormFrame still running? " & "Interval now " & TimerCamFormFrame.Interval.ToString & "ms")
-            Exit Sub
-        Else
-            isrunning2 = True
-        End If
+        SyncLock timerFlagsLock
+            If isrunning2 Then
+                If debugactive Then logger.write("Timer CamForm TimerCamFormFrame still running? " & "Interval now " & TimerCamFormFrame.Interval.ToString & "ms")
+                Exit Sub
+            Else
+                isrunning2 = True
+            End If
+        End SyncLock
         ' videocheckconditions clears this flag itself, so the checks run once per request and not
         ' on every frame.
         If fvcx(fvcxnr).vserver_property.videocheckconditions Then videocheckconditions()
@@ -196,13 +212,13 @@ Partial Public Class frmCamForm
                     If SelectedTabText = "Capture" Then
 
                         Try
-                            PictureBoxDeliver.Image = fvcx(fvcxnr).PictureMemory.getimage
+                            SetDeliverImage(PictureBoxDeliver, fvcx(fvcxnr).PictureMemory.getimage)
                         Catch ex As Exception
                             If debugactive Then logger.write("camform TimerCamFormFrame Capture Error " & ex.Message)
                         End Try
                     ElseIf SelectedTabText = "PTZ" Then
                         Try
-                            PictureBoxDeliverPTZ.Image = fvcx(fvcxnr).PictureMemory.getimage
+                            SetDeliverImage(PictureBoxDeliverPTZ, fvcx(fvcxnr).PictureMemory.getimage)
                         Catch ex As Exception
                             If debugactive Then logger.write("camform TimerCamFormFrame PTZ Error " & ex.Message)
                         End Try
@@ -460,7 +476,7 @@ Partial Public Class frmCamForm
             CheckBoxVideoSaveCaption.Enabled = False
             TextBoxVideoSaveMotionTrigger.Enabled = False
             ' added 16 dec 2009, avi and audio for aim video server work fine, wmv does do audio
-            If fvcx(fvcxnr).vserver.vaudiochannel < 0 Or fvcx(fvcxnr).vserver.vaudiodevice < 0 Then
+            If fvcx(fvcxnr).vserver.vaudiochannel > -1 And fvcx(fvcxnr).vserver.vaudiodevice > -1 Then
                 RadioButtonWMV.Enabled = True
                 CheckBoxCaptureAudio.Enabled = True
             End If
