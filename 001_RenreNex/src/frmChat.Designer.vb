@@ -83,7 +83,7 @@ Partial Class frmChat
         Me.CheckBoxPopUp.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.HelpProvider1.SetHelpKeyword(Me.CheckBoxPopUp, "chat.html")
         Me.HelpProvider1.SetHelpNavigator(Me.CheckBoxPopUp, System.Windows.Forms.HelpNavigator.Topic)
-        Me.CheckBoxPopUp.Location = New System.Drawing.Point(443, 20)
+        Me.CheckBoxPopUp.Location = New System.Drawing.Point(426, 20)
         Me.CheckBoxPopUp.Name = "CheckBoxPopUp"
         Me.HelpProvider1.SetShowHelp(Me.CheckBoxPopUp, True)
         Me.CheckBoxPopUp.Size = New System.Drawing.Size(96, 16)
