@@ -152,7 +152,7 @@ Public Class frmChat
 				End While
 				if notfound = False Then
 					Try
-                        SyncLock users
+                        SyncLock users.SyncRoot
 						    users.Remove(olduser)
 						    users.Add(newuser)
                         End SyncLock
@@ -263,7 +263,7 @@ Public Class frmChat
 	End Sub
 	''' <summary>
 	''' Moves a known user to the end with a fresh tick, or adds a new one to both the list and the
-	''' list box. The search runs outside the lock.
+	''' list box. The search runs inside the lock.
 	''' </summary>
 	Public Shared sub checkuser(byval user as string)
 		Try
@@ -274,6 +274,7 @@ Public Class frmChat
 			newuser.tick = thetick
 			newuser.user = user
 			foundit = false
+			SyncLock users.SyncRoot
 			Dim iter As System.Collections.IEnumerator = users.GetEnumerator()
 			While iter.MoveNext()
 				olduser = CType(iter.Current, userqel)
@@ -284,16 +285,13 @@ Public Class frmChat
 			End while
 			'thread reading might trigger connectiontimer which might change users at the time and autoscroller
 			if not foundit then
-				SyncLock users.SyncRoot
-					users.Add(newuser)
-				End SyncLock
-				listboxusersAdd(newuser.user)
-				Return
-			End if
-			SyncLock users.SyncRoot
+				users.Add(newuser)
+			Else
 				users.Remove(olduser)
 				users.Add(newuser)
+			End if
 			End SyncLock
+			if not foundit then listboxusersAdd(newuser.user)
 		Catch ex as exception
 			if debugactive then logger.write("error in checkuser " & ex.Message)
 		End Try
@@ -320,7 +318,7 @@ Public Class frmChat
 			else
 				reqlines = maxlines + 1
 			End If
-			Dim reqlines2(reqlines) As String
+			Dim reqlines2(reqlines - 1) As String
 			Array.copy(lines, lines.length -reqlines, reqlines2, 0,  reqlines)
 			chattekst = Join(reqlines2, vbCrLf)
 		Catch ex as exception
@@ -396,6 +394,7 @@ Public Class frmChat
 			' Removing an item breaks the enumerator, so each pass drops at most one expired user
 			' and then starts over. The loop ends after a pass that finds none.
 			Do
+				found = True
 				Try ' in case timing conflicts with manual add/remove of users
 					Dim iter As System.Collections.IEnumerator = users.GetEnumerator()
 					While iter.MoveNext()
@@ -417,7 +416,7 @@ Public Class frmChat
                         Catch ex as exception
 							if debugactive then logger.write("chat timer " & ex.Message & " " & ex.StackTrace)
 						End Try
-						found = True
+						found = False
 					End If
 				Catch
 					' An exception from a list changed by another thread makes the loop run the
