@@ -82,25 +82,25 @@ Partial Public Class frmMain
                         ' running while the camera starts.
                         Dim tries As Integer = 300 ' 30 s
                         Dim count As Integer = 0
-                        CurrentCamConfiguring = fvcx(v).camName
-                        If debugactive Then logger.write("Waiting for " & fvcx(v).camName & " to get ready")
+                        CurrentCamConfiguring = fvcx(configured(v).fvcxnr).camName
+                        If debugactive Then logger.write("Waiting for " & fvcx(configured(v).fvcxnr).camName & " to get ready")
                         Activity = "Waiting..."
-                        Do While count <= tries And Not fvcx(v).cam_property.camrunning
+                        Do While count <= tries And Not fvcx(configured(v).fvcxnr).cam_property.camrunning
                             count += 1
                             Application.DoEvents()
                             System.Threading.Thread.Sleep(100)
                         Loop
-                        If fvcx(v).cam_property.camrunning Then
-                            If debugactive Then logger.write(fvcx(v).camName & " ok")
+                        If fvcx(configured(v).fvcxnr).cam_property.camrunning Then
+                            If debugactive Then logger.write(fvcx(configured(v).fvcxnr).camName & " ok")
                             Activity = "ok"
                         Else
                             Activity = "failed to start"
-                            If debugactive Then logger.write(fvcx(v).camName & " failed to start")
+                            If debugactive Then logger.write(fvcx(configured(v).fvcxnr).camName & " failed to start")
                             ' A camera that did not come up is marked inactive. The whole property
                             ' is read, changed and assigned back.
-                            Dim camprop As frmvcx.camstruc = fvcx(v).cam_property
+                            Dim camprop As frmvcx.camstruc = fvcx(configured(v).fvcxnr).cam_property
                             camprop.active = False
-                            fvcx(v).cam_property = camprop
+                            fvcx(configured(v).fvcxnr).cam_property = camprop
                         End If
                     End If
                 End If
