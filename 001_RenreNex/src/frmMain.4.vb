@@ -29,11 +29,11 @@ Partial Public Class frmMain
 #End Region
 
     ''' <summary>
-    ''' Called on every heartbeat. It does nothing while the server runs, starts it if UseServer is
+    ''' Called on every heartbeat. It does nothing while the server runs with UseServer set, starts it if UseServer is
     ''' set, and otherwise stops it.
     ''' </summary>
     Sub manage_server() ' step funtion
-        If serverrunning Then
+        If serverrunning And config.UseServer Then
         ElseIf config.UseServer Then
             utils.UpdateServerLog = "Server starting"
             utils.Activity = "start web server"
