@@ -176,9 +176,13 @@ Partial Public Class frmMain
                 WebReq = WebRequest.Create(URLString)
                 WebReq.Timeout = 1000
                 WebResp = WebReq.GetResponse()
-                WebSR = New StreamReader(WebResp.GetResponseStream(), System.Text.Encoding.ASCII)
-                html = WebSR.ReadToEnd
-                WebSR.Close()
+                Try
+                    WebSR = New StreamReader(WebResp.GetResponseStream(), System.Text.Encoding.ASCII)
+                    html = WebSR.ReadToEnd
+                    WebSR.Close()
+                Finally
+                    WebResp.Close()
+                End Try
             Catch wex As WebException
                 If debugactive Then logger.write("selftest error 2 " & wex.Message & " " & wex.StackTrace)
                 wsok = False
@@ -197,11 +201,15 @@ Partial Public Class frmMain
                     If debugactive Then logger.write("selftest error 3 on restart " & ex.Message & " " & ex.StackTrace)
                 End Try
                 ws = Nothing
-                ws = New AsynchronousSocketListener()
-                If debugactive Then logger.write("SelfTest starting web server")
-                ' The new listener takes its port from config.Port, not from the textbox the probe
-                ' used.
-                ws.StartListening(config.Port, config.ThreadSleepTime)
+                Try
+                    ws = New AsynchronousSocketListener()
+                    If debugactive Then logger.write("SelfTest starting web server")
+                    ' The new listener takes its port from config.Port, not from the textbox the probe
+                    ' used.
+                    ws.StartListening(config.Port, config.ThreadSleepTime)
+                Catch ex As Exception
+                    If debugactive Then logger.write("selftest error 4 on restart " & ex.Message & " " & ex.StackTrace)
+                End Try
             Else
                 UpdateServerLog = "SelfCheck Web Server ok"
             End If
@@ -471,7 +479,7 @@ Partial Public Class frmMain
 
     Private Sub Labelptzrunning_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Labelptzrunning.Click
         Me.Cursor = Cursors.WaitCursor
-        If configured(currentcamnr).device > "" Then
+        If currentcamnr >= 0 AndAlso configured(currentcamnr).device > "" Then
             Dim struc As frmvcx.ptzstruc = fvcx(configured(currentcamnr).fvcxnr).ptz_property
             ' Same copy, toggle and assign-back pattern for pan-tilt control.
             struc.active = Not struc.active
@@ -483,14 +491,16 @@ Partial Public Class frmMain
 
     Private Sub LabelVserverRunning_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LabelVserverRunning.Click
         Me.Cursor = Cursors.WaitCursor
-        If fvcx(configured(currentcamnr).fvcxnr).videosave_property.active Then
-            myMsgBox("You can't start the Video Server while Video Save is active", MsgBoxStyle.Information, "Video Server can't start")
+        If currentcamnr >= 0 AndAlso configured(currentcamnr).device > "" Then
+            If fvcx(configured(currentcamnr).fvcxnr).videosave_property.active Then
+                myMsgBox("You can't start the Video Server while Video Save is active", MsgBoxStyle.Information, "Video Server can't start")
+            End If
+            ' Same copy, toggle and assign-back pattern for the video server.
+            Dim struc As frmvcx.vserverstruc = fvcx(configured(currentcamnr).fvcxnr).vserver_property
+            struc.active = Not struc.active
+            fvcx(configured(currentcamnr).fvcxnr).vserver_property = struc
+            fvcx(configured(currentcamnr).fvcxnr).Reconfigured = True
         End If
-        ' Same copy, toggle and assign-back pattern for the video server.
-        Dim struc As frmvcx.vserverstruc = fvcx(configured(currentcamnr).fvcxnr).vserver_property
-        struc.active = Not struc.active
-        fvcx(configured(currentcamnr).fvcxnr).vserver_property = struc
-        fvcx(configured(currentcamnr).fvcxnr).Reconfigured = True
         Me.Cursor = Cursors.Default
     End Sub
 
