@@ -128,8 +128,8 @@ Partial Public Class frmMain
         ' Loading values into the boxes during start-up raises TextChanged. This guard keeps that
         ' from marking settings changed or showing messages.
         If Not initdone Then Return
-        If CInt(textport.Text) > 0 Then
-            If systeminfo.GetPortStatus(CInt(textport.Text)) Then
+        If Val(textport.Text) > 0 Then
+            If systeminfo.GetPortStatus(myCint(textport.Text, 8080)) Then
                 myMsgBox("Port " & textport.Text & " is in use already", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Web Server Port")
                 ' Setting the text raises TextChanged again, so 8080 itself goes through the port
                 ' check.
@@ -313,6 +313,10 @@ Partial Public Class frmMain
                     ' A new command goes at the end. The empty placeholder is swapped for the name
                     ' below so list row i always matches CurrentCommands(i).
                     i = CommandList.Items.Count
+                    If i > UBound(CurrentCommands) Then
+                        myMsgBox("No room for more commands", MsgBoxStyle.Exclamation, "Commands")
+                        Return
+                    End If
                     CommandList.Items.Add("")
                 End If
                 CurrentCommands(i).name = TextBoxCommandName.Text
