@@ -63,7 +63,7 @@ Public Class frmPicturemail
         motion.motionemailpicture = CheckBoxEmailPicture.Checked
         ' Val reads the leading number and always uses "." as decimal separator: "2.5" gives 2.5,
         ' "1.2.3" gives 1.2, "" gives 0.
-        motion.motionemailhours = Val(TextBoxEmailHours.Text)
+        motion.motionemailhours = Val(TextBoxEmailHours.Text.Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, "."))
         ' The target is chosen again from the caption, which the constructor built as base caption
         ' plus title, so this must pick the same settings as the constructor. If the base caption
         ' ever contained "ftp", every save would go to the ftp settings.
