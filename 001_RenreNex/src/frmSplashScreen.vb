@@ -35,7 +35,7 @@ Public Class frmSplashScreen
 
     Public Property Status() As String
         Get
-            Return Me.Text
+            Return LabelActivity.Text
         End Get
         Set(ByVal value As String)
             ' Skipping unchanged text avoids a needless cross-thread Invoke and repaint.
