@@ -143,7 +143,7 @@ Public Class frmAddFvcx
                 ' i still holds the free slot because the search loop exited early.
                 For j = fvcx.GetLowerBound(0) To fvcx.GetUpperBound(0)
                     If fvcx(j) Is Nothing Then
-                        ' The handler slot is claimed before setDevice; it stays claimed even if
+                        ' The handler slot is claimed before setDevice; it is released again if
                         ' setDevice fails.
                         configured(i).fvcxnr = j
                         fvcx(j) = New frmvcx
@@ -153,6 +153,8 @@ Public Class frmAddFvcx
                             Application.DoEvents()
                         Else
                             utils.WarningServerLog = "Error adding " + dev
+                            fvcx(j).Dispose()
+                            fvcx(j) = Nothing
                         End If
 
                         ' Runs whether or not setDevice succeeded.
