@@ -481,7 +481,7 @@ Partial Public Class frmvcx
         If test And Not Result Then
             RaiseEvent LogEntry("FTP Upload failed")
             utils.myMsgBox("Upload to " & ftphost & " as " & ftpuser & " failed ", MsgBoxStyle.Critical, "FTP Upload")
-        Else
+        ElseIf test Then
             utils.myMsgBox("Upload to " & ftphost & " as " & ftpuser & " succeeded ", MsgBoxStyle.Information, "FTP Upload")
         End If
     End Sub
@@ -702,9 +702,9 @@ Partial Public Class frmvcx
             Try
                 Dim img As Image
                 Dim i As Integer = 0
-                ' Each pass waits 350 ms so the new format can deliver frames. The loop ends only
-                ' when a grab returns an image of nonzero width; an exception inside a pass just
-                ' leads to another pass.
+                ' Each pass waits 350 ms so the new format can deliver frames. The loop ends when a
+                ' grab returns an image of nonzero width or after pass 16; an exception inside a
+                ' pass just leads to another pass.
                 Do
                     Try
                         i += 1
@@ -712,14 +712,14 @@ Partial Public Class frmvcx
                         img = vcxGrabFrame()
                         If Not cam.driverzoom Then img = zoomer.getimage(img)
                         If globals.debugactive Then globals.logger.write("get highres picture try # " & i & " " & img.Width & "x" & img.Height)
-                        ' From pass 16 on, every pass grabs twice.
+                        ' Pass 16, the last, grabs twice.
                         If img.Width > 0 Or i > 15 Then
                             img = vcxGrabFrame()
                             If img.Width > 0 Then Exit Do
                         End If
                     Catch ex As Exception
                     End Try
-                Loop
+                Loop While i <= 15
                 If CaptionInfo.Active Then
                     img = Overlay.DoOverlay(img, CaptionInfo, True)
                 End If
@@ -1122,13 +1122,6 @@ Partial Public Class frmvcx
                 Else
                     vserver_stop()
                 End If
-                If vcx.InvokeRequired Then
-                    If globals.debugactive Then globals.logger.write("VserverStart invoked")
-                    Dim d As New VserverStartCallback(AddressOf vserver_start)
-                    Me.Invoke(d, New Object() {})
-                Else
-                    vserver_start()
-                End If
                 statechanged = True
                 ' An on-demand server without clients is stopped after 31 calls in a row. Any
                 ' client resets the count.
@@ -1261,6 +1254,7 @@ Partial Public Class frmvcx
                 utils.UpdateServerLog = "Video Server Cam " & globals.fvcx(camnr).camName & " starting on demand port " & vserver.vport
                 Dim ret As Integer
                 ret = vcx.StartBroadcast(vport, Val(vserver.vclients))
+                If ret <> 0 Then vserver.vserverrunning = False
                 vserverstarting = False
                 If globals.debugactive Then globals.logger.write("video server startbroadcast: " & Str(ret))
             End If
@@ -1535,7 +1529,7 @@ Partial Public Class frmvcx
         ' The Closing handler cancels every close, which the base handler would report as a
         ' refusal to end the session. Setting Result to 1 after the base call lets the session
         ' end.
-        If globals.abort Then
+        If m.Msg = &H11 AndAlso globals.abort Then
             m.Result = New System.IntPtr(1)
         End If
     End Sub
@@ -2455,7 +2449,7 @@ Partial Public Class frmvcx
             If camtestsize.Width > 0 And camtestsize.Width > 0 Then
                 zoomer.inputSize(camtestsize)
                 vcx.SetVideoFormat(camtestsize.Width, camtestsize.Height)
-                Dim x As String = sizestr.Substring(sizestr.IndexOf(",") + 1)
+                Dim x As String = sizestr.Substring(sizestr.IndexOf(",") + 1).Trim()
                 For w As Integer = 0 To colorformats.GetUpperBound(0)
                     If colorformats(w) = x Then
                         vcx.ColorFormat = w
@@ -2745,7 +2739,7 @@ Partial Public Class frmvcx
         If vcx.InvokeRequired Then
             If globals.debugactive Then globals.logger.write("vcxConnected invoked")
             Dim d As New vcxConnectedCallback(AddressOf vcxConnected)
-            Me.Invoke(d, New Object() {connected})
+            result = CBool(Me.Invoke(d, New Object() {connected}))
         Else
             Try
                 vcx.Connected = connected
@@ -2799,6 +2793,7 @@ Partial Public Class frmvcx
                         If globals.debugactive Then globals.logger.write("tuner.txt error " & ex.Message)
                     End Try
                 Next
+                If cnt > 0 Then ReDim Preserve channels(cnt - 1)
                 Array.Sort(channels)
                 havechannels = True
                 vcx.SetTunerChannel(channels(0))
@@ -2856,8 +2851,8 @@ Partial Public Class frmvcx
                         If globals.debugactive Then globals.logger.write("videoinput.txt error " & ex.Message)
                     End Try
                 Next
-                ' Two or fewer entries switch input selection off.
-                If cnt <= 2 Then
+                ' Fewer than two entries switch input selection off.
+                If cnt < 2 Then
                     If globals.debugactive Then globals.logger.write(camName() & " Video Input switching off as there was only one entry in  " & inputfile)
                     cam.hasVideoInputs = False
                 End If
@@ -3276,6 +3271,7 @@ Partial Public Class frmvcx
                             motionimage = vcxGrabFrame()
                             motionpic.imagetime = frmMain.myDateString()
                             dmc2 = True
+                            DoMotionCheckSub = True
                             motionpic.motionlevel = motionlevel
                             If motion.motionbeep Then
                                 motionsound(motion.musicfile)
