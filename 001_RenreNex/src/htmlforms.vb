@@ -124,12 +124,12 @@ Module htmlforms
         Dim html As String = ""
         For index As Integer = values.GetLowerBound(0) To values.GetUpperBound(0)
             If values(index) = selected Then
-                html &= vbCrLf & "<input type=radio name=""" & name & """ value=""" & values(index) & """ selected><b>" & values(index) & "</b><br>"
+                html &= vbCrLf & "<input type=radio name=""" & name & """ value=""" & values(index) & """ checked><b>" & values(index) & "</b><br>"
             Else
-                html &= vbCrLf & "<option value=""" & values(index) & """> " & values(index) & "<br>"
+                html &= vbCrLf & "<input type=radio name=""" & name & """ value=""" & values(index) & """> " & values(index) & "<br>"
             End If
         Next
-        html = html & "</select>"
+        html = html & vbCrLf
 
         Return html
     End Function
@@ -308,10 +308,11 @@ Module htmlforms
                     If debugactive Then logger.write("Error in setvalueform_cont Boolean field" & field & " " & ex.Message & vbCrLf & ex.StackTrace)
                 End Try
             ElseIf type = "System.Int32" Then
-                Dim b As Integer = CInt(value)
                 Try
+                    Dim b As Integer = CInt(value)
                     thefield.SetValue(obj, b)
                 Catch ex As Exception
+                    msg = "Invalid value for " & System.Net.WebUtility.HtmlEncode(field)
                     If debugactive Then logger.write("Error in setvalueform_cont Int32  field" & field & " " & ex.Message & vbCrLf & ex.StackTrace)
                 End Try
             ElseIf type = "System.Double" Then
@@ -330,8 +331,13 @@ Module htmlforms
                 End Try
             Else
                 Try
-                    value = CStr(Convert.ChangeType(value, thefield.FieldType))
-                    thefield.SetValue(obj, value)
+                    Dim converted As Object
+                    If thefield.FieldType.IsEnum Then
+                        converted = [Enum].Parse(thefield.FieldType, value)
+                    Else
+                        converted = Convert.ChangeType(value, thefield.FieldType)
+                    End If
+                    thefield.SetValue(obj, converted)
                 Catch ex As Exception
                     If debugactive Then logger.write("Error in setvalueform_cont case else  field" & field & " " & ex.Message & vbCrLf & ex.StackTrace)
                 End Try
@@ -386,7 +392,7 @@ exit_:
         Next
         add = add & "</select></p><p><input type=submit value=""" & app.Translator.Translate("Select Camera") & """></p></form>"
         add &= "</td><td>"
-        If camnr > -1 Then
+        If camnr > -1 AndAlso fvcx(camnr) IsNot Nothing Then
             If fvcx(camnr).cam_property.active Then
                 add = add & "<a target=""_blank"" href=""" & config_property.RenreNexURL & "&cam=" & Trim(Str(camnr)) & """><img src=""../current" & Trim(Str(camnr)) & ".jpg"" alt=""" & System.Net.WebUtility.HtmlEncode(fvcx(camnr).camName) & """ ></a>"
             End If
