@@ -23,11 +23,12 @@ Public Class ImageZoomer
         End Get
         Set(ByVal Value As Double)
             If debugactive Then logger.write("zoomer set to " & Value.ToString)
-            ' With driver zoom, currentzoom 1 lets getimage pass frames through when the sizes
-            ' match.
+            ' With driver zoom, currentzoom maps the full input width onto the output; it is 1,
+            ' so getimage passes frames through, when the sizes match.
             If fvcx(fvcxnr).cam_property.driverzoom Then
                 showzoom = Value
                 currentzoom = 1
+                If currentoutputsize.Width > 0 Then currentzoom = currentinputsize.Width / currentoutputsize.Width
             Else
                 Try
                     ' Truncates to two decimals, so 1.239 becomes 1.23.
@@ -105,6 +106,7 @@ Public Class ImageZoomer
 
         ' Create the dest Bitmap and Graphics object. 
         newimage = Nothing
+        imageGraphics = Nothing
         Try
             newimage = New Bitmap(currentoutputsize.Width, currentoutputsize.Height, image.PixelFormat)
 
@@ -116,6 +118,8 @@ Public Class ImageZoomer
             imageGraphics.DrawImage(image, srcrect, destRect, pixelunit)
         Catch ex As Exception
             If debugactive Then logger.write("getimage " & ex.Message)
+        Finally
+            If imageGraphics IsNot Nothing Then imageGraphics.Dispose()
         End Try
 
         ' Nothing if creating the bitmap failed.
