@@ -127,6 +127,10 @@ Public Class mover
     Public Sub TpReOpen()
         CloseDevice()
         hDevice = CamControl.TPOpen(inDevice)
+        If hDevice > 0 Then
+            active = True
+            If movetimer IsNot Nothing Then movetimer.Start()
+        End If
     End Sub
 
     Public Sub OpenTiltPanDevice(ByVal device As String, ByVal camtype As String)
@@ -222,8 +226,9 @@ Public Class mover
             ' budget.
             Dim delay As Integer = 5000
             Dim stepsize As Integer
-            While doMyMoveQueue.Count > 0 And Not moverabort
+            While Not moverabort
                 SyncLock (doMyMoveQueue)
+                    If doMyMoveQueue.Count = 0 Then Exit While
                     movestep = doMyMoveQueue.Dequeue
                 End SyncLock
 
@@ -342,7 +347,11 @@ Public Class mover
                 End SyncLock ' movequeue
             End While ' count > 0
             ' Discards moves left over when moverabort ended the loop.
-            doMyMoveQueue.Clear()
+            If moverabort Then
+                SyncLock (doMyMoveQueue)
+                    doMyMoveQueue.Clear()
+                End SyncLock
+            End If
         Catch ex As Exception
             If globals.debugactive Then
                 logger.write(camname + " doMyMove Error: " + ex.Message)
@@ -568,6 +577,7 @@ Public Class mover
             lastmoving = Environment.TickCount
             ismoving = False
         Catch ex As Exception
+            ismoving = False
             If globals.debugactive Then
                 logger.write(camname + " DoMove Error: " + ex.Message)
             End If
