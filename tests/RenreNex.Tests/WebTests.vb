@@ -261,23 +261,29 @@ Public Class WebTests
         Dim other As New HttpListener
         other.Prefixes.Add("http://127.0.0.1:" & otherport & "/")
         other.Start()
+        ' the second page is sent in chunks, without a length
         Dim served As New Threading.Thread(Sub()
-                                               Dim ctx As HttpListenerContext = other.GetContext()
-                                               Dim b() As Byte = Encoding.ASCII.GetBytes("page of " & ctx.Request.Url.AbsolutePath)
-                                               ctx.Response.ContentType = "text/plain"
-                                               ctx.Response.ContentLength64 = b.Length
-                                               ctx.Response.OutputStream.Write(b, 0, b.Length)
-                                               ctx.Response.Close()
+                                               For Each inchunks As Boolean In {False, True}
+                                                   Dim ctx As HttpListenerContext = other.GetContext()
+                                                   Dim b() As Byte = Encoding.ASCII.GetBytes("page of " & ctx.Request.Url.AbsolutePath)
+                                                   ctx.Response.ContentType = "text/plain"
+                                                   If inchunks Then ctx.Response.SendChunked = True Else ctx.Response.ContentLength64 = b.Length
+                                                   ctx.Response.OutputStream.Write(b, 0, b.Length)
+                                                   ctx.Response.Close()
+                                               Next
                                            End Sub)
         served.Start()
         globals.config.Proxies = New String() {"'Other','other','http://127.0.0.1:" & otherport & "'"}
         main.set_config(False)
         StartServer()
         Dim answer As String = Ask("/other/inner.txt")
+        Dim chunked As String = Ask("/other/chunked.txt")
         served.Join(10000)
         other.Close()
         Assert.Equal("200", StatusOf(answer))
         Assert.EndsWith("page of /inner.txt", answer)
+        Assert.EndsWith("page of /chunked.txt", chunked)
+        Assert.DoesNotContain("Transfer-Encoding", chunked)
     End Sub
 
     <Fact>
@@ -386,6 +392,7 @@ Public Class WebTests
         ' the web page's channel-up link
         Assert.Equal("Set TV channel to  4", BodyOf(AskPumping("/channel=++A")))
         Assert.True(CurrentColour().B > 200)
+        Assert.Equal("Channel change failed", BodyOf(AskPumping("/channel=x")))
     End Sub
 
     <Fact>
