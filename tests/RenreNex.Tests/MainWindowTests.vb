@@ -189,6 +189,29 @@ Public Class MainWindowTests
         Assert.InRange(y, 0, pane.ClientSize.Height - 1)
     End Sub
 
+    ' The pane holds its last 200 lines: a message of two lines in a full pane, and a warning,
+    ' stay as they came, the warning in red.
+    <Fact>
+    Public Sub FullMessagesPaneKeepsTheNewestLinesAndItsWarningsRed()
+        Dim f = StartBehindTheChecks()
+        For i As Integer = 1 To 210
+            utils.UpdateServerLog = "message " & i
+        Next
+        utils.WarningServerLog = "camera lost"
+        utils.UpdateServerLog = "first" & vbNewLine & "second"
+        utils.UpdateServerLog = "third"
+        Dim pane = FormGlobals.ServerLog
+        Dim text = pane.Text
+        pane.Select(text.IndexOf("camera lost"), 4)
+        Dim warning = pane.SelectionColor
+        pane.Select(text.IndexOf("third"), 4)
+        Dim plain = pane.SelectionColor
+        f.Close()
+        Assert.Contains("second", text)
+        Assert.Equal(Color.Red, warning)
+        Assert.NotEqual(Color.Red, plain)
+    End Sub
+
     <Fact>
     Public Sub LiveViewTitleIsTheCamerasName()
         Dim devices = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
