@@ -81,7 +81,7 @@ Public Class FtpTests
     <Fact>
     Public Sub TestUploadReportsTheServersMessageForAWrongPassword()
         startcam()
-        ' What Test Configuration starts after its checks (frmCamForm.10.vb ButtonFTPTest_Click).
+        ' What Test Configuration starts after its checks (frmCamForm.SaveAndUpload.vb ButtonFTPTest_Click).
         Dim fw As New ftpworker("127.0.0.1", "renrenex", "wrong", "cam", "test.jpg", port, 80, 0, True)
         fw.upload()
         Assert.Contains("as renrenex on port " & port & " failed, Error 530 Login incorrect.", FormGlobals.ServerLog.Text)

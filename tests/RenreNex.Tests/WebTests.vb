@@ -290,7 +290,7 @@ Public Class WebTests
     Public Sub SelfTestIsAnsweredWithoutPassword()
         globals.config.ServerProtected = True
         StartServer()
-        ' the self-check's probe (frmMain.5.vb) only needs an answer
+        ' the self-check's probe (frmMain.SelfCheckAndDevices.vb) only needs an answer
         Dim req As WebRequest = WebRequest.Create("http://127.0.0.1:" & port & "/SelfTest")
         req.Timeout = 5000
         Using resp As WebResponse = req.GetResponse()
@@ -494,7 +494,7 @@ Public Class WebTests
         Assert.Equal("200", StatusOf(answer))
         Assert.Contains("value=""Front Porch""", BodyOf(answer))
         Assert.Equal("Front Porch", cam.cam_property.name)
-        ' the camera form reloads its fields when it sees Reconfigured (frmCamForm.9.vb)
+        ' the camera form reloads its fields when it sees Reconfigured (frmCamForm.TimersAndVideoSave.vb)
         Assert.True(cam.Reconfigured)
         AskPumping("/server-admin/rEgIsTeRlocalsaveClass?12:00:01", AdminAuth(), "POST", "rEgIsTeR=localsaveClass&acam=0&saveinterval=42")
         Assert.Equal(42, cam.localsave_property.saveinterval)
