@@ -353,13 +353,13 @@ Partial Public Class frmCamForm
 
 #End Region
     ''' <summary>
-    ''' WM_QUERYENDSESSION (&amp;H11) is sent on logoff, shutdown or reboot. Setting globals.abort
+    ''' WM_QUERYENDSESSION is sent on logoff, shutdown or reboot. Setting globals.abort
     ''' before the base handler runs lets the rest of the program see the shutdown. Any exception
     ''' from the base handler is swallowed so it cannot stop the session from ending.
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message) 'should pick up non canceled messages
         ' catch all messges
-        If m.Msg = &H11 Then  'WM_QUERYENDSESSION Param=wParam
+        If m.Msg = globals.WM_QUERYENDSESSION Then
             If globals.debugactive Then globals.logger.write("CamForm queryendsession: this is a logoff, shutdown, or reboot")
             globals.abort = True
         End If

@@ -459,9 +459,9 @@ Partial Public Class frmMain
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
 
         Dim handled As Boolean = False
-        ' Message &H18 is WM_SHOWWINDOW. While StartHidden is set it is swallowed, so the form
+        ' While StartHidden is set WM_SHOWWINDOW is swallowed, so the form
         ' stays minimized, hidden and off the taskbar, whatever tries to show it.
-        If m.Msg = &H18 AndAlso config.StartHidden Then
+        If m.Msg = globals.WM_SHOWWINDOW AndAlso config.StartHidden Then
             handled = True
             Me.WindowState = FormWindowState.Minimized
             Me.ShowInTaskbar = False

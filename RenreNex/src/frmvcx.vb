@@ -1519,9 +1519,9 @@ Partial Public Class frmvcx
     End Property
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-        ' &H11 is WM_QUERYENDSESSION, which Windows sends on logoff or shutdown. It sets
+        ' Windows sends WM_QUERYENDSESSION on logoff or shutdown. It sets
         ' globals.abort, and that flag also decides the reply below.
-        If m.Msg = &H11 Then
+        If m.Msg = globals.WM_QUERYENDSESSION Then
             If globals.debugactive Then globals.logger.write("frmvcx queryendsession: this is a logoff, shutdown, or reboot")
             globals.abort = True
         End If
@@ -1529,7 +1529,7 @@ Partial Public Class frmvcx
         ' The Closing handler cancels every close, which the base handler would report as a
         ' refusal to end the session. Setting Result to 1 after the base call lets the session
         ' end.
-        If m.Msg = &H11 AndAlso globals.abort Then
+        If m.Msg = globals.WM_QUERYENDSESSION AndAlso globals.abort Then
             m.Result = New System.IntPtr(1)
         End If
     End Sub
