@@ -136,7 +136,7 @@ Namespace RenreNex
             Dim trythis As Integer = -1
 
             Dim channelcount As Integer = 100
-            Dim step_Renamed As Integer = 0
+            Dim seekstep As Integer = 0
 
             If Not inhandletuner Then
                 inhandletuner = True
@@ -211,19 +211,19 @@ Namespace RenreNex
                         ' channel is already set and read back by then, and the outer Catch takes
                         ' the exception, so a plain "+" or "-" still works and reports trythis.
                         If req.Substring(valpos, 2) = "++" Then
-                            step_Renamed = 1
+                            seekstep = 1
                         ElseIf req.Substring(valpos, 2) = "--" Then
-                            step_Renamed = -1
+                            seekstep = -1
                         End If
-                        ' step_Renamed is an Integer used as a condition, so any non-zero step
+                        ' seekstep is an Integer used as a condition, so any non-zero step
                         ' counts as True.
-                        If step_Renamed Then
+                        If seekstep Then
                             ' Seek mode for "++" or "--": step one channel at a time until
                             ' GetTunerSignal reports 1, for at most 100 steps (channelcount). A
                             ' read-back that differs from the requested channel ends the search
                             ' early, with a warning only when the read-back is negative.
                             While (globals.fvcx(camnr).vcx.GetTunerSignal <> 1 AndAlso channelcount > 0)
-                                newchannel = newchannel + step_Renamed
+                                newchannel = newchannel + seekstep
                                 channelcount = channelcount - 1
                                 globals.fvcx(camnr).vcx.SetTunerChannel(newchannel)
                                 trythis = globals.fvcx(camnr).vcx.SetTunerChannel(-1)
