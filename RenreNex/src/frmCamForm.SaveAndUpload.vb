@@ -392,7 +392,6 @@ Partial Public Class frmCamForm
 
 
     Private Sub ButtonFTPTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFTPTest.Click
-        ' AA016
         Dim cmsg As String = ""
         Dim ftle As String
         Dim fltest As Boolean = False

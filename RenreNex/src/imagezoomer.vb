@@ -17,9 +17,7 @@ Public Class ImageZoomer
     ''' </summary>
     Public Property zoom() As Double
         Get
-            Dim i As Double
-            i = showzoom
-            Return i
+            Return showzoom
         End Get
         Set(ByVal Value As Double)
             If debugactive Then logger.write("zoomer set to " & Value.ToString)

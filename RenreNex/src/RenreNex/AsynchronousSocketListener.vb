@@ -93,8 +93,8 @@ Public Class AsynchronousSocketListener
         Dim always As Boolean = True
 
         If debugactive Then logger.write("My local IpAddress is :" & _
-            IPAddress.Parse(localEndPoint.Address.ToString).ToString & _
-            " port number " & localEndPoint.Port.ToString.ToString)
+            localEndPoint.Address.ToString & _
+            " port number " & localEndPoint.Port.ToString)
 
         ' Bind the socket to the local endpoint and listen for incoming connections.
 

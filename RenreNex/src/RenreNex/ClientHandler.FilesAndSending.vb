@@ -170,8 +170,7 @@ Partial Public Class ClientHandler
             End If
             ' SSI output is always labelled text/html, including .js and .inc files.
             mimetype = "text/html"
-            Dim [nothing] As String = ""
-            SendHeader(result.Length, [nothing], Format(ftime, "R"))
+            SendHeader(result.Length, "", Format(ftime, "R"))
             Send(result)
             If close Then client_status = 5
             Return True
