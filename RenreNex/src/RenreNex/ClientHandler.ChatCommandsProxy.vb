@@ -54,7 +54,7 @@ Namespace RenreNex
                     Case "check"
                         'check if user has logged in, reply username if ok, else reply not_logged_in
                         contents = "#" & Trim(Str(frmChat.lastchat)) & " done"
-                        checkuser(mycommand(2))
+                        frmChat.checkuser(mycommand(2))
                     Case "msg"
                         'user sends message to chatserver
 

@@ -668,14 +668,12 @@ Partial Public Class ClientHandler
             ut.tick = timeout
             ut.user = user
             Dim found As Boolean = False
-            SyncLock frmChat.users.SyncRoot
             For Each utmp In frmChat.users
                 If utmp.user = ut.user Then
                     found = True
                     Exit For
                 End If
             Next
-            End SyncLock
             If (found = False) Then
                 SyncLock frmChat.users.SyncRoot
                     frmChat.users.Add(ut)
