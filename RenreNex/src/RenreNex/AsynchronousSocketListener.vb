@@ -87,8 +87,7 @@ Public Class AsynchronousSocketListener
         ' Establish the local endpoint for the socket.
         Dim ipHostInfo As IPHostEntry = Dns.GetHostEntry(Dns.GetHostName())
         Dim localIp As IPAddress = GetIPAddress()
-        Dim portNum As Integer = config.Port
-        Dim localEndPoint As New IPEndPoint(localIp, Me.portNum)
+        Dim localEndPoint As New IPEndPoint(localIp, portNum)
 
         Dim always As Boolean = True
 
@@ -102,7 +101,7 @@ Public Class AsynchronousSocketListener
             listener.Bind(localEndPoint)
             listener.Listen(100)
         Catch ex As Exception
-            myMsgBox("Could not open port " & Trim(Str(Me.portNum)) & " " & ex.Message, MsgBoxStyle.Critical, "Web Server Start")
+            myMsgBox("Could not open port " & Trim(Str(portNum)) & " " & ex.Message, MsgBoxStyle.Critical, "Web Server Start")
             always = False
         End Try
 
