@@ -111,12 +111,10 @@ Public Class MyRichtextAutoScroll
 
         Set(ByVal Value As String)
             Try
-                Dim pos As Integer
                 If Value > "" Then
                     If intNoDuplicates AndAlso Value = lasttextadded Then
                         'DO NOTHING
                     Else
-                        pos = Me.Text.Length
                         lasttextadded = Value
                         MeAddText(Value)
                         Dim nStart As Integer = Me.Find(Value, 0, RichTextBoxFinds.NoHighlight Or RichTextBoxFinds.Reverse)
@@ -165,11 +163,9 @@ Public Class MyRichtextAutoScroll
             Dim d As New MeAddTextCallback(AddressOf MeAddText)
             Me.Invoke(d, New Object() {text})
         Else
-            Dim ar() As String
             If maxlines < 0 Then maxlines = CInt(Me.Height / Me.FontHeight - 2)
             If abort Then Return
 
-            ReDim ar(maxlines)
             If text.Length > 2 Then
                 Me.SuspendLayout()
 
