@@ -255,7 +255,7 @@ Partial Public Class ClientHandler
                 includeframeratescreen = AspFile.IndexOf("<!--#include tuner -->")
                 inputindex = AspFile.IndexOf("<!--#include videoinput -->")
                 fblock = AspFile.IndexOf("<!--#include start ")
-                If debugactive AndAlso fblock > -1 Then logger.write("found ssi " & AspFile.Substring(fblock + ("<!--#include start ").Length, Math.Min(10, AspFile.Length - fblock - ("<!--#include start ").Length)))
+                If debugactive AndAlso fblock > -1 Then logger.write("found ssi " & Mid(AspFile, fblock + ("<!--#include start ").Length + 1, 10))
             Loop
 
             ' These markers are replaced only once, after the loop. Markers inside the inserted
