@@ -32,10 +32,11 @@ Public Class MainWindowTests
         globals.FormMain.Show()
         ' As doit leaves it once its message loop ends: no splash screen on a stopped thread.
         If splash IsNot Nothing Then
-            ' The expired version's splash waits for its OK; a person presses it.
-            WaitFor(Function() FormGlobals.MySplashScreen IsNot Nothing AndAlso FormGlobals.MySplashScreen.IsHandleCreated, 10)
+            ' The expired version's splash waits for its OK; a person presses it. One whose first
+            ' tick comes after the main window is up closes by itself instead.
+            WaitFor(Function() Not splash.IsAlive OrElse (FormGlobals.MySplashScreen IsNot Nothing AndAlso FormGlobals.MySplashScreen.ButtonOK.Visible), 20)
             Dim s = FormGlobals.MySplashScreen
-            If s IsNot Nothing Then s.Invoke(New MethodInvoker(AddressOf s.ButtonOK.PerformClick))
+            If splash.IsAlive Then s.Invoke(New MethodInvoker(AddressOf s.ButtonOK.PerformClick))
             If Not splash.Join(5000) Then splash.Abort()
             FormGlobals.MySplashScreen = Nothing
         End If

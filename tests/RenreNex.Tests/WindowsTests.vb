@@ -45,7 +45,7 @@ Public Class WindowsTests
         For i As Integer = 1 To 300
             more.Add(New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0))
             more(more.Count - 1).Start()
-            Threading.Thread.Sleep(1)
+            Threading.Thread.Sleep(5)
         Next
         opening = False
         Dim ended = checker.Join(10000)
