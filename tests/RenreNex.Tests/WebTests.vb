@@ -291,11 +291,7 @@ Public Class WebTests
         globals.config.ServerProtected = True
         StartServer()
         ' the self-check's probe (frmMain.SelfCheckAndDevices.vb) only needs an answer
-        Dim req As WebRequest = WebRequest.Create("http://127.0.0.1:" & port & "/SelfTest")
-        req.Timeout = 5000
-        Using resp As WebResponse = req.GetResponse()
-            Assert.StartsWith("SelfTest ok", New IO.StreamReader(resp.GetResponseStream()).ReadToEnd())
-        End Using
+        Assert.Contains(vbCrLf & vbCrLf & "SelfTest ok", Ask("/SelfTest"))
     End Sub
 
     <Fact>
