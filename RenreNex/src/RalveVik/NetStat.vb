@@ -237,6 +237,7 @@ Namespace RalveVik
                     _icmpiSent.ParameterProblemMessages = SafeConvert.ToInt32(_icmp.stats.icmpOutStats.dwParmProbs)
                     _icmpiSent.RedirectMessages = SafeConvert.ToInt32(_icmp.stats.icmpOutStats.dwRedirects)
                     _icmpiSent.SourceQuenchMessages = SafeConvert.ToInt32(_icmp.stats.icmpOutStats.dwSrcQuenchs)
+                    _icmpiSent.TTLExceededMessages = SafeConvert.ToInt32(_icmp.stats.icmpOutStats.dwTimeExcds)
                     _icmpiSent.TimeStampReplies = SafeConvert.ToInt32(_icmp.stats.icmpOutStats.dwTimestampReps)
                     _icmpiSent.TimeStampRequests = SafeConvert.ToInt32(_icmp.stats.icmpOutStats.dwTimestamps)
 
@@ -251,6 +252,7 @@ Namespace RalveVik
                     _icmpiReceived.ParameterProblemMessages = SafeConvert.ToInt32(_icmp.stats.icmpInStats.dwParmProbs)
                     _icmpiReceived.RedirectMessages = SafeConvert.ToInt32(_icmp.stats.icmpInStats.dwRedirects)
                     _icmpiReceived.SourceQuenchMessages = SafeConvert.ToInt32(_icmp.stats.icmpInStats.dwSrcQuenchs)
+                    _icmpiReceived.TTLExceededMessages = SafeConvert.ToInt32(_icmp.stats.icmpInStats.dwTimeExcds)
                     _icmpiReceived.TimeStampReplies = SafeConvert.ToInt32(_icmp.stats.icmpInStats.dwTimestampReps)
                     _icmpiReceived.TimeStampRequests = SafeConvert.ToInt32(_icmp.stats.icmpInStats.dwTimestamps)
 
@@ -276,6 +278,7 @@ Namespace RalveVik
                 ' IcmpInfo object.
                 ' Need to reconsider this disposal process.
                 Marshal.FreeHGlobal(_iptrIcmpStats)
+                _iptrIcmpStats = IntPtr.Zero
             End Sub
 
             ''' <summary>
@@ -524,7 +527,7 @@ Namespace RalveVik
             ''' </summary>
             Private Structure _MIB_IPSTATS
 
-                ' specifies whether IP forwarding is enabled
+                ' specifies whether IP forwarding is enabled (1) or disabled (2)
                 <MarshalAs(UnmanagedType.U4)> Public dwForwarding As UInt32
                 ' default time-to-live (TTL)
                 <MarshalAs(UnmanagedType.U4)> Public dwDefaultTTL As UInt32
@@ -595,7 +598,7 @@ Namespace RalveVik
 
             Public ReadOnly Property IpForwardingEnabled() As Boolean
                 Get
-                    Return Convert.ToBoolean(_ipstats.dwForwarding)
+                    Return _ipstats.dwForwarding = 1
                 End Get
             End Property
 
@@ -772,6 +775,7 @@ Namespace RalveVik
                 ' should be called.
                 ' Need to reconsider this disposal process.
                 Marshal.FreeHGlobal(_iptrIpStats)
+                _iptrIpStats = IntPtr.Zero
 
             End Sub
 
@@ -1081,6 +1085,7 @@ Namespace RalveVik
 
                 ' Free the unmanaged memory.
                 Marshal.FreeHGlobal(_iptrTcpStats)
+                _iptrTcpStats = IntPtr.Zero
             End Sub
 
             ''' <summary>
