@@ -1,5 +1,6 @@
 /* Stands in for kernel32.dll (Windows) on Linux: GetComputerNameA, which systeminfo.dok calls for
-   the machine's name. Mono loads this library as libkernel32.so for "kernel32.dll". */
+   the machine's name, and GetProcessHeap, which NetStat's extended TCP table read calls.
+   Mono loads this library as libkernel32.so for "kernel32.dll". */
 #include <errno.h>
 #include <string.h>
 #include <unistd.h>
@@ -27,4 +28,13 @@ int GetComputerNameA(char *buf, unsigned int *size)
     memcpy(buf, name, len + 1);
     *size = (unsigned int)len;
     return 1;
+}
+
+/* The process's default heap. Here the C library's heap serves the process; its handle is the
+   address of this marker, which callers only hand back to the heap functions. */
+static char process_heap;
+
+void *GetProcessHeap(void)
+{
+    return &process_heap;
 }

@@ -12,8 +12,14 @@ Public Class WindowsTests
         Assert.Equal(id, systeminfo.getMachineID())
     End Sub
 
-    <Fact>
-    Public Sub PortCheckSeesAListeningPort()
+    ''' <summary>With the version flag set, as on Windows from XP on, whose current iphlpapi (like the
+    ''' stand-in) has no AllocateAndGetTcpExTableFromStack.</summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub PortCheckSeesAListeningPort(ByVal xpOrGreater As Boolean)
+        Dim flag As Reflection.FieldInfo = GetType(Global.RenreNex.RalveVik.NetStat).GetField("_blnIsOSXPOrGreater", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        flag.SetValue(Nothing, xpOrGreater)
         Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         listener.Start()
         Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
@@ -23,6 +29,7 @@ Public Class WindowsTests
             listener.Stop()
         End Try
         Assert.Equal(0, systeminfo.GetPortStatus(port))
+        flag.SetValue(Nothing, False)
     End Sub
 
     <Fact>

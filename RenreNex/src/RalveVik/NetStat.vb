@@ -46,6 +46,10 @@ Namespace RalveVik
         Private Shared Function GetProcessHeap() As IntPtr
         End Function
 
+        <DllImport("kernel32.dll", EntryPoint:="HeapFree")> _
+        Private Shared Function HeapFree(ByVal hHeap As IntPtr, ByVal dwFlags As UInt32, ByVal lpMem As IntPtr) As Boolean
+        End Function
+
 #End Region
 
 #Region " Constructors "
@@ -1260,13 +1264,13 @@ Namespace RalveVik
 
             ''' <summary>
             ''' AllocateAndGetTcpExTableFromStack allocates the table itself from the heap passed
-            ''' in. It writes the table's address into the 4-byte buffer iptrTcpTable, and the rows
-            ''' are read through that address. Each row is 24 bytes: the five _MIB_TCPROW fields
+            ''' in. It writes the table's address into the pointer-sized buffer iptrTcpTable, and the
+            ''' rows are read through that address. Each row is 24 bytes: the five _MIB_TCPROW fields
             ''' followed by the owning process ID.
             ''' </summary>
             Private Sub GetTcpTableEx()
 
-                Dim iptrTcpTable As IntPtr = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(UInt32)))
+                Dim iptrTcpTable As IntPtr = Marshal.AllocHGlobal(IntPtr.Size)
                 Dim dwError As UInt32
                 Dim bOrder As Boolean
                 Dim dwFlags As UInt32
@@ -1286,12 +1290,20 @@ Namespace RalveVik
                 ' Retrieves a table that contains a list of TCP/IP sockets.
                 ' The TCP connection table includes the Process ID (PID) of the owner.
                 ' iptrTcpTable receives a pointer to the MIB_TCPTABLEEX structure.
-                dwError = GetTcpTableEx(iptrTcpTable, bOrder, hProcHeap, dwReserved, dwFlags)
+                ' Current versions of iphlpapi no longer have this export; the table without
+                ' process IDs is read instead.
+                Try
+                    dwError = GetTcpTableEx(iptrTcpTable, bOrder, hProcHeap, dwReserved, dwFlags)
+                Catch ex As EntryPointNotFoundException
+                    Marshal.FreeHGlobal(iptrTcpTable)
+                    GetTcpTable()
+                    Return
+                End Try
 
                 If dwError.Equals(NO_ERROR) Then
 
                     ' Specifying pointers to Unmanaged Code via the class System.IntPtr.
-                    Dim iptrCursor As IntPtr = New IntPtr(Marshal.ReadInt32(iptrTcpTable))
+                    Dim iptrCursor As IntPtr = Marshal.ReadIntPtr(iptrTcpTable)
                     Dim iptrResume As IntPtr = iptrCursor
                     ' The first DWORD at the table address is the entry count. Rows follow at 4 +
                     ' n * 24, so with 3 entries they sit at offsets 4, 28 and 52.
@@ -1351,12 +1363,14 @@ Namespace RalveVik
 
                     Next
 
-                    ' Releases the 4-byte buffer allocated at the top of this method, which held
-                    ' the table address. Every row has already been copied into a managed TcpRow
-                    ' by this point.
+                    ' Releases the table the API allocated and the buffer allocated at the top of
+                    ' this method, which held the table address. Every row has already been copied
+                    ' into a managed TcpRow by this point.
+                    HeapFree(hProcHeap, 0, iptrResume)
                     Marshal.FreeHGlobal(iptrTcpTable)
 
                 Else
+                    Marshal.FreeHGlobal(iptrTcpTable)
                     ' No exception is raised here. The error code appears only as a bare number in
                     ' a message box, and the caller sees the failure only as TcpRows being
                     ' Nothing.
@@ -1472,12 +1486,15 @@ Namespace RalveVik
                         Marshal.FreeHGlobal(iptrSzCursor)
 
                     Else
+                        Marshal.FreeHGlobal(iptrSzTable)
+                        Marshal.FreeHGlobal(iptrSzCursor)
                         System.Windows.Forms.MessageBox.Show(dwError.ToString)
                     End If
 
                 Else
                     ' Reached when the sizing call returns anything other than
                     ' ERROR_INSUFFICIENT_BUFFER. No table buffer has been allocated at that point.
+                    Marshal.FreeHGlobal(iptrSzTable)
                     System.Windows.Forms.MessageBox.Show(dwError.ToString)
                 End If
 
@@ -1506,7 +1523,7 @@ Namespace RalveVik
             ''' memory between calls.
             ''' </summary>
             Public Sub Dispose() Implements IDisposable.Dispose
-                _tcprcoll.Clear()
+                If _tcprcoll IsNot Nothing Then _tcprcoll.Clear()
                 _tcprcoll = Nothing
             End Sub
 
