@@ -146,6 +146,26 @@ Public Class CaptureTests
     End Sub
 
     <Fact>
+    Public Sub MailWithAUserAndPasswordAsksForTlsBeforeLoggingIn()
+        Dim mail As New Text.StringBuilder
+        Dim port As Integer = SmtpListener(mail, "250-localhost" & vbCrLf & "250-STARTTLS" & vbCrLf & "250 AUTH LOGIN PLAIN")
+        globals.config.UserName = "Owner"
+        globals.config.Email = "owner@example.com"
+        Frames(Color.Red)
+        CameraOn()
+        Dim pm As New Global.RenreNex.frmPicturemail(cam.getCamNr, "Local Save")
+        pm.TextBoxSmtpServer.Text = "127.0.0.1:" & port
+        pm.TextBoxMotionEmail.Text = "watch@example.com"
+        pm.TextBoxMailUser.Text = "owner"
+        pm.TextBoxMailPassword.Text = "secret"
+        pm.Show()
+        pm.ButtonEmailTest.PerformClick()
+        Dim text As String = MailText(mail)
+        Assert.StartsWith("STARTTLS", text)
+        Assert.DoesNotContain("AUTH", text)
+    End Sub
+
+    <Fact>
     Public Sub WebVideoCameraShowsFramesFromItsURL()
         Dim http As New Net.HttpListener
         Dim port As Integer = FreePort()
@@ -252,8 +272,9 @@ Public Class CaptureTests
         End SyncLock
     End Function
 
-    ''' <summary>An SMTP listener on 127.0.0.1 that takes up to five mails; their text lands in mail.</summary>
-    Private Function SmtpListener(ByVal mail As Text.StringBuilder) As Integer
+    ''' <summary>An SMTP listener on 127.0.0.1 that takes up to five mails; their text and the client's
+    ''' other commands land in mail. ehlo is its answer to EHLO.</summary>
+    Private Function SmtpListener(ByVal mail As Text.StringBuilder, Optional ByVal ehlo As String = "250 OK") As Integer
         smtp = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         smtp.Start()
         Dim l As Net.Sockets.TcpListener = smtp
@@ -283,7 +304,12 @@ Public Class CaptureTests
                                 ElseIf line.StartsWith("QUIT") Then
                                     w.WriteLine("221 bye")
                                     Exit Do
+                                ElseIf line.StartsWith("EHLO") Then
+                                    w.WriteLine(ehlo)
                                 Else
+                                    SyncLock mail
+                                        mail.AppendLine(line)
+                                    End SyncLock
                                     w.WriteLine("250 OK")
                                 End If
                             Loop

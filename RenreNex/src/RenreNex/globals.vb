@@ -396,10 +396,12 @@ Public Module globals
         Dim mclient As New SmtpClient
         Dim msg As New MailMessage
         Dim netc As New NetworkCredential
-        ' Credentials are set only when both user and password are non-empty. Otherwise an empty
+        ' Credentials are set only when both user and password are non-empty, and then the
+        ' connection is secured (STARTTLS) before they are sent. Otherwise an empty
         ' NetworkCredential is assigned. In VB, Nothing compares as an empty string here.
         If MailUser > "" And MailPassword > "" Then
             netc = New NetworkCredential(MailUser, MailPassword)
+            mclient.EnableSsl = True
         End If
         Dim port As Integer = 0
         ' "host:port" is split at the first colon. For example, "mail.example:587" gives host
