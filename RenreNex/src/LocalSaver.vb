@@ -57,7 +57,7 @@ Public Class LocalSaver
     Public Sub manage_localsave()
         If localsave.active Then
 
-            TimerGrabFrame.Interval = localsave.saveinterval * 1000
+            If localsave.saveinterval > 0 Then TimerGrabFrame.Interval = localsave.saveinterval * 1000
             ' Motion is ignored for MotionIgnoreFirst seconds after start; for example 10 gives
             ' TickCount + 10000 ms.
             dontSaveUntil = Environment.TickCount + localsave.motion.MotionIgnoreFirst * 1000

@@ -64,6 +64,23 @@ Public Class CaptureTests
     End Sub
 
     <Fact>
+    Public Sub LocalSaveWithANegativeIntervalStillStarts()
+        Frames(Color.Red)
+        CameraOn()
+        Dim ls As Global.RenreNex.frmvcx.localsavestruc = cam.localsave_property
+        ls.active = True
+        ls.saveinterval = -5
+        ls.LocalSaveDir = root & "/saved"
+        ls.localsavefile = "current"
+        ls.LocalSaveTimeFile = False
+        ls.motion.motioncheck = False
+        ls.motion.MotionIgnoreFirst = 0
+        cam.localsave_property = ls
+        WaitFor(Function() cam.localsavelastloc = root & "/saved/current.jpg")
+        Assert.True(IO.File.Exists(root & "/saved/current.jpg"))
+    End Sub
+
+    <Fact>
     Public Sub CameraKeepsTakingFramesWhileItsFormIsOpen()
         Frames(Color.Red, Color.Blue)
         CameraOn()
