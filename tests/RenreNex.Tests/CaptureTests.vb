@@ -163,6 +163,19 @@ Public Class CaptureTests
     End Sub
 
     <Fact>
+    Public Sub TestMailWithoutTheOwnersAddressFailsWithoutThrowing()
+        globals.config.UserName = "Owner"
+        globals.config.Email = ""
+        Frames(Color.Red)
+        CameraOn()
+        Dim pm As New Global.RenreNex.frmPicturemail(cam.getCamNr, "Local Save")
+        pm.TextBoxSmtpServer.Text = "127.0.0.1:" & FreePort()
+        pm.TextBoxMotionEmail.Text = "watch@example.com"
+        pm.Show()
+        Assert.Null(Record.Exception(Sub() pm.ButtonEmailTest.PerformClick()))
+    End Sub
+
+    <Fact>
     Public Sub MailWithAUserAndPasswordAsksForTlsBeforeLoggingIn()
         Dim mail As New Text.StringBuilder
         Dim port As Integer = SmtpListener(mail, "250-localhost" & vbCrLf & "250-STARTTLS" & vbCrLf & "250 AUTH LOGIN PLAIN")

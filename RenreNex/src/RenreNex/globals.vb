@@ -386,8 +386,8 @@ Public Module globals
     End Property
 
     ''' <summary>
-    ''' Returns False if the server port cannot be parsed or sending fails, and writes the reason to
-    ''' the server log.
+    ''' Returns False if the server port cannot be parsed, an address is not valid or sending fails,
+    ''' and writes the reason to the server log.
     ''' </summary>
     Public Function send_email(ByVal sender As String, ByVal receiver As String, ByVal server As String, _
     ByVal MailUser As String, ByVal MailPassword As String, ByVal subject As String, ByVal body As String, _
@@ -423,8 +423,17 @@ Public Module globals
         If port > 0 Then mclient.Port = port
         mclient.Credentials = netc
 
-        msg.To.Add(receiver)
-        msg.From = New MailAddress(sender)
+        ' An empty or malformed address, such as a sender with no e-mail under User and License,
+        ' fails the mail as a bad port does.
+        Try
+            msg.To.Add(receiver)
+            msg.From = New MailAddress(sender)
+        Catch ex As Exception
+            utils.WarningServerLog = "send email error : " & ex.Message
+            msg.Dispose()
+            mclient.Dispose()
+            Return False
+        End Try
         If bodyhtml > "" Then msg.IsBodyHtml = True
         msg.Subject = subject
 
